@@ -1,0 +1,69 @@
+Imports System.Data.sqlClient
+Public Class RepDailyAbsent
+    Inherits BasForm
+    Private formname As String = "RepDailyAbsent"
+    Private baseQuery As String
+
+    Public Sub getdata()
+        Dim VarLisT As GenTypes.TVarRec
+        VarLisT = New GenTypes.TVarRec
+        VarLisT.NameLisT = New List(Of String)
+        VarLisT.VarLisT = New List(Of String)
+        Dim Str As String
+        Str = baseQuery
+
+        VarLisT.NameLisT.Add("DateName")
+        ' Under Hijri the heading gets the integer date unchanged. Otherwise DateToWords spells it
+        ' out.
+        Dim DStr As String = IIf(Setupdata.UseHijri, DateToInt(Now()), DateToWords(DateToInt(Now())))
+        VarLisT.VarLisT.Add(DStr)
+        ' An employee counts as absent when no Emp_Trans row for today has a nonzero Time_In. Rows
+        ' for today with Time_In = 0 do not count as attendance.
+        Dim cri As String = "(((Employees.Emp_id) Not In (Select Emp_id From Emp_Trans where  Time_In <> 0 and Trans_date = " + IntToStr(DateToInt(Now())) + ")))"
+
+        db.ConnectionString = GetConnectionStr()
+
+        ' The base query must not have its own WHERE clause, because " Where " is appended here.
+        db.SelectCommand = Str + " Where " + cri
+
+        db.DataBind()
+
+        Dim Rep1 As FastReport.Report
+        Dim repName As String
+
+        Try
+            repName = "Rep417"
+            Rep1 = New FastReport.Report
+            Rep.ReportDataSources = "db"
+            Rep.Visible = True
+            Rep.ReportResourceString = Nothing
+            Dim LisT As GenTypes.TVarRec = VarLisT
+            If LoadRep_2(Rep1, repName, LisT, False, IsArabic) Then
+                Rep.ReportFile = repName
+                Rep.Report = Rep1
+                Rep.Report.Show()
+            End If
+        Catch ex As Exception
+            AddToLog(formname & ":" & ex.Message, 0)
+        End Try
+    End Sub
+
+    Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
+        baseQuery = txtSQL.Text
+    End Sub
+
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        If Not UserSec.CanUserDoOperation(formname, "Open") Then
+            RaiseError(BiMsg(MSG0001A, MSG0001E))
+            Response.Redirect(DefaultPage)
+            Response.Flush()
+            Exit Sub
+        End If
+
+        db.ConnectionString = GetConnectionStr()
+        ' The report is built only on the first load, and postbacks do not query again.
+        If Not Page.IsPostBack Then
+            getdata()
+        End If
+    End Sub
+End Class
