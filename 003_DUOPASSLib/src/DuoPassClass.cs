@@ -185,5 +185,16 @@ namespace DUOPASSLib
 		[MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
 		[DispId(36)]
 		public virtual extern int SetDoorLockTime(short nTID, [MarshalAs(UnmanagedType.BStr)] string Status);
+
+		public virtual extern bool Visible
+		{
+			[MethodImpl(MethodImplOptions.InternalCall)]
+			get;
+			[MethodImpl(MethodImplOptions.InternalCall)]
+			set;
+		}
+
+		[MethodImpl(MethodImplOptions.InternalCall)]
+		public virtual extern void Repaint();
 	}
 }
