@@ -17,7 +17,7 @@ if [ -z "${DISPLAY:-}" ]; then
   sleep 1
 fi
 passed=0; failed=0; status=0
-for proj in tests/*/*.??proj; do
+for proj in $(grep -o 'tests/[^"]*proj' Suite.slnx); do
   name=$(basename "${proj%.*}")
   dll="$root/$(dirname "$proj")/bin/Debug/net48/$name.dll"
   xml="$root/$(dirname "$proj")/bin/results.xml"

@@ -1,4 +1,3 @@
-using CommonClass;
 using Model;
 using System;
 using System.Collections.Generic;
@@ -37,18 +36,18 @@ namespace Dal
                 foreach (DataRow row in dt.Rows)
                 {
                     BioData fp = new BioData();
-                    fp.ID = T11.AsIntegerF(row["ID"]);
-                    fp.PIN = T11.AsstringF(row["PIN"]);
+                    fp.ID = CommonClass.T11.AsIntegerF(row["ID"]);
+                    fp.PIN = CommonClass.T11.AsstringF(row["PIN"]);
                     // Index and valid go through a string conversion first, so a column value
                     // stored as text is still turned into an integer.
-                    fp.Index = T11.AsIntegerF((T11.AsstringF(row["Index"])));
-                    fp.Valid = T11.AsIntegerF(T11.AsstringF(row["valid"]));
-                    fp.MajorVer = T11.AsIntegerF(row["MajorVer"]);
-                    fp.MinorVer = T11.AsIntegerF(row["MinorVer"]);
-                    fp.Duress = T11.AsstringF(row["Duress"]);
-                    fp.TmpStr = T11.AsstringF(row["TmpStr"]);
-                    fp.Type = T11.AsstringF(row["Type"]);
-                    fp.Format = T11.AsstringF(row["Format"]);
+                    fp.Index = CommonClass.T11.AsIntegerF((CommonClass.T11.AsstringF(row["Index"])));
+                    fp.Valid = CommonClass.T11.AsIntegerF(CommonClass.T11.AsstringF(row["valid"]));
+                    fp.MajorVer = CommonClass.T11.AsIntegerF(row["MajorVer"]);
+                    fp.MinorVer = CommonClass.T11.AsIntegerF(row["MinorVer"]);
+                    fp.Duress = CommonClass.T11.AsstringF(row["Duress"]);
+                    fp.TmpStr = CommonClass.T11.AsstringF(row["TmpStr"]);
+                    fp.Type = CommonClass.T11.AsstringF(row["Type"]);
+                    fp.Format = CommonClass.T11.AsstringF(row["Format"]);
                     list.Add(fp);
 
                     // Pumps the UI message loop for each row so the form stays responsive while a
@@ -94,16 +93,16 @@ namespace Dal
                 foreach (DataRow row in dt.Rows)
                 {
                     BioData fp = new BioData();
-                    fp.ID = T11.AsIntegerF(row["ID"]);
-                    fp.PIN = T11.AsstringF(row["PIN"]);
-                    fp.Index = T11.AsIntegerF((T11.AsstringF(row["Index"])));
-                    fp.Valid = T11.AsIntegerF(T11.AsstringF(row["valid"]));
-                    fp.MajorVer = T11.AsIntegerF(row["MajorVer"]);
-                    fp.MinorVer = T11.AsIntegerF(row["MinorVer"]);
-                    fp.Duress = T11.AsstringF(row["Duress"]);
-                    fp.TmpStr = T11.AsstringF(row["TmpStr"]);
-                    fp.Type = T11.AsstringF(row["Type"]);
-                    fp.Format = T11.AsstringF(row["Format"]);
+                    fp.ID = CommonClass.T11.AsIntegerF(row["ID"]);
+                    fp.PIN = CommonClass.T11.AsstringF(row["PIN"]);
+                    fp.Index = CommonClass.T11.AsIntegerF((CommonClass.T11.AsstringF(row["Index"])));
+                    fp.Valid = CommonClass.T11.AsIntegerF(CommonClass.T11.AsstringF(row["valid"]));
+                    fp.MajorVer = CommonClass.T11.AsIntegerF(row["MajorVer"]);
+                    fp.MinorVer = CommonClass.T11.AsIntegerF(row["MinorVer"]);
+                    fp.Duress = CommonClass.T11.AsstringF(row["Duress"]);
+                    fp.TmpStr = CommonClass.T11.AsstringF(row["TmpStr"]);
+                    fp.Type = CommonClass.T11.AsstringF(row["Type"]);
+                    fp.Format = CommonClass.T11.AsstringF(row["Format"]);
                     list.Add(fp);
 
                     Application.DoEvents();
@@ -134,7 +133,7 @@ namespace Dal
                 // count(*) returns one row, so the first row holds the answer.
                 foreach (DataRow rx in dx.Rows)
                 {
-                    return T11.AsIntegerF(rx[0]);
+                    return CommonClass.T11.AsIntegerF(rx[0]);
                 }
             }
             return 0;
@@ -146,7 +145,7 @@ namespace Dal
         {
             // Removes any existing row with the same PIN, Index and Type through the Access path
             // before AddAccess inserts the new one, so no duplicate is written there.
-            int k = SqliteHelper2.Exec_S_Access(dbname, "delete from [BioData] where ( [PIN]= " + T11.QuotedStr(T11.AsstringF(fp.PIN)) + ") and( [Index] =" + T11.QuotedStr(T11.AsstringF(fp.Index)) + ")and([type]=" + T11.QuotedStr(T11.AsstringF(fp.Type)) + ")");
+            int k = SqliteHelper2.Exec_S_Access(dbname, "delete from [BioData] where ( [PIN]= " + CommonClass.T11.QuotedStr(CommonClass.T11.AsstringF(fp.PIN)) + ") and( [Index] =" + CommonClass.T11.QuotedStr(CommonClass.T11.AsstringF(fp.Index)) + ")and([type]=" + CommonClass.T11.QuotedStr(CommonClass.T11.AsstringF(fp.Type)) + ")");
             // AddAccess's result is not checked; the value returned comes from the SQLite
             // statement below.
             AddAccess(dbname, fp);
@@ -185,24 +184,24 @@ namespace Dal
             {
                 // The ID assigned here is written back into fp, so the caller's object holds the
                 // new ID.
-                fp.ID = T11.AsIntegerF(SqliteHelper2.GetNextID(dbname, "BioData", "ID", ""));
+                fp.ID = CommonClass.T11.AsIntegerF(SqliteHelper2.GetNextID(dbname, "BioData", "ID", ""));
                 string sql = "insert into BioData([ID] , [PIN] , [No] , [Index] , [Duress] , [Type] , [MajorVer] , [MinorVer] , [Format] , [TmpStr],[Valid]) values (@ID , @PIN , @No , @Index , @Duress , @Type , @MajorVer , @MinorVer , @Format , @TmpStr ,@Valid ) ";
                 // Placeholders are matched with a trailing space, so "@No " is not matched inside
                 // another placeholder name. "@ID" is replaced first, with no trailing space,
                 // because the text holds "@ID ," in the values list.
-                sql = sql.Replace("@ID", T11.IntAsStrF(fp.ID));
-                sql = sql.Replace("@PIN ", T11.QuotedStr(fp.PIN));
-                sql = sql.Replace("@No ", T11.QuotedStr(fp.No));
-                sql = sql.Replace("@Index ", T11.IntAsStrF(fp.Index));
-                sql = sql.Replace("@Duress ", T11.QuotedStr(fp.Duress));
-                sql = sql.Replace("@Type ", T11.QuotedStr(fp.Type));
-                sql = sql.Replace("@MajorVer ", T11.IntAsStrF(fp.MajorVer));
-                sql = sql.Replace("@MinorVer ", T11.IntAsStrF(fp.MinorVer));
-                sql = sql.Replace("@Format ", T11.QuotedStr(fp.Format));
-                sql = sql.Replace("@TmpStr ", T11.QuotedStr(fp.TmpStr));
+                sql = sql.Replace("@ID", CommonClass.T11.IntAsStrF(fp.ID));
+                sql = sql.Replace("@PIN ", CommonClass.T11.QuotedStr(fp.PIN));
+                sql = sql.Replace("@No ", CommonClass.T11.QuotedStr(fp.No));
+                sql = sql.Replace("@Index ", CommonClass.T11.IntAsStrF(fp.Index));
+                sql = sql.Replace("@Duress ", CommonClass.T11.QuotedStr(fp.Duress));
+                sql = sql.Replace("@Type ", CommonClass.T11.QuotedStr(fp.Type));
+                sql = sql.Replace("@MajorVer ", CommonClass.T11.IntAsStrF(fp.MajorVer));
+                sql = sql.Replace("@MinorVer ", CommonClass.T11.IntAsStrF(fp.MinorVer));
+                sql = sql.Replace("@Format ", CommonClass.T11.QuotedStr(fp.Format));
+                sql = sql.Replace("@TmpStr ", CommonClass.T11.QuotedStr(fp.TmpStr));
                 // Valid is written as a quoted string here, while the SQLite path binds it as an
                 // integer.
-                sql = sql.Replace("@Valid ", T11.QuotedStr(fp.Valid.ToString()));
+                sql = sql.Replace("@Valid ", CommonClass.T11.QuotedStr(fp.Valid.ToString()));
                 int ret = 0;
                 ret = SqliteHelper2.Exec_S_Access(dbname, sql);
                 return ret;
@@ -210,7 +209,7 @@ namespace Dal
             catch (Exception er)
             {
                 // Errors are logged and the method returns 0 instead of throwing.
-                CommonClass.CommonClass.ConsoleWrite2("error:" + er.Message.ToString());
+                CommonClass.ConsoleWrite2("error:" + er.Message.ToString());
             }
             return 0;
         }

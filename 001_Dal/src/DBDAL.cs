@@ -26,6 +26,7 @@ namespace Dal
         Access = 0,
         SQLServer = 1,
         MySQL = 4,
+        SqlLite = 5,
     }
 
     /// <summary>

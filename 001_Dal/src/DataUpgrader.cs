@@ -1,4 +1,3 @@
-using CommonClass;
 using Microsoft.VisualBasic;
 using Model;
 using System.Data.SQLite;

@@ -5,6 +5,7 @@ using System.Collections.Generic;
 using System.Windows.Forms;
 using System.Data;
 using Model;
+using Utils;
 
 namespace Dal
 {

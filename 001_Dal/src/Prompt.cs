@@ -1,7 +1,6 @@
 using System;
 using System.Windows.Forms;
 using System.Drawing;
-using CommonClass;
 
 namespace Dal
 {
@@ -81,7 +80,7 @@ namespace Dal
 
             // The checked items are turned into a string by listDataTostr using "," as the
             // separator.
-            return prompt.ShowDialog() == DialogResult.OK ? CommonClass.CommonClass.listDataTostr(checkedListBox1, ",", true) : "";
+            return prompt.ShowDialog() == DialogResult.OK ? CommonClass.listDataTostr(checkedListBox1, ",", true) : "";
         }
         /// <summary>
         /// Same layout as GeneralSerachListDialog, but the list is filled from the given SQL query
@@ -121,10 +120,10 @@ namespace Dal
             
             // The list is filled before the dialog is shown, so the query runs even if the user
             // cancels.
-            CommonClass.CommonClass.listDataFill("", ref checkedListBox1, SQL, Key, Name_e, Name_e,false);
+            CommonClass.listDataFill("", ref checkedListBox1, SQL, Key, Name_e, Name_e,false);
          
 
-            return prompt.ShowDialog() == DialogResult.OK ? CommonClass.CommonClass.listDataTostr(checkedListBox1, ",", true) : "";
+            return prompt.ShowDialog() == DialogResult.OK ? CommonClass.listDataTostr(checkedListBox1, ",", true) : "";
         }
 
         public static class PromptForTextAndSelection

@@ -9,7 +9,7 @@ using System.Data;
 using Model;
 using System.Data.SqlClient;
 using Dal;
-using MSLib;
+using MSlLib;
 using System.Reflection;
 
 using System.Data.SQLite;
@@ -233,7 +233,7 @@ namespace Dal
                 return "CCur(" + Fieldtxt + ") ";
         }
 
-        public static object DLookup(string dbname, string TableName, string FieldName, string Criteria)
+        public static object DLookup(string dbname, string TableName, string FieldName, string Criteria = "")
         {
             string sql = "";
             DBData dbx = GetDBRec(dbname);
@@ -2688,7 +2688,7 @@ namespace Dal
                 return "";
         }
 
-        public static string GetCurrentDBName(string DevSerial, string commands)
+        public static string GetCurrentDBName(string DevSerial, string commands = "")
         {
             if (CommonClass.serverRec.IsStanaloneServer)
             {

@@ -1,4 +1,3 @@
-using CommonClass;
 using Model;
 using System;
 using System.Collections.Generic;
@@ -210,14 +209,14 @@ namespace Dal
                 fldValue.Add(model.holiday3e3.QuotedStr());
                 // Every value except the ID has already been quoted, so the statement is plain
                 // text with no parameters.
-                sql = "insert into " + TableName + " " + CommonClass.CommonClass.FillSQLStatement(fldName, fldValue, false);
+                sql = "insert into " + TableName + " " + CommonClass.FillSQLStatement(fldName, fldValue, false);
                 result = SqliteHelper2.Exec_S_Access(dbname, sql);
-                CommonClass.CommonClass.ConsoleWrite2("error:" + sql.ToString());
+                CommonClass.ConsoleWrite2("error:" + sql.ToString());
             }
             catch (Exception ex)
             {
-                CommonClass.CommonClass.ConsoleWrite2("error:" + sql.ToString());
-                CommonClass.CommonClass.ConsoleWrite2("error:" + ex.Message.ToString());
+                CommonClass.ConsoleWrite2("error:" + sql.ToString());
+                CommonClass.ConsoleWrite2("error:" + ex.Message.ToString());
             }
             return result;
         }
@@ -365,14 +364,14 @@ namespace Dal
                 fldValue.Add("00:00".QuotedStr());
                 fldValue.Add("00:00".QuotedStr());
                 fldValue.Add("00:00".QuotedStr());
-                sql = "insert into " + TableName + " " + CommonClass.CommonClass.FillSQLStatement(fldName, fldValue, false);
+                sql = "insert into " + TableName + " " + CommonClass.FillSQLStatement(fldName, fldValue, false);
                 result = SqliteHelper2.Exec_S_Access(dbname, sql);
-                CommonClass.CommonClass.ConsoleWrite2("error:" + sql.ToString());
+                CommonClass.ConsoleWrite2("error:" + sql.ToString());
             }
             catch (Exception ex)
             {
-                CommonClass.CommonClass.ConsoleWrite2("error:" + sql.ToString());
-                CommonClass.CommonClass.ConsoleWrite2("error:" + ex.Message.ToString());
+                CommonClass.ConsoleWrite2("error:" + sql.ToString());
+                CommonClass.ConsoleWrite2("error:" + ex.Message.ToString());
             }
         }
 

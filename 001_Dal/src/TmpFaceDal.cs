@@ -3,9 +3,9 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Text;
 using Model;
+using Utils;
 using System.Data;
 using System.Windows.Forms;
-using CommonClass;
 namespace Dal
 {
    /// <summary>
@@ -102,7 +102,7 @@ namespace Dal
             }
             catch (Exception ex)
             {
-                CommonClass.CommonClass.ConsoleWrite2("error:" + ex.Message.ToString());
+                CommonClass.ConsoleWrite2("error:" + ex.Message.ToString());
             }
             return 0;
         }
@@ -113,7 +113,7 @@ namespace Dal
         /// </summary>
         public int Add(string dbname, TmpFaceModel face) 
         {
-            int res1 = SqliteHelper2.Exec_S_Access(dbname, "delete from [Face] where ( [PIN]= " + T11.AsstringF(face.Pin).QuotedStr() + ") and( FID =" + T11.AsstringF(face.Fid).QuotedStr() + ")");
+            int res1 = SqliteHelper2.Exec_S_Access(dbname, "delete from [Face] where ( [PIN]= " + CommonClass.T11.AsstringF(face.Pin).QuotedStr() + ") and( FID =" + CommonClass.T11.AsstringF(face.Fid).QuotedStr() + ")");
 
             return AddAccess(dbname, face);
         }

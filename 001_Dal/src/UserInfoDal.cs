@@ -5,6 +5,7 @@ using System.Text;
 using System.Data;
 using System.Data.SqlClient;
 using Model;
+using Utils;
 using Dal;
 namespace Dal
 {
@@ -89,7 +90,7 @@ namespace Dal
         /// An update is a delete by ID followed by a fresh insert. isUpload and the delete result
         /// are not used. If the insert fails, the old row is already gone.
         /// </summary>
-        public static int Update(string dbname, UserInfoModel user,bool isUpload)
+        public static int Update(string dbname, UserInfoModel user,bool isUpload = false)
         {            
             // When user.ID is 0, this deletes nothing, and AddAccess then assigns a new ID, so the
             // row is inserted rather than replaced.

@@ -160,7 +160,7 @@ namespace Dal
             string sql = "delete from Workcode";
 
             // Unlike the other methods, this goes through SqliteHelper rather than SqliteHelper2.
-            return SqliteHelper.ExecuteNonQuery (dbname,sql);
+            return SqliteHelper2.ExecuteNonQuery (dbname,sql);
 
             
         }

@@ -7,7 +7,7 @@ Public Class BasForm
     Public Sub SetCulture(languageId As String)
         Dim culture As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CreateSpecificCulture(languageId)
         Dim myUmAlQuraCal As New System.Globalization.UmAlQuraCalendar
-        Dim myGregCal As New System.Globalization.GregorianCalendar(System.Globalization.GregorianCalendarTypes.USEnglish)
+        Dim myGregCal As New System.Globalization.GregorianCalendar()
         If (Setupdata.UseHijri = True) Then
             culture.DateTimeFormat.Calendar = myUmAlQuraCal
         Else

@@ -949,7 +949,7 @@ Public Class Emp_Calculations
 
     Private Shared Function NumericSqlText(ByVal value As String) As String
         If value = "" Then Return value
-        Return Val(value).ToString("0.##########", Globalization.CultureInfo.InvariantCulture)
+        Return Val(value).ToString("0.##########", System.Globalization.CultureInfo.InvariantCulture)
     End Function
 
     Public Sub SetEmptyDays(ByVal pUser_ID As Integer, ByVal DateFrom As Integer, ByVal DateTo As Integer, ByVal Emp_Id1 As String, ByVal EmpId2 As String,

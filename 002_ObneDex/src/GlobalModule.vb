@@ -28,7 +28,7 @@ Module GlobalModule
     Public UserSec As New Security_()
     Public SLGen As New SoftwareLockKeyGen()
     Public Const LibdllPath = "~/DBScript/RefLibrary/DelphiDLL.dll"
-    Public FnPath As New LORBEVAN_AdoDB._File()
+    Public FnPath As New T11_AdoDB._File()
     Public Defaultinipath As String = FnPath.GetFilePath("~/DBScript/ObneDex.ini")
     Public DBScriptpath As String = FnPath.GetFilePath("~/Template/Scr.SQL")
     Public IDTIPath As String = FnPath.GetFilePath("~/RefLibrary/IDTI.EXE")
@@ -107,7 +107,7 @@ Module GlobalModule
     End Function
 
     Function convert_Date_(ByVal pDate As Date) As Integer
-        Dim Result As Integer = LORBEVAN.DateToInt(pDate)
+        Dim Result As Integer = T11.DateToInt(pDate)
         Return Result
 
     End Function

@@ -374,7 +374,7 @@ Public Class Security_
         End If
     End Function
 
-    Public Sub ReadOptions(ByVal User_id As Integer, ByVal DeptID As Integer)
+    Public Sub ReadOptions(ByVal User_id As Integer, Optional ByVal DeptID As Integer = 0)
         tblSetting = OpenRecordSet_("Select * From Settings ", adapterSett, dbconn, tblname).Tables(0)
         SetupData.FirmInfo_Name = ReadSetting(100, "FirmInfo_Name", "اسم الشركة")
         SetupData.FirmInfo_Address = ReadSetting(101, "FirmInfo_Address", "عنوان الشركة")

@@ -1,13 +1,13 @@
 using System.Collections.Generic;
 
-namespace SelsaVio.DBProcess
+namespace Model
 {
-    public class FPVer9
+    public class FPVer9Model
     {
         /// <summary>
         /// 构造函数
         /// </summary>
-        public FPVer9()
+        public FPVer9Model()
         {
             _version = "FPVer9";
             _valid = "1";
@@ -110,23 +110,29 @@ namespace SelsaVio.DBProcess
         }
     }
 
-    public class OptFPVer10
+}
+
+namespace Dal
+{
+    using Model;
+
+    public class FPVer10Dal
     {
-        public static List<FPVer10> Get(string dbname)
+        public static List<FPVer10Model> Get(string dbname)
         {
             System.Text.StringBuilder strSql = new System.Text.StringBuilder();
             strSql.Append("select * ");
             strSql.Append("  from FPVer10 ");
 
-            List<FPVer10> lstFp10 = new List<FPVer10>();
+            List<FPVer10Model> lstFp10 = new List<FPVer10Model>();
 
-            System.Data.DataTable dt = SqliteHelper.OpenRecordSet(dbname, strSql.ToString());
+            System.Data.DataTable dt = SqliteHelper2.OpenRecordSet(dbname, strSql.ToString());
 
             if (dt != null)
             {
                 foreach (System.Data.DataRow re in dt.Rows)
                 {
-                    FPVer10 fp = new FPVer10();
+                    FPVer10Model fp = new FPVer10Model();
                     {
                         fp.ID = CommonClass.T11.AsIntegerF(re["ID"]);
                         fp.PIN = CommonClass.T11.AsstringF(re["PIN"]);
@@ -145,7 +151,7 @@ namespace SelsaVio.DBProcess
             else
                 return lstFp10;
         }
-        public static List<FPVer10> Get(string dbname, List<string> keys, string method)
+        public static List<FPVer10Model> Get(string dbname, List<string> keys, string method)
         {
             System.Text.StringBuilder strSql = new System.Text.StringBuilder();
             string sIDs = JoinIntegerKeys(keys);
@@ -157,18 +163,18 @@ namespace SelsaVio.DBProcess
             }
             else if (method == "PIN")
             {
-                strSql.Append(string.Format("  where " + SqliteHelper.GetIntSQLFun(dbname, "PIN") + " in ({0}) ", sIDs));
+                strSql.Append(string.Format("  where " + SqliteHelper2.GetIntSQLFun(dbname, "PIN") + " in ({0}) ", sIDs));
             }
 
-            List<FPVer10> lstFp10 = new List<FPVer10>();
+            List<FPVer10Model> lstFp10 = new List<FPVer10Model>();
 
-            System.Data.DataTable dt = SqliteHelper.OpenRecordSet(dbname, strSql.ToString());
+            System.Data.DataTable dt = SqliteHelper2.OpenRecordSet(dbname, strSql.ToString());
 
             if (dt != null)
             {
                 foreach (System.Data.DataRow re in dt.Rows)
                 {
-                    FPVer10 fp = new FPVer10();
+                    FPVer10Model fp = new FPVer10Model();
                     {
                         fp.ID = CommonClass.T11.AsIntegerF(re["ID"]);
                         fp.PIN = CommonClass.T11.AsstringF(re["PIN"]);
@@ -195,9 +201,9 @@ namespace SelsaVio.DBProcess
 
             System.Text.StringBuilder strSql = new System.Text.StringBuilder();
             strSql.Append("select count(*) from FPVer10");
-            strSql.Append(string.Format("  where " + SqliteHelper.GetIntSQLFun(dbname, "PIN") + "={0}", pin));
+            strSql.Append(string.Format("  where " + SqliteHelper2.GetIntSQLFun(dbname, "PIN") + "={0}", pin));
 
-            System.Data.DataTable dt = SqliteHelper.OpenRecordSet(dbname, strSql.ToString());
+            System.Data.DataTable dt = SqliteHelper2.OpenRecordSet(dbname, strSql.ToString());
 
             if (dt != null)
             {
@@ -209,13 +215,13 @@ namespace SelsaVio.DBProcess
 
             return 0;
         }
-        public static int Add(string dbname, FPVer10 fp)
+        public static int Add(string dbname, FPVer10Model fp)
         {
-            int result = SqliteHelper.Exec_S_Access(dbname, @"delete from [FPVer10] where ( [PIN]= " + CommonClass.T11.QuotedStr(CommonClass.T11.AsstringF(fp.PIN)) + ") and( FID =" + CommonClass.T11.QuotedStr(CommonClass.T11.AsstringF(fp.FID)) + ")");
+            int result = SqliteHelper2.Exec_S_Access(dbname, @"delete from [FPVer10] where ( [PIN]= " + CommonClass.T11.QuotedStr(CommonClass.T11.AsstringF(fp.PIN)) + ") and( FID =" + CommonClass.T11.QuotedStr(CommonClass.T11.AsstringF(fp.FID)) + ")");
             int result3 = AddAccess(dbname, fp);
             return result3;
         }
-        public static int AddAccess(string dbname, FPVer10 fp)
+        public static int AddAccess(string dbname, FPVer10Model fp)
         {
             try
             {
@@ -231,7 +237,7 @@ namespace SelsaVio.DBProcess
                 sql = sql.Replace("@Reserved", CommonClass.T11.IntAsStrF(fp.Reserved));
                 int iResult = 0;
 
-                iResult = SqliteHelper.Exec_S_Access(dbname, sql);
+                iResult = SqliteHelper2.Exec_S_Access(dbname, sql);
 
                 return iResult;
             }
@@ -246,9 +252,9 @@ namespace SelsaVio.DBProcess
         {
             System.Text.StringBuilder strSql = new System.Text.StringBuilder();
             strSql.Append("delete from FPVer10 ");
-            strSql.Append(string.Format("  where PIN " + SqliteHelper.GetIntSQLFun(dbname, "PIN") + " ({0}) ", JoinIntegerKeys(pins)));
+            strSql.Append(string.Format("  where " + SqliteHelper2.GetIntSQLFun(dbname, "PIN") + " in ({0}) ", JoinIntegerKeys(pins)));
 
-            return SqliteHelper.Exec_S_Access(dbname, strSql.ToString());
+            return SqliteHelper2.Exec_S_Access(dbname, strSql.ToString());
         }
         private static string JoinIntegerKeys(List<string> keys)
         {
@@ -268,10 +274,14 @@ namespace SelsaVio.DBProcess
         {
             string sql =
                 @"delete from FPVer10 ";
-            return SqliteHelper.Exec_S_Access(dbname, sql);
+            return SqliteHelper2.Exec_S_Access(dbname, sql);
         }
     }
 
+}
+
+namespace SelsaVio.DBProcess
+{
     public class ManySql
     {
         public string sSql
