@@ -229,7 +229,7 @@ namespace Dal
         {
             // Early exit when any named row exists, which keeps the fixed ID 1 from being inserted
             // twice.
-            if (SqliteHelper2.DCount("TimeZone", "name", "").AsIntegerF() > 0)
+            if (SqliteHelper2.DCountF(dbname, "TimeZone", "name", "").AsIntegerF() > 0)
             {
                 return;
             }

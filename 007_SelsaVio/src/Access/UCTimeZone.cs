@@ -436,13 +436,13 @@ namespace Access
             int endH = Convert.ToInt16(endTmp[0]);
             int endM = Convert.ToInt16(endTmp[1]);
 
-            if (startH >= 24 || startH == 24 && startM > 0)
+            if (startH > 24 || startH == 24 && startM > 0)
             {
                 MessageBox.Show(ShowMsgInfos.GetInfo("Hoursshouldnotexceed", "Hours should not exceed 24:00"));
                 return false;
             }
 
-            if (endH >= 24 || endH == 24 && endM > 0)
+            if (endH > 24 || endH == 24 && endM > 0)
             {
                 MessageBox.Show(ShowMsgInfos.GetInfo("Hoursshouldnotexceed", "Hours should not exceed 24:00"));
                 return false;
