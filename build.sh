@@ -12,10 +12,16 @@ runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tool
 if [ -z "${DISPLAY:-}" ]; then
   Xvfb :77 -screen 0 1280x1024x24 >/dev/null 2>&1 &
   xvfb=$!
-  trap 'kill $xvfb 2>/dev/null || true' EXIT
   export DISPLAY=:77
   sleep 1
 fi
+# The SQL Server stand-in (stubs/SqlServer) serves the tests that talk to SQL Server, on a fresh data folder.
+sqldata=$(mktemp -d)
+dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll --port 14330 --data "$sqldata" >"$sqldata.log" 2>&1 &
+sqlserver=$!
+trap 'kill $sqlserver 2>/dev/null || true; rm -rf "$sqldata" "$sqldata.log"; kill ${xvfb:-} 2>/dev/null || true' EXIT
+export SQLSERVER_PORT=14330
+for _ in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/14330) 2>/dev/null && break; sleep 0.2; done
 passed=0; failed=0; status=0
 for proj in $(grep -o 'tests/[^"]*proj' Suite.slnx); do
   name=$(basename "${proj%.*}")
