@@ -8,7 +8,8 @@ using System.Text.RegularExpressions;
 using System.Runtime.InteropServices;
 using System.IO;
 using SelsaVio.NewControl;
-using SelsaVio.DBProcess;
+using Dal;
+using Model;
 using SelsaVio.Commu;
 using System.Reflection ;
 
@@ -199,7 +200,7 @@ namespace SelsaVio
             try
             {
                 // Failures opening the database are ignored here.
-                SqliteHelper.openDataBase("");
+                SqliteHelper2.openDataBase("");
             }
             catch
             {
@@ -338,7 +339,7 @@ namespace SelsaVio
 
             // Start and stop are both blocked unless the licence check on the default database
             // passes.
-            if (!SqliteHelper.checDBExistValidLiscence(CommonClass.GetDefaultDatabaseName()))
+            if (!SqliteHelper2.checDBExistValidLiscence(CommonClass.GetDefaultDatabaseName()))
                 return;
 
             // The Photo folder is relative to the current directory, not to the exe folder used
@@ -412,61 +413,61 @@ namespace SelsaVio
         {
             CommonClass.T11.AddToLog("listenClient_OnNewMachine", 0);
 
-            Device device = new Device();
+            DeviceModel device = new DeviceModel();
             device.DevSN = sn;
             // Every newly seen device gets the fixed time zone +03:00.
             device.TimeZone = "+03:00";
-            string db = SqliteHelper.GetCurrentDBName(sn, "");
+            string db = SqliteHelper2.GetCurrentDBName(sn, "");
 
             // In fullmode, a serial number with no mapped database is dropped. Otherwise an empty
             // database name is passed on.
             if (CommonClass.gConnRec.fullmode && (db.Trim() == ""))
                 return; // skip unfamiliar device
 
-            if (OptDevice.Add(db, device) > 0)
+            if (DeviceDal.Add(db, device) > 0)
             {
             }
         }
 
-        private void listenClient_OnNewAttLog(AttLog attlog)
+        private void listenClient_OnNewAttLog(AttLogModel attlog)
         {
 
-            string db = SqliteHelper.GetCurrentDBName(attlog.DeviceID, "");
+            string db = SqliteHelper2.GetCurrentDBName(attlog.DeviceID, "");
             if (CommonClass.gConnRec.fullmode && (db.Trim() == ""))
                 return; // skip unfamiliar device
 
-            if (OptAttLog.Add(db, attlog) > 0)
+            if (AttLogDal.Add(db, attlog) > 0)
             {
                 attTab.AddNewAttlogInListview(attlog,false );
             }
 
         }
 
-        private void listenClient_OnNewOpLog(OpLog oplog)
+        private void listenClient_OnNewOpLog(OpLogModel oplog)
         {
-            string db = SqliteHelper.GetCurrentDBName(oplog.DeviceID, "");
+            string db = SqliteHelper2.GetCurrentDBName(oplog.DeviceID, "");
             if (CommonClass.gConnRec.fullmode && (db.Trim() == ""))
                 return; // skip unfamiliar device
 
-            if (OptOpLog.Add(db, oplog) > 0)
+            if (OpLogDal.Add(db, oplog) > 0)
             {
                 oplogTab.AddNewOpLogToListview(oplog,false) ;
             }
         }
 
-        private void listenClient_OnNewUser(UserInfo user)
+        private void listenClient_OnNewUser(UserInfoModel user)
         {
-            string db = SqliteHelper.GetCurrentDBName(user .DevSN, "");
+            string db = SqliteHelper2.GetCurrentDBName(user .DevSN, "");
 
             if (CommonClass.gConnRec.fullmode && (db.Trim() == ""))
                 return; // skip unfamiliar device
 
             // Users are matched by PIN. An existing row's ID is copied over so Update targets that
             // row, and only new users are added to the list.
-            UserInfo tempUser = OptUserInfo.Get(db, user.PIN);
+            UserInfoModel tempUser = UserInfoDal.Get(db, user.PIN);
             if (tempUser == null)
             {
-                if (OptUserInfo.Add(db, user) > 0)
+                if (UserInfoDal.Add(db, user) > 0)
                 {
                     userTab.lstUserInfoAdd(user);
                 }
@@ -474,48 +475,48 @@ namespace SelsaVio
             else
             {
                 user.ID = tempUser.ID;
-                OptUserInfo.Update(db, user);
+                UserInfoDal.Update(db, user);
             }
         }
 
-        private void listenClient_OnNewFPVer9(FPVer9 fpver9)
+        private void listenClient_OnNewFPVer9(FPVer9Model fpver9)
         {
-            string db = SqliteHelper.GetCurrentDBName(fpver9 .DevSN, "");
+            string db = SqliteHelper2.GetCurrentDBName(fpver9 .DevSN, "");
 
             if (CommonClass.gConnRec.fullmode && (db.Trim() == ""))
                 return; // skip unfamiliar device
-            OptFPVer9.Add(db, fpver9);
+            FPVer9Dal.Add(db, fpver9);
             // The tab is updated whatever Add returns.
             userTab.UpdateUserFP9Info(fpver9);
         }
 
         private void listenClient_OnNewBIODATA(BioData fpver9)
         {
-            string db = SqliteHelper.GetCurrentDBName(fpver9.DevSN, "");
+            string db = SqliteHelper2.GetCurrentDBName(fpver9.DevSN, "");
 
             if (CommonClass.gConnRec.fullmode && (db.Trim() == ""))
                 return; // skip unfamiliar device
-            OptBioData.Add(db, fpver9);
+            BioDataDal.Add(db, fpver9);
             userTab.UpdateUserBIODATAInfo(fpver9);
         }
 
-        private void listenClient_OnNewFPVer10(FPVer10 fpver10)
+        private void listenClient_OnNewFPVer10(FPVer10Model fpver10)
         {
-            string db = SqliteHelper.GetCurrentDBName(fpver10.DevSN, "");
+            string db = SqliteHelper2.GetCurrentDBName(fpver10.DevSN, "");
 
             if (CommonClass.gConnRec.fullmode && (db.Trim() == ""))
                 return; // skip unfamiliar device
 
-            OptFPVer10.Add(db, fpver10);
+            FPVer10Dal.Add(db, fpver10);
             userTab.UpdateUserFP10Info(fpver10);
         }
 
-        private void listenClient_OnNewFace(Face face)
+        private void listenClient_OnNewFace(FaceModel face)
         {
-            string db = SqliteHelper.GetCurrentDBName(face.DevSN, "");
+            string db = SqliteHelper2.GetCurrentDBName(face.DevSN, "");
             if (CommonClass.gConnRec.fullmode && (db.Trim() == ""))
                 return; // skip unfamiliar device
-            OptFace.Add(db, face);
+            FaceDal.Add(db, face);
             userTab.UpdateUserFaceInfo(face);
         }
 
@@ -529,11 +530,11 @@ namespace SelsaVio
 
         private void listenClient_OnGetVendorName(string sn, string vendorName)
         {
-            string db = SqliteHelper.GetCurrentDBName(sn, "");
+            string db = SqliteHelper2.GetCurrentDBName(sn, "");
             if (CommonClass.gConnRec.fullmode && (db.Trim() == ""))
                 return; // skip unfamiliar device
 
-            OptDevice.UpdateVendorName(db , sn, vendorName);
+            DeviceDal.UpdateVendorName(db , sn, vendorName);
         }
 
         private void listenClient_OnError(string errMessage)
@@ -552,7 +553,7 @@ namespace SelsaVio
             commInfo.AddCommInfo(Data, 0);
         }
 
-        private void listenClient_OnDeviceSync(Device device)
+        private void listenClient_OnDeviceSync(DeviceModel device)
         {
 
             devTab.lstDevMsgDeviceUpd(device, true);
@@ -583,7 +584,7 @@ namespace SelsaVio
             try
             { 
 
-                if (!CommonClass.gConnRec.Iservermode ) SqliteHelper.TansferDataBase("ObneDexClientDB");
+                if (!CommonClass.gConnRec.Iservermode ) SqliteHelper2.TansferDataBase("ObneDexClientDB");
 
 
             }
@@ -620,7 +621,7 @@ namespace SelsaVio
             {
                 // This passes an empty database name, while the closing handler passes
                 // "ObneDexClientDB".
-                if (!CommonClass.gConnRec.Iservermode) SqliteHelper.TansferDataBase("");
+                if (!CommonClass.gConnRec.Iservermode) SqliteHelper2.TansferDataBase("");
             }
             catch
             {

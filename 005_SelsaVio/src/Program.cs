@@ -1,6 +1,6 @@
 using System;
 using System.Windows.Forms;
-using SelsaVio.DBProcess;
+using Dal;
 
 namespace SelsaVio
 {
@@ -25,7 +25,7 @@ namespace SelsaVio
                 if (!CommonClass.Registerd)
                     MessageBox.Show("Unregistered copy");
                 else
-                    SqliteHelper.checkServerDBExistThread();
+                    SqliteHelper2.checkServerDBExistThread();
             }
             catch (Exception) {
                 MessageBox.Show("Unregistered copy");

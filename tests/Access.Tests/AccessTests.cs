@@ -56,10 +56,10 @@ namespace Access.Tests
                 "<Control name=\"col_Date\" text=\"Datum\"/></Controls></Form></Resource>");
             new AppSite();
             // The database catalogue (DBList) lives in Jet's PushDB\Server.mdb, which Mono cannot
-            // open: the test gives it one SQL Server company database, selected as the last one used.
+            // open: the test gives it one SQL Server company database on the stand-in build.sh starts, selected as the last one used.
             SqliteHelper2.CashedDBList.Clear();
             SqliteHelper2.CashedDBList.Add(new DBData { DBID = 1, DBName = "Demo", dbtype = DBConnType.SQLServer, ISSQLServerAuthentication = true,
-                SQL_ServerName = "127.0.0.1,1", SQL_DBNAme = "Demo", SQL_UserID = "sa", SQL_Password = "sa" });
+                SQL_ServerName = "127.0.0.1," + (Environment.GetEnvironmentVariable("SQLSERVER_PORT") ?? "14330"), SQL_DBNAme = "Demo", SQL_UserID = "sa", SQL_Password = "Standin.1" });
             File.WriteAllText(Path.Combine(CommonClass.ExeFolder, "PushGrServerInfo.ini"), "[RunMode]\r\nLastSeletedDB=1:Demo:\r\n");
             // Program's language step after the licence check: the language named in AppSite.Xml.
             typeof(FormMain).Assembly.GetType("Access.Program").GetMethod("LoadLanguage").Invoke(null, null);

@@ -2,7 +2,8 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Windows.Forms;
-using SelsaVio.DBProcess;
+using Dal;
+using Model;
 
 namespace SelsaVio.NewControl
 {
@@ -106,7 +107,7 @@ namespace SelsaVio.NewControl
             Control.CheckForIllegalCrossThreadCalls = false;
         }
 
-        public void AddNewAttlogInListview(AttLog attlog, bool userrequed = false)
+        public void AddNewAttlogInListview(AttLogModel attlog, bool userrequed = false)
         {
             // While the online view is paused, rows are dropped unless userrequed is true. Both
             // load buttons pass true.
@@ -172,7 +173,7 @@ namespace SelsaVio.NewControl
 
             try
             {
-                List<AttLog> attlogs = OptAttLog.GetAttlogByTime(CommonClass.GetlistDatabaseName(cmb_DBID), startTime, endTime, userID, devSN, chorderbyDevice.Checked, chorderbyuserid.Checked);
+                List<AttLogModel> attlogs = AttLogDal.GetAttlogByTime(CommonClass.GetlistDatabaseName(cmb_DBID), startTime, endTime, userID, devSN, chorderbyDevice.Checked, chorderbyuserid.Checked);
                 // Clear first so the index column restarts at 1.
                 lvAttlogs.Items.Clear();
                 for (int i = 0; i < attlogs.Count; i++)
@@ -212,7 +213,7 @@ namespace SelsaVio.NewControl
                 string userID = "";
                 string devSN = "";
                 userID = txtUserID.Text.Trim();
-                List<AttLog> attlogs;
+                List<AttLogModel> attlogs;
                 try
                 {
                     string[] snParts = cboAttSN.Text.Trim().Split('|');
@@ -225,9 +226,9 @@ namespace SelsaVio.NewControl
                 // Without a serial, only the database is passed, so the user ID and ordering
                 // checkboxes have no effect.
                 if (devSN == "")
-                    attlogs = OptAttLog.Get(CommonClass.GetlistDatabaseName(cmb_DBID));
+                    attlogs = AttLogDal.Get(CommonClass.GetlistDatabaseName(cmb_DBID));
                 else
-                    attlogs = OptAttLog.Get(CommonClass.GetlistDatabaseName(cmb_DBID), userID, devSN, chorderbyDevice.Checked, chorderbyuserid.Checked);
+                    attlogs = AttLogDal.Get(CommonClass.GetlistDatabaseName(cmb_DBID), userID, devSN, chorderbyDevice.Checked, chorderbyuserid.Checked);
 
                 lvAttlogs.Items.Clear();
                 for (int i = 0; i < attlogs.Count; i++)

@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
+using Dal;
 namespace SelsaVio.NewControl
 {
     /// <summary>
@@ -98,7 +99,7 @@ namespace SelsaVio.NewControl
             try
             {
                 List<string> li = new List<string>();
-                li = SelsaVio.DBProcess.OptDevice.GetAllDevSN(CommonClass.GetlistDatabaseName(cmb_DBID));
+                li = Dal.DeviceDal.GetAllDevSN(CommonClass.GetlistDatabaseName(cmb_DBID));
                 int i = 0;
                 for (i = 0; i < li.Count; i++)
                 {
@@ -146,7 +147,7 @@ namespace SelsaVio.NewControl
             this.LoadDefaultData(sender, e);
             Control.CheckForIllegalCrossThreadCalls = false;
         }
-        public void AddNewOpLogDevCmdToListview(DBProcess.DeviceCmds oplog, bool userrequed = false)
+        public void AddNewOpLogDevCmdToListview(Model.DeviceCmdModel oplog, bool userrequed = false)
         {
             // 判断设备连接监视 可用是否暂停
             if ((CommonClass.gConnRec.IsPausedOnlineview) && (userrequed == false)) {
@@ -171,8 +172,8 @@ namespace SelsaVio.NewControl
             this.FetchDataStart();
             try
             {
-                List<DBProcess.DeviceCmds> li = new List<DBProcess.DeviceCmds>();
-                li = SelsaVio.DBProcess.OptDeviceCmds.Get(CommonClass.GetlistDatabaseName(cmb_DBID));
+                List<Model.DeviceCmdModel> li = new List<Model.DeviceCmdModel>();
+                li = Dal.DeviceCmdDal.Get(CommonClass.GetlistDatabaseName(cmb_DBID));
                 int i = 0;
                 // The list is cleared only after the query returns, so a failed query leaves the
                 // rows already shown.
@@ -213,8 +214,8 @@ namespace SelsaVio.NewControl
             }
             try
             {
-                List<DBProcess.DeviceCmds> li = new List<DBProcess.DeviceCmds>();
-                li = SelsaVio.DBProcess.OptDeviceCmds.GetOplogByTime(CommonClass.GetlistDatabaseName(cmb_DBID), startday, endday, sn);
+                List<Model.DeviceCmdModel> li = new List<Model.DeviceCmdModel>();
+                li = Dal.DeviceCmdDal.GetOplogByTime(CommonClass.GetlistDatabaseName(cmb_DBID), startday, endday, sn);
                 int i = 0;
                 // As above, a failed query leaves the old rows in place.
                 this.lvOplog.Items.Clear();
@@ -259,7 +260,7 @@ namespace SelsaVio.NewControl
             {
                 // This deletes from the database only. Rows already listed stay visible until the
                 // next fetch or clear.
-                SelsaVio.DBProcess.OptDeviceCmds.ClearAll(CommonClass.GetlistDatabaseName(cmb_DBID));
+                Dal.DeviceCmdDal.ClearAll(CommonClass.GetlistDatabaseName(cmb_DBID));
             }
         }
         protected override void Dispose(bool disposing)

@@ -420,7 +420,7 @@ namespace SelsaVio.Commu
         /// </summary>
         public static int SendCommands(string devSN, string commands)
         {
-            SelsaVio.Model.DeviceCmdModel sendingCmdEntity = new SelsaVio.Model.DeviceCmdModel();
+            Model.DeviceCmdModel sendingCmdEntity = new Model.DeviceCmdModel();
             sendingCmdEntity.DevSN = devSN;
             sendingCmdEntity.Content = commands;
             // Local server time, not UTC. Anything that orders or ages queued commands by

@@ -70,7 +70,9 @@ namespace SelsaVio.NewControl
                 this.picAttpho.Image = null;
                 try
                 {
-                    string file = System.IO.Directory.GetCurrentDirectory() + "\\Capture\\" + theFile[0].Name;
+                    // Image.FromFile hands the path to native code, so it is built with the
+                    // platform's separator.
+                    string file = System.IO.Path.Combine(System.IO.Directory.GetCurrentDirectory(), "Capture", theFile[0].Name);
                     this.picAttpho.Image = Image.FromFile(file);
                     this.picAttpho.SizeMode = PictureBoxSizeMode.StretchImage;
                 }
@@ -117,7 +119,7 @@ namespace SelsaVio.NewControl
                 try
                 {
                     this.labPhotoName.Text = this.lvAttPhoto.SelectedItems[0].SubItems[1].Text;
-                    string file = System.IO.Directory.GetCurrentDirectory() + "\\Capture\\" + this.lvAttPhoto.SelectedItems[0].SubItems[1].Text;
+                    string file = System.IO.Path.Combine(System.IO.Directory.GetCurrentDirectory(), "Capture", this.lvAttPhoto.SelectedItems[0].SubItems[1].Text);
                     this.picAttpho.Image = Image.FromFile(file);
                     this.picAttpho.SizeMode = PictureBoxSizeMode.StretchImage;
                 }

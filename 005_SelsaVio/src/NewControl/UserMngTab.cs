@@ -1,0 +1,149 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using Dal;
+using Model;
+
+namespace SelsaVio.NewControl
+{
+    /// <summary>
+    /// Lists the users of the chosen database with how many FP9, FP10, face and bio-data
+    /// templates each has. Users and templates pushed by a device are added as they arrive.
+    /// </summary>
+    public partial class UserMngTab : UserControl
+    {
+        // Columns of the template counts, in list order.
+        const int colFP9Count = 6, colFP10Count = 7, colFaceCount = 8, colBioDataCount = 9;
+
+        public UserMngTab()
+        {
+            InitializeComponent();
+            CommonClass.listDataFillDatabase("", ref cmb_DBID, true, "");
+        }
+
+        public void LoadLng(string langPath)
+        {
+            try
+            {
+                Ini ini = new Ini(Directory.GetCurrentDirectory() + "/" + langPath);
+                lvUserInfo.Columns[0].Text = ini.Read("User Manage", "colIndex");
+                lvUserInfo.Columns[1].Text = ini.Read("User Manage", "colDevSN");
+                lvUserInfo.Columns[2].Text = ini.Read("User Manage", "colPIN");
+                lvUserInfo.Columns[3].Text = ini.Read("User Manage", "colUserName");
+                lvUserInfo.Columns[4].Text = ini.Read("User Manage", "colPri");
+                lvUserInfo.Columns[5].Text = ini.Read("User Manage", "colCard");
+                lvUserInfo.Columns[6].Text = ini.Read("User Manage", "colFP9");
+                lvUserInfo.Columns[7].Text = ini.Read("User Manage", "colFP10");
+                lvUserInfo.Columns[8].Text = ini.Read("User Manage", "colFace");
+                lvUserInfo.Columns[9].Text = ini.Read("User Manage", "colBioData");
+                btnGetAllUser.Text = ini.Read("User Manage", "btnGetAllUser");
+                btnClearUser.Text = ini.Read("User Manage", "btnClearUser");
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show(ex.Message);
+            }
+        }
+
+        public void lstUserInfoAdd(UserInfoModel user)
+        {
+            ListViewItem item = lvUserInfo.Items.Add((lvUserInfo.Items.Count + 1).ToString());
+            item.SubItems.Add(user.DevSN);
+            item.SubItems.Add(user.PIN);
+            item.SubItems.Add(user.UserName);
+            item.SubItems.Add(user.Pri);
+            item.SubItems.Add(user.IDCard);
+            item.SubItems.Add("0");
+            item.SubItems.Add("0");
+            item.SubItems.Add("0");
+            item.SubItems.Add("0");
+        }
+
+        public void UpdateUserFP9Info(FPVer9Model fp)
+        {
+            AddToUserCount(fp.PIN, colFP9Count);
+        }
+
+        public void UpdateUserFP10Info(FPVer10Model fp)
+        {
+            AddToUserCount(fp.PIN, colFP10Count);
+        }
+
+        public void UpdateUserFaceInfo(FaceModel face)
+        {
+            AddToUserCount(face.PIN, colFaceCount);
+        }
+
+        public void UpdateUserBIODATAInfo(BioData bio)
+        {
+            AddToUserCount(bio.PIN, colBioDataCount);
+        }
+
+        /// <summary>
+        /// A template of a user who is not listed is not shown.
+        /// </summary>
+        private void AddToUserCount(string pin, int col)
+        {
+            foreach (ListViewItem item in lvUserInfo.Items)
+            {
+                if (item.SubItems[2].Text == pin)
+                {
+                    item.SubItems[col].Text = (CommonClass.T11.AsIntegerF(item.SubItems[col].Text) + 1).ToString();
+                    return;
+                }
+            }
+        }
+
+        private void btnGetAllUser_Click(object sender, EventArgs e)
+        {
+            try
+            {
+                string db = CommonClass.GetlistDatabaseName(cmb_DBID);
+                List<UserInfoModel> users = UserInfoDal.Get(db);
+                Dictionary<string, int> fp9 = CountByPin(FPVer9Dal.Get(db).Select(t => t.PIN));
+                Dictionary<string, int> fp10 = CountByPin(FPVer10Dal.Get(db).Select(t => t.PIN));
+                Dictionary<string, int> face = CountByPin(FaceDal.Get(db).Select(t => t.PIN));
+                Dictionary<string, int> bio = CountByPin(BioDataDal.Get(db).Select(t => t.PIN));
+                lvUserInfo.Items.Clear();
+                foreach (UserInfoModel user in users)
+                {
+                    lstUserInfoAdd(user);
+                    ListViewItem item = lvUserInfo.Items[lvUserInfo.Items.Count - 1];
+                    item.SubItems[colFP9Count].Text = Count(fp9, user.PIN);
+                    item.SubItems[colFP10Count].Text = Count(fp10, user.PIN);
+                    item.SubItems[colFaceCount].Text = Count(face, user.PIN);
+                    item.SubItems[colBioDataCount].Text = Count(bio, user.PIN);
+                    Application.DoEvents();
+                }
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show("Load user info error:" + ex.ToString());
+            }
+        }
+
+        private static Dictionary<string, int> CountByPin(IEnumerable<string> pins)
+        {
+            return pins.GroupBy(p => p ?? "").ToDictionary(g => g.Key, g => g.Count());
+        }
+
+        private static string Count(Dictionary<string, int> counts, string pin)
+        {
+            int n;
+            return counts.TryGetValue(pin ?? "", out n) ? n.ToString() : "0";
+        }
+
+        private void btnClearUser_Click(object sender, EventArgs e)
+        {
+            lvUserInfo.Items.Clear();
+        }
+
+        private void label7_Click(object sender, EventArgs e)
+        {
+            // Clicking the red asterisk reloads the database list.
+            CommonClass.listDataFillDatabase("", ref cmb_DBID, true, "");
+        }
+    }
+}

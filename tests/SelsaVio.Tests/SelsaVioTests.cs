@@ -1,0 +1,254 @@
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Drawing.Imaging;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using Dal;
+using Model;
+using SelsaVio;
+using SelsaVio.NewControl;
+using Xunit;
+
+// The screens share the Dal's static state and the files in the test folder: one test at a time.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
+namespace SelsaVio.Tests
+{
+    // build.sh runs the xunit console from this folder, which holds the program's option.ini and
+    // language files, as the program's own folder does.
+    public class MainFormTests
+    {
+        // The database catalogue (DBList) lives in Jet's PushDB\Server.mdb, which Mono cannot open:
+        // the screens get one SQL Server company database on the stand-in build.sh starts.
+        public MainFormTests()
+        {
+            SqliteHelper2.CashedDBList.Clear();
+            SqliteHelper2.CashedDBList.Add(new DBData { DBID = 1, DBName = "Demo", dbtype = DBConnType.SQLServer, ISSQLServerAuthentication = true,
+                SQL_ServerName = "127.0.0.1," + (Environment.GetEnvironmentVariable("SQLSERVER_PORT") ?? "14330"), SQL_DBNAme = "Demo", SQL_UserID = "sa", SQL_Password = "Standin.1" });
+        }
+
+        static T Find<T>(Control parent, string name) where T : Control
+        {
+            return (T)parent.Controls.Find(name, true)[0];
+        }
+
+        static void Push(MainForm f, string handler, object data)
+        {
+            typeof(MainForm).GetMethod(handler, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(f, new[] { data });
+        }
+
+        [Fact]
+        public void WithoutTheRegistrationLibraryTheCopyIsUnregisteredAndNoWindowOpens()
+        {
+            using (MessageBoxes boxes = new MessageBoxes())
+            {
+                typeof(MainForm).Assembly.GetType("SelsaVio.Program").GetMethod("Main", BindingFlags.Static | BindingFlags.NonPublic).Invoke(null, null);
+                Assert.Equal(new[] { "Unregistered copy" }, boxes.Texts);
+                Assert.False(CommonClass.Registerd);
+                Assert.Empty(Application.OpenForms.OfType<MainForm>());
+            }
+        }
+
+        [Fact]
+        public void MainWindowShowsEveryTabWithItsScreenAndTheLanguageFilesLabels()
+        {
+            using (MessageBoxes boxes = new MessageBoxes())
+            using (MainForm f = new MainForm())
+            {
+                f.Show();
+                Application.DoEvents();
+                TabControl tabs = Find<TabControl>(f, "PushOfflineSdkTab");
+                Assert.Equal(new[] { "DevManageTab", "UserMngTab", "AttlogManageTab", "OpLogMngTab", "AttphotoMngTab", "SMSMngTab", "OpLogDevCMDTab", "OfflineSdkTab" },
+                    tabs.TabPages.Cast<TabPage>().Select(p => p.Controls.Cast<Control>().Single().GetType().Name));
+                Assert.Equal(new[] { "Device", "User", "Attlog", "OpLog", "Att Photo", "SMSMng", "Dev CMds", "Offline Bio " },
+                    tabs.TabPages.Cast<TabPage>().Select(p => p.Text));
+                Assert.Equal("English", Find<ComboBox>(f, "cboLanguage").Text);
+                Assert.Equal("Start", Find<Button>(f, "btnRunServer").Text);
+                Assert.Equal("Get All Users", Find<Button>(f, "btnGetAllUser").Text);
+                Assert.StartsWith("Version:", Find<Label>(f, "labVersion").Text);
+                Assert.EndsWith("5.0.26", Find<Label>(f, "labVersion").Text);
+                Assert.Empty(boxes.Texts);
+            }
+        }
+
+        [Fact]
+        public void ChoosingAnotherLanguageRelabelsTheTabsAndIsRememberedForTheNextStart()
+        {
+            using (MessageBoxes boxes = new MessageBoxes())
+            using (MainForm f = new MainForm())
+            {
+                f.Show();
+                Application.DoEvents();
+                ComboBox language = Find<ComboBox>(f, "cboLanguage");
+                TabControl tabs = Find<TabControl>(f, "PushOfflineSdkTab");
+                try
+                {
+                    language.SelectedItem = "Arabic";
+                    Assert.Equal("الأجهزة", tabs.TabPages["tabDevMng"].Text);
+                    Assert.Equal("صور الحضور", tabs.TabPages["tabAttPicMng"].Text);
+                    Assert.Equal("تشغيل", Find<Button>(f, "btnRunServer").Text);
+                    Assert.Equal("كل المستخدمين", Find<Button>(f, "btnGetAllUser").Text);
+                    Assert.Equal("Arabic", new Ini(Path.Combine(Directory.GetCurrentDirectory(), "option.ini")).Read("SupportLanguage", "curLanguage"));
+                }
+                finally
+                {
+                    language.SelectedItem = "English";
+                }
+                Assert.Equal("Device", tabs.TabPages["tabDevMng"].Text);
+                Assert.Equal("English", new Ini(Path.Combine(Directory.GetCurrentDirectory(), "option.ini")).Read("SupportLanguage", "curLanguage"));
+                Assert.Empty(boxes.Texts);
+            }
+        }
+
+        [Fact]
+        public void PushedTemplatesCountOnTheRowOfTheirUser()
+        {
+            using (MainForm f = new MainForm())
+            {
+                f.Show();
+                Application.DoEvents();
+                UserMngTab users = (UserMngTab)f.Controls.Find("UserMngTab", true)[0];
+                users.lstUserInfoAdd(new UserInfoModel { PIN = "7", UserName = "Ann", DevSN = "SN1", Pri = "0", IDCard = "123" });
+                users.lstUserInfoAdd(new UserInfoModel { PIN = "8", UserName = "Bob", DevSN = "SN1", Pri = "14", IDCard = "" });
+                users.UpdateUserFP10Info(new FPVer10Model { PIN = "7", FID = "0" });
+                users.UpdateUserFP10Info(new FPVer10Model { PIN = "7", FID = "1" });
+                users.UpdateUserFP9Info(new FPVer9Model { PIN = "8", FID = "0" });
+                users.UpdateUserFaceInfo(new FaceModel { PIN = "8", FID = "0" });
+                users.UpdateUserBIODATAInfo(new BioData { PIN = "7" });
+                users.UpdateUserFP10Info(new FPVer10Model { PIN = "9", FID = "0" });
+
+                Assert.Equal(new[] { "1 SN1 7 Ann 0 123 0 2 0 1", "2 SN1 8 Bob 14  1 0 1 0" },
+                    Find<ListView>(f, "lvUserInfo").Items.Cast<ListViewItem>().Select(i => string.Join(" ", i.SubItems.Cast<ListViewItem.ListViewSubItem>().Select(c => c.Text))));
+            }
+        }
+
+        [Fact]
+        public void ADeviceSyncRefreshesTheRowOfItsSerialNumber()
+        {
+            using (MainForm f = new MainForm())
+            {
+                f.Show();
+                Application.DoEvents();
+                Push(f, "listenClient_OnDeviceSync", new DeviceModel { DevSN = "SN1", ATTLOGStamp = "1", TransFlag = "TransData AttLog" });
+                Push(f, "listenClient_OnDeviceSync", new DeviceModel { DevSN = "SN2", ATTLOGStamp = "5" });
+                Push(f, "listenClient_OnDeviceSync", new DeviceModel { DevSN = "SN1", ATTLOGStamp = "9", TransFlag = "TransData AttLog OpLog" });
+
+                ListView list = Find<ListView>(f, "lvDevice");
+                Assert.Equal(new[] { "SN1", "SN2" }, list.Items.Cast<ListViewItem>().Select(i => i.SubItems[1].Text));
+                Assert.Equal("9", list.Items[0].SubItems[6].Text);
+                Assert.Equal("TransData AttLog OpLog", list.Items[0].SubItems[9].Text);
+            }
+        }
+    }
+
+    public class CommInfoTests
+    {
+        [Fact]
+        public void ThePanelShowsTrafficWithoutTheTransportHeadersClearsAndPauses()
+        {
+            using (Form host = new Form())
+            {
+                CommInfoMng comm = new CommInfoMng { Parent = host };
+                host.Show();
+                RichTextBox text = (RichTextBox)comm.Controls.Find("rtbCommInfo", true)[0];
+                Button pause = (Button)comm.Controls.Find("btPause", true)[0];
+
+                comm.AddCommInfo("POST /iclock/cdata?SN=A1&table=ATTLOG HTTP/1.1\r\nUser-Agent: iClock\r\nAccept: */*\r\nContent-Length: 20\r\n\r\n1\t2026-12-15 08:00:00\r\n", 0);
+                comm.AddCommInfo("OK\r\n", 1);
+                Assert.Contains("Sever Receive Data:", text.Text);
+                Assert.Contains("POST /iclock/cdata?SN=A1&table=ATTLOG HTTP/1.1", text.Text);
+                Assert.DoesNotContain("User-Agent", text.Text);
+                Assert.DoesNotContain("Accept", text.Text);
+                Assert.Contains("Sever Send Data:", text.Text);
+
+                ((Button)comm.Controls.Find("btClear", true)[0]).PerformClick();
+                Assert.Equal("", text.Text);
+
+                pause.PerformClick();
+                try
+                {
+                    Assert.Equal("Resume", pause.Text);
+                    Assert.True(CommonClass.gConnRec.IsPausedOnlineview);
+                    comm.AddCommInfo("GET /iclock/getrequest?SN=A1 HTTP/1.1\r\n", 0);
+                    Assert.Equal("", text.Text);
+                }
+                finally
+                {
+                    pause.PerformClick();
+                }
+                Assert.Equal("Pause", pause.Text);
+                Assert.False(CommonClass.gConnRec.IsPausedOnlineview);
+            }
+        }
+    }
+
+    public class AttPhotoTests
+    {
+        [Fact]
+        public void TheTabListsTheCapturedPhotosAndPreviewsTheChosenOne()
+        {
+            string capture = Path.Combine(Directory.GetCurrentDirectory(), "Capture");
+            Directory.CreateDirectory(capture);
+            string pass = Path.Combine(capture, "20261215080000-7.jpg"), bad = Path.Combine(capture, "20261215080500.jpg");
+            using (Bitmap b = new Bitmap(8, 6)) b.Save(pass, ImageFormat.Jpeg);
+            using (Bitmap b = new Bitmap(4, 4)) b.Save(bad, ImageFormat.Jpeg);
+            try
+            {
+                using (Form host = new Form())
+                {
+                    AttphotoMngTab tab = new AttphotoMngTab { Parent = host };
+                    host.Show();
+                    ListView list = (ListView)tab.Controls.Find("lvAttPhoto", true)[0];
+                    PictureBox picture = (PictureBox)tab.Controls.Find("picAttpho", true)[0];
+
+                    ((Button)tab.Controls.Find("btnRefresh", true)[0]).PerformClick();
+                    Assert.Null(picture.Image);
+                    Assert.Equal(new[] { "20261215080000-7.jpg pass", "20261215080500.jpg bad" },
+                        list.Items.Cast<ListViewItem>().Select(i => i.SubItems[1].Text + " " + i.SubItems[2].Text).OrderBy(s => s));
+
+                    list.Items.Cast<ListViewItem>().Single(i => i.SubItems[2].Text == "bad").Selected = true;
+                    Assert.Equal(new Size(4, 4), picture.Image.Size);
+                    Assert.Equal("20261215080500.jpg", tab.Controls.Find("labPhotoName", true)[0].Text);
+
+                    // A photo the listener reports is shown at once.
+                    tab.ShowAttPhoto(pass);
+                    Assert.Equal(new Size(8, 6), picture.Image.Size);
+                    picture.Image.Dispose();
+                    picture.Image = null;
+                }
+            }
+            finally
+            {
+                Directory.Delete(capture, true);
+            }
+        }
+    }
+
+    /// <summary>Closes every message box the program opens, keeping its text.</summary>
+    sealed class MessageBoxes : IDisposable
+    {
+        public readonly List<string> Texts = new List<string>();
+        readonly Timer timer = new Timer { Interval = 50 };
+
+        public MessageBoxes()
+        {
+            timer.Tick += (s, e) =>
+            {
+                foreach (Form box in Application.OpenForms.Cast<Form>().Where(b => b.GetType().Name == "MessageBoxForm").ToList())
+                {
+                    Texts.Add((string)box.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(box));
+                    box.Close();
+                }
+            };
+            timer.Start();
+        }
+
+        public void Dispose()
+        {
+            timer.Dispose();
+        }
+    }
+}
