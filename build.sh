@@ -4,6 +4,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 root=$(pwd)
 dotnet build Suite.slnx -c Debug -nologo -v q -clp:ErrorsOnly
+make -s -C stubs/kernel32
 [ "${1:-}" = "test" ] || exit 0
 
 export MONO_IOMAP=all

@@ -27,6 +27,13 @@ namespace Dal
             return ParamSql.ByTime(dbname, "DeviceCmds", "CommitTime", "DevSN", start, end, sn, FromRow);
         }
 
+        /// <summary>Stores when the command went to the device and what it answered; the rows written.</summary>
+        public static int Update(string dbname, DeviceCmdModel cmd)
+        {
+            return ParamSql.Exec(dbname, "update DeviceCmds set [TransTime]=@p0,[ResponseTime]=@p1,[ReturnValue]=@p2 where [ID]=@p3",
+                DateOrNull(cmd.TransTime), DateOrNull(cmd.ResponseTime), cmd.ReturnValue, cmd.ID);
+        }
+
         public static int ClearAll(string dbname)
         {
             return SqliteHelper2.Exec_S_Access(dbname, "delete from DeviceCmds");

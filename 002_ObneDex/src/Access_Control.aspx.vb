@@ -13,8 +13,8 @@ Public Class Access_Control
     Dim inif As New ObneDex.Ini.IniFile
     Dim strConn As String = inif.IniReadValue("DBconnection", "strConn")
     Dim DBconnection As SqlConnection
-    Dim DuoX1 As DUOPASSLib.DuoPass
-    Dim CZKEM1 As zkemkeeper.CZKEM
+    Shared DuoX1 As DUOPASSLib.DuoPass
+    Shared CZKEM1 As zkemkeeper.CZKEM
 
     Private Clock_Setting As GenTypes.TClock_Setting
     Dim Week(6) As String

@@ -8,11 +8,16 @@ Public Class BasForm
         Dim culture As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CreateSpecificCulture(languageId)
         Dim myUmAlQuraCal As New System.Globalization.UmAlQuraCalendar
         Dim myGregCal As New System.Globalization.GregorianCalendar()
-        If (Setupdata.UseHijri = True) Then
-            culture.DateTimeFormat.Calendar = myUmAlQuraCal
-        Else
-            culture.DateTimeFormat.Calendar = myGregCal
-        End If
+        Try
+            If (Setupdata.UseHijri = True) Then
+                culture.DateTimeFormat.Calendar = myUmAlQuraCal
+            Else
+                culture.DateTimeFormat.Calendar = myGregCal
+            End If
+        Catch ex As ArgumentOutOfRangeException
+            ' Mono's culture data lists fewer calendars than Windows' (ar-SA: UmAlQura only); a
+            ' calendar the culture does not list leaves the culture's own.
+        End Try
         System.Threading.Thread.CurrentThread.CurrentCulture = culture
         System.Threading.Thread.CurrentThread.CurrentUICulture = culture
         Me.Session("Language") = languageId

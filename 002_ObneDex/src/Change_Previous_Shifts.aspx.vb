@@ -135,7 +135,7 @@ Public Class Change_Previous_Shifts
         If Not (UserSec.CanUserDoOperation(formname, "Add")) _
             Then RaiseError(BiMsg(MSG0001A, MSG0001E)) : Exit Sub
 
-        Dim RS As Boolean = MsgBox("Are you sure to change previous shift?", MsgBoxStyle.YesNo, "Confirm change") = MsgBoxResult.Yes
+        Dim RS As Boolean = True ' asked in the browser, by the button's OnClientClick
         If RS Then
             BuildCriteria()
             ' Both updates set the same Dur_id from ddlScheduleGroup.

@@ -26,7 +26,7 @@ Public Class Delete_Photos
 
     Public Function BuildCriteria() As String
         ' Only transactions that still name at least one photo are selected.
-        Dim cri2 = "((Photo_in <> """") Or (Photo_out <> """"))"
+        Dim cri2 = "((Photo_in <> '') Or (Photo_out <> ''))"
         ' An empty string is returned only when both dates are empty; callers treat that as
         ' nothing to do.
         If IsEmpty(Date_From_TO1.DateFrom) And IsEmpty(Date_From_TO1.DateTo) Then

@@ -28,7 +28,7 @@ Public Class Dur_Change
         If Not (UserSec.CanUserDoOperation(formname, "Add")) _
             Then RaiseError(BiMsg(MSG0001A, MSG0001E)) : Exit Sub
 
-        Dim RS As Boolean = MsgBox("Are you sure to change duration?", MsgBoxStyle.YesNo, "Confirm change duration") = MsgBoxResult.Yes
+        Dim RS As Boolean = True ' asked in the browser, by Button1's OnClientClick
         If RS Then
             ' This changes every employee whose Group_id matches. A group with no employees
             ' updates nothing.

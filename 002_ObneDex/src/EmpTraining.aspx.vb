@@ -114,7 +114,7 @@ Public Class EmpTraining
             RaiseError(T11.BiMsg(MSG0001A, MSG0001E))
             Exit Sub
         End If
-        If MsgBox("Are you sure to delete this vacation and all related transactions ?", MsgBoxStyle.YesNo, "Confirm delete") = vbYes Then
+        If True Then ' asked in the browser, by the delete button's OnClientClick
             Try
                 Dim str As String
                 str = "Delete From Emp_Vac Where (Vac_ID='" & SqlText(gvEmpVacs.SelectedRow.Cells(1).Text) & "')"

@@ -175,7 +175,7 @@ Partial Public Class EmpVacations
             Exit Sub
         End If
 
-        If MsgBox("Are you sure to delete this vacation and all related transactions ?", MsgBoxStyle.YesNo, "Confirm delete") = MsgBoxResult.Yes Then
+        If True Then ' asked in the browser, by the delete button's OnClientClick
             Dim StrSql As String
             Try
                 StrSql = "Delete From Emp_Vac Where (Vac_ID=@Vac_ID)"

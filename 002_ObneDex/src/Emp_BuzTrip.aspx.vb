@@ -136,7 +136,7 @@ Public Class EmpBusinessTrips
 
 
 
-        If MsgBox("Are you sure to delete this vacation and all related transactions ?", MsgBoxStyle.YesNo, "Confirm delete") = MsgBoxResult.Yes Then
+        If True Then ' asked in the browser, by the delete button's OnClientClick
             Try
                 sql = "Delete From Emp_Vac Where (Vac_ID='" & SqlText(gvEmpVacs.SelectedRow.Cells(1).Text) & "')"
                 If DBconnection Is Nothing Then

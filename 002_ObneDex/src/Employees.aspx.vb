@@ -173,7 +173,7 @@ Public Class Employeesaspx
 
         End If
 
-        If MsgBox("Are you sure to delete this employee and all related transactions ?", MsgBoxStyle.YesNo, "Confirm delete") = MsgBoxResult.Yes Then
+        If True Then ' asked in the browser, by btnDelete's OnClientClick
         Else
             GoTo lb1
 

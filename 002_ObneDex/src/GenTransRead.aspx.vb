@@ -79,10 +79,10 @@ Public Class GenTransRead
 
         Try
             'Save that file using the new filename to disk
-            uploadedFile.SaveAs(Path.Combine(SavePath, GenFilename(Extension)))
             ' On success fileName is a full path under SavePath, which callers use as the source
             ' file.
             fileName = Path.Combine(SavePath, GenFilename(Extension))
+            uploadedFile.SaveAs(fileName)
             Return True
         Catch ex As Exception
             AddToLog(ex.Message, 0)
@@ -112,7 +112,7 @@ Public Class GenTransRead
         ' Unregistered copies stop with no message once Emp_Trans holds more than RegRecordCount
         ' rows; the counters stay 0.
         If Not IsRegistered() Then
-            If T11_AdoDB.DCount("Emp_Trans", "*") > RegRecordCount Then
+            If T11_AdoDB.DCount("Emp_Trans") > RegRecordCount Then
                 Exit Sub
             End If
 

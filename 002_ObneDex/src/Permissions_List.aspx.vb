@@ -186,7 +186,7 @@ Public Class Permissions_List
             Exit Sub
         End If
 
-        If MsgBox("Are you sure to delete this permission ?", MsgBoxStyle.YesNo, "Confirm delete") = MsgBoxResult.Yes Then
+        If True Then ' asked in the browser, by the delete button's OnClientClick
             Try
                 Dim Sqlstr As String = "Delete From Table_03 Where (Trans_id='" & gvPermissions.SelectedRow.Cells(1).Text & "')"
                 If DBconnection Is Nothing Then

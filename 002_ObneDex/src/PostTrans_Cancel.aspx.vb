@@ -147,9 +147,7 @@ Public Class PostTrans_Cancel
             Exit Sub
         End If
 
-        If MsgBox("Are you sure to cancel posting of this trans.?", MsgBoxStyle.YesNo, "Confirm cancel posting") <> MsgBoxResult.Yes Then
-            Exit Sub
-        End If
+        ' Confirmed in the browser, by the button's OnClientClick.
         BuildCriteria()
         Dim SqlCmd1, SqlCmd2 As String
         SqlCmd1 = "Delete Emp_Days From Emp_Days Inner Join Employees On Emp_Days.Emp_id = Employees.Emp_id Where " & Cri2

@@ -193,7 +193,7 @@ Public Class ClockSetup
             RaiseError(BiMsg(MSG0001A, MSG0001E))
             Exit Sub
         End If
-        If MsgBox("Are you sure to delete this clock setting ?", MsgBoxStyle.YesNo, "Confirm delete") = MsgBoxResult.Yes Then
+        If True Then ' asked in the browser, by btnDelete's OnClientClick
             Try
                 Dim SQL As String
                 ' Column 1 of the selected grid row holds Clock_ID. A row must be selected first.

@@ -1834,7 +1834,7 @@ Public Class TClockTransRead
                 ErEr = ErEr + 1
             End If
         Next j
-        RedimEmpTransRec(TimeArr, TimeArr.Length - ErEr)
+        RedimEmpTransRec(TimeArr, TimeArr.Length - ErEr - 2)
         ErEr = -1
         SaveEmp = False
         If TimeArr.Length > 1 Then
@@ -2076,7 +2076,7 @@ Public Class TClockTransRead
             cErrorRecord = 0
         End If
         If Registered = False Then
-            If DCount("Emp_Trans", "*") > RegRecordCount Then Exit Sub
+            If DCount("Emp_Trans") > RegRecordCount Then Exit Sub
         End If
         EmpRec = New TEmp_Trans_Rec
         If File.Exists(SourceFile) Then

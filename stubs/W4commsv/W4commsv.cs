@@ -25,6 +25,8 @@ namespace WEDS4_CommSV
         public void LineZd(string ip, string cmd)
         {
             string folder = ConfigurationManager.AppSettings["W4commsv.Device"];
+            if (!string.IsNullOrEmpty(folder))
+                folder = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, folder);
             device = !string.IsNullOrEmpty(ip) && !string.IsNullOrEmpty(folder) && Directory.Exists(folder) ? folder : null;
             RunEvent = device == null ? "error" : "ok";
         }

@@ -206,7 +206,7 @@ namespace zkemkeeper
         {
             Disconnect();
             string file = ConfigurationManager.AppSettings["zkemkeeper.LogFile"];
-            if (string.IsNullOrEmpty(file) || !File.Exists(file))
+            if (string.IsNullOrEmpty(file) || !File.Exists(file = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, file)))
                 return false;
             logFile = file;
             lock (Devices)

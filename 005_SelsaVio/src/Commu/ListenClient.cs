@@ -5,6 +5,7 @@ using System.IO;
 using System.Net;
 using System.Net.Sockets;
 using System.Text;
+using System.Threading;
 using Dal;
 using Model;
 
@@ -14,7 +15,8 @@ namespace SelsaVio.Commu
     /// The device push server: answers the devices' HTTP requests on ServerIP:Port (/iclock/cdata,
     /// /iclock/getrequest, /iclock/devicecmd) and raises what they push as events. StartListening
     /// blocks until StopListening, so it is run on its own thread; requests are served one at a
-    /// time and every event is raised on that thread.
+    /// time, each one's events on the thread that created the listener when that one has a
+    /// synchronization context (a window's), else on the listening thread.
     /// </summary>
     public class ListenClient
     {
@@ -51,6 +53,9 @@ namespace SelsaVio.Commu
 
         private volatile bool listening = false;
         private TcpListener listener = null;
+        // The thread that creates the listener (MainForm's window thread) gets the events, so
+        // that the handlers can update the screens.
+        private readonly SynchronizationContext owner = SynchronizationContext.Current;
 
         public bool Listening
         {
@@ -75,7 +80,7 @@ namespace SelsaVio.Commu
                         }
                         catch (Exception ex)
                         {
-                            OnError?.Invoke("Connection error: " + ex.Message);
+                            OnOwner(() => OnError?.Invoke("Connection error: " + ex.Message));
                         }
                     }
                 }
@@ -84,7 +89,7 @@ namespace SelsaVio.Commu
             {
                 // AcceptTcpClient throws once StopListening has stopped the listener: that is no error.
                 if (listening)
-                    OnError?.Invoke("Listen error: " + ex.Message);
+                    OnOwner(() => OnError?.Invoke("Listen error: " + ex.Message));
             }
             listening = false;
         }
@@ -111,23 +116,33 @@ namespace SelsaVio.Commu
                 head += (char)b;
             }
             string[] lines = head.Split(new string[] { "\r\n" }, StringSplitOptions.None);
-            string[] requestLine = lines[0].Split(' ');
             Dictionary<string, string> headers = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
             foreach (string line in lines)
                 if (line.IndexOf(':') > 0)
                     headers[line.Substring(0, line.IndexOf(':'))] = line.Substring(line.IndexOf(':') + 1).Trim();
 
+            if (Val(headers, "Expect").ToLower() == "100-continue")
+                Write(stream, "HTTP/1.1 100 Continue\r\n\r\n");
+            byte[] body = new byte[CommonClass.T11.AsIntegerF(Val(headers, "Content-Length"))];
+            for (int read = 0, n; read < body.Length; read += n)
+                if ((n = stream.Read(body, read, body.Length - read)) == 0)
+                    throw new EndOfStreamException("body cut short");
+
+            string response = null;
+            OnOwner(() => response = Answer(head, lines[0], body));
+            Write(stream, response);
+        }
+
+        /// <summary>
+        /// Raises the request as received, answers it by its path and raises the answer as sent.
+        /// </summary>
+        private string Answer(string head, string firstLine, byte[] body)
+        {
             string answer = "OK";
             string status = "200 OK";
             try
             {
-                if (Val(headers, "Expect").ToLower() == "100-continue")
-                    Write(stream, "HTTP/1.1 100 Continue\r\n\r\n");
-                byte[] body = new byte[CommonClass.T11.AsIntegerF(Val(headers, "Content-Length"))];
-                for (int read = 0, n; read < body.Length; read += n)
-                    if ((n = stream.Read(body, read, body.Length - read)) == 0)
-                        throw new EndOfStreamException("body cut short");
-
+                string[] requestLine = firstLine.Split(' ');
                 // The raw request for the comm panel; a photo is shown up to its binary part.
                 string bodyText = Encoding.UTF8.GetString(body);
                 int zero = bodyText.IndexOf('\0');
@@ -156,13 +171,21 @@ namespace SelsaVio.Commu
             {
                 status = "500 Internal Server Error";
                 answer = "ERROR";
-                OnError?.Invoke(lines[0] + ": " + ex.Message);
+                OnError?.Invoke(firstLine + ": " + ex.Message);
             }
 
             string response = "HTTP/1.1 " + status + "\r\nContent-Type: text/plain\r\nContent-Length: " + Encoding.UTF8.GetByteCount(answer) +
                 "\r\nConnection: close\r\n\r\n" + answer;
             OnSendDataEvent?.Invoke(response + "\r\n");
-            Write(stream, response);
+            return response;
+        }
+
+        private void OnOwner(Action action)
+        {
+            if (owner == null)
+                action();
+            else
+                owner.Send(delegate { action(); }, null);
         }
 
         private static void Write(NetworkStream stream, string text)
@@ -392,7 +415,7 @@ namespace SelsaVio.Commu
             if (cmd == null)
                 return "OK";
             cmd.TransTime = DateTime.Now;
-            // PENDING DeviceCmdDal.Update(db, cmd);
+            DeviceCmdDal.Update(db, cmd);
             return "C:" + cmd.ID + ":" + cmd.Content;
         }
 
@@ -410,7 +433,7 @@ namespace SelsaVio.Commu
                     throw new KeyNotFoundException("no command " + v["ID"]);
                 cmd.ResponseTime = DateTime.Now;
                 cmd.ReturnValue = Val(v, "Return");
-                // PENDING DeviceCmdDal.Update(db, cmd);
+                DeviceCmdDal.Update(db, cmd);
             }
             return "OK";
         }
