@@ -182,8 +182,18 @@ Public Class Browser
         Return form
     End Function
 
-    Private Shared Function Read(response As HttpResponseMessage) As Page
+    Private Function Read(response As HttpResponseMessage) As Page
         Dim page As New Page With {.Url = response.RequestMessage.RequestUri, .Html = response.Content.ReadAsStringAsync().Result}
+        ' Mono's host now and then fails a plain GET (often the one that follows a redirect) with a
+        ' ThreadAbort left over from an earlier Response.Redirect on its thread: a browser's reload.
+        If response.RequestMessage.Method = HttpMethod.Get AndAlso page.Html.Contains("Unable to reset abort") Then
+            Return Read2(Client.GetAsync(page.Url).Result)
+        End If
+        Return Read2(response, page)
+    End Function
+
+    Private Shared Function Read2(response As HttpResponseMessage, Optional page As Page = Nothing) As Page
+        If page Is Nothing Then page = New Page With {.Url = response.RequestMessage.RequestUri, .Html = response.Content.ReadAsStringAsync().Result}
         ' The error page's exception, not only its status, tells what broke.
         If Not response.IsSuccessStatusCode Then Throw New HttpRequestException(CInt(response.StatusCode) & " " & page.Url.AbsolutePath & ": " &
             WebUtility.HtmlDecode(Regex.Match(page.Html, "<!--\s*(.{1,1500})", RegexOptions.Singleline).Groups(1).Value))

@@ -25,6 +25,11 @@ namespace SelsaVio.Tests
         // the screens get one SQL Server company database on the stand-in build.sh starts.
         public MainFormTests()
         {
+            SeedCatalogue();
+        }
+
+        internal static void SeedCatalogue()
+        {
             SqliteHelper2.CashedDBList.Clear();
             SqliteHelper2.CashedDBList.Add(new DBData { DBID = 1, DBName = "Demo", dbtype = DBConnType.SQLServer, ISSQLServerAuthentication = true,
                 SQL_ServerName = "127.0.0.1," + (Environment.GetEnvironmentVariable("SQLSERVER_PORT") ?? "14330"), SQL_DBNAme = "Demo", SQL_UserID = "sa", SQL_Password = "Standin.1" });
@@ -187,6 +192,11 @@ namespace SelsaVio.Tests
 
     public class AttPhotoTests
     {
+        public AttPhotoTests()
+        {
+            MainFormTests.SeedCatalogue();
+        }
+
         [Fact]
         public void TheTabListsTheCapturedPhotosAndPreviewsTheChosenOne()
         {
