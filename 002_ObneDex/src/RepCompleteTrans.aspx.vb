@@ -68,6 +68,7 @@ Public Class RepCompleteTrans
     Public Sub getdata()
         VarLisT.NameLisT = New List(Of String)
         VarLisT.VarLisT = New List(Of String)
+        BuildCriteria()
         Dim Str As String
         Str = baseQuery
         ' With no criteria the base query runs unfiltered. Otherwise every condition built by

@@ -40,6 +40,7 @@ Public Class RepIncorrectTrans
         VarLisT.NameLisT = New List(Of String)
         VarLisT.VarLisT = New List(Of String)
         Dim sqlcomm As String = BaseSQL
+        BuildCriteria()
         If Cri <> "" Then
             sqlcomm = sqlcomm & " Where " & Cri
         End If

@@ -56,6 +56,7 @@ Public Class RepUnCompleteTrans
     Sub getdata()
         VarLisT.NameLisT = New List(Of String)
         VarLisT.VarLisT = New List(Of String)
+        BuildCriteria()
 
 
         Dim sql As String
