@@ -70,10 +70,10 @@ Public Class RepBrowseACTrans
             Rep.Visible = True
             Rep.ReportResourceString = Nothing
             If LoadRep_2(R, RepName, VarLisT, False, IsArabic) Then
-                Rep.Report.SetParameterValue("Date1", Date_From_TO1.DateFrom)
-                Rep.Report.SetParameterValue("Date2", Date_From_TO1.DateTo)
                 Rep.ReportFile = RepName
                 Rep.Report = R
+                Rep.Report.SetParameterValue("Date1", Date_From_TO1.DateFrom)
+                Rep.Report.SetParameterValue("Date2", Date_From_TO1.DateTo)
                 Rep.Report.Show()
 
             End If

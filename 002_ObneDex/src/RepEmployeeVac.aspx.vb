@@ -82,11 +82,11 @@ Public Class RepEmpVac
             Rep.ReportResourceString = Nothing
 
             If LoadRep_2(MasterReport, MasterReportFileName, VarLisT, False, IsArabic()) Then
+                Rep.ReportFile = MasterReportFileName
+                Rep.Report = MasterReport
                 Rep.Report.SetParameterValue("Cri", Cri)
                 Rep.Report.SetParameterValue("Date1", Date_From_TO1.DateFrom)
                 Rep.Report.SetParameterValue("Date2", Date_From_TO1.DateTo)
-                Rep.ReportFile = MasterReportFileName
-                Rep.Report = MasterReport
                 Rep.Report.Show()
             End If
 

@@ -58,10 +58,10 @@ Public Class RepIncorrectTrans
             Rep.ReportResourceString = Nothing
 
             If LoadRep_2(MasterReport, MasterReportFileName, VarLisT, False, IsArabic()) Then
-                Rep.Report.SetParameterValue("Date1", Date_From_TO1.DateFrom)
-                Rep.Report.SetParameterValue("Date2", Date_From_TO1.DateTo)
                 Rep.ReportFile = MasterReportFileName
                 Rep.Report = MasterReport
+                Rep.Report.SetParameterValue("Date1", Date_From_TO1.DateFrom)
+                Rep.Report.SetParameterValue("Date2", Date_From_TO1.DateTo)
                 Rep.Report.Show()
             End If
 
