@@ -11,7 +11,6 @@ site=$here/src
 root=$(dirname "$here")
 PORT=${PORT:-8080}
 SQL_PORT=${SQL_PORT:-1433}
-[ -f "$site/bin/ObneDex.dll" ] || { echo "$site/bin/ObneDex.dll is missing: run ./build.sh first" >&2; exit 1; }
 run=$(mktemp -d "${TMPDIR:-/tmp}/obnedex.XXXXXX")
 # VB's SaveSetting keeps the last login name under $HOME/.mono; the site's paths are written with backslashes.
 [ -w "${HOME:-/nonexistent}" ] || { export HOME=$run/home; mkdir -p "$HOME"; }

@@ -41,26 +41,21 @@ namespace Dal
 
         /// <summary>
         /// Loads the run settings from the ini files beside the exe: the server mode
-        /// (PushGrndingDBserverList.ini), the push server address and options (PushGrServerInfo.ini),
-        /// the client database type (T11.Defaultinipath) and server mode by ObneDexWeb.ini.
+        /// (PushGrndingDBserverList.ini), the push server address and options (PushGrServerInfo.ini)
+        /// and the client database type (T11.Defaultinipath).
         /// </summary>
         public static void RefreshSystmIniData()
         {
             string dir = ExeFolder;
-            if (gConnRec.outFiles == null)
-                gConnRec.outFiles = new List<OutFilesRec>();
+            gConnRec.outFiles = new List<OutFilesRec>();
             gConnRec.ParentFolder = dir;
             serverRec.IsStanaloneServer = IniFileHelper.ReadValue("Server", "IsStanaloneServer", dir + "\\PushGrndingDBserverList.ini", "0") == "0";
             string info = dir + "\\PushGrServerInfo.ini";
             gConnRec.IP_Address = IniFileHelper.ReadValue("RunMode", "serverIP", info, "");
             gConnRec.TCP_Port = IniFileHelper.ReadValue("RunMode", "serverport", info, "");
             EnableTimeAcOnlySync = IniFileHelper.ReadValue("RunMode", "EnableTimeAcOnlySync", info, "0") != "0";
-            DisableUserPhoto = IniFileHelper.ReadValue("RunMode", "DisableUserPhoto", info, "0") != "0";
             DBEBUGMode = IniFileHelper.ReadValue("RunMode", "chDebug", info, "0") != "0";
             gConnRec.ISAccess = T11.AsIntegerF(IniFileHelper.ReadValue("DBconnection", "IsSQL", T11.Defaultinipath, "0")) == 0;
-            serverRec.ISAccess = gConnRec.ISAccess;
-            if (File.Exists(dir + "\\ObneDexWeb.ini"))
-                gConnRec.Iservermode = true;
         }
 
         /// <summary>
@@ -165,16 +160,11 @@ namespace Dal
             return (bar >= 0 ? text.Substring(bar + 1) : text).Trim();
         }
 
-        /// <summary>Type 1: the day's start, 2: its end, "yyyy-M-d HH:mm:ss", days from today.</summary>
+        /// <summary>Type 1: the day's start, else its end, "yyyy-M-d HH:mm:ss", days from today.</summary>
         public static string GetNowDateStr(int type, int days)
         {
             DateTime day = DateTime.Now.AddDays(days);
-            string date = day.Year + "-" + day.Month + "-" + day.Day + " ";
-            if (type == 1)
-                return date + "00:00:00";
-            if (type == 2)
-                return date + "23:59:59";
-            return date + day.ToString("HH:mm:ss");
+            return day.Year + "-" + day.Month + "-" + day.Day + (type == 1 ? " 00:00:00" : " 23:59:59");
         }
 
         /// <summary>yyyyMMddHHmmss as a number.</summary>
@@ -207,13 +197,11 @@ namespace Dal
         /// </summary>
         public static string GetoutputFileName(string devSN)
         {
-            if (gConnRec.outFiles == null)
-                gConnRec.outFiles = new List<OutFilesRec>();
             string db = SqliteHelper2.GetCurrentDBName(devSN);
             foreach (OutFilesRec rec in gConnRec.outFiles)
                 if (rec.DBName == db)
                     return rec.outPutFileName;
-            string folder = (gConnRec.ParentFolder ?? ExeFolder) + "\\SyncTrans\\";
+            string folder = gConnRec.ParentFolder + "\\SyncTrans\\";
             Directory.CreateDirectory(folder);
             OutFilesRec added = new OutFilesRec(devSN, db, folder + db + "_" + DateTimeLongInt(DateTime.Now));
             gConnRec.outFiles.Add(added);
@@ -223,14 +211,7 @@ namespace Dal
         /// <summary>Appends the punch to the transaction file as one comma-separated line.</summary>
         public static void AddToTransLog(string fileName, TPush_record rec)
         {
-            try
-            {
-                File.AppendAllText(fileName, string.Join(",", rec.DeviceID, rec.EnrollNumber, rec.AttTime, rec.Status, rec.VerifyMode, rec.WorkCode) + Environment.NewLine);
-            }
-            catch (Exception ex)
-            {
-                T11.AddToLog("AddToTransLog " + fileName + ":" + ex.Message, 0);
-            }
+            File.AppendAllText(fileName, string.Join(",", rec.DeviceID, rec.EnrollNumber, rec.AttTime, rec.Status, rec.VerifyMode, rec.WorkCode) + Environment.NewLine);
         }
 
         public static bool SureDialog(string text, string caption)
@@ -238,17 +219,10 @@ namespace Dal
             return MessageBox.Show(text, caption, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes;
         }
 
-        /// <summary>Gives the form the program's look: centred, with the exe's icon.</summary>
+        /// <summary>Gives the form the program's look: centred on the screen.</summary>
         public static void SetFormThems(Form form)
         {
             form.StartPosition = FormStartPosition.CenterScreen;
-            try
-            {
-                Assembly entry = Assembly.GetEntryAssembly();
-                if (entry != null)
-                    form.Icon = System.Drawing.Icon.ExtractAssociatedIcon(entry.Location);
-            }
-            catch (Exception) { }
         }
 
         public static void ConsoleWrite(string text)
@@ -376,8 +350,6 @@ namespace Dal
             /// </summary>
             public static string GetToken(ref string source, string delim)
             {
-                if (source == null)
-                    return "";
                 int at = source.IndexOf(delim, StringComparison.Ordinal);
                 string token;
                 if (at < 0)
@@ -435,24 +407,10 @@ namespace Dal
                 return SqliteHelper2.GetConnectionStringFromDefaultINI(ref dbName);
             }
 
-            /// <summary>Runs one statement on the open connection; false (logged) when it fails.</summary>
+            /// <summary>Runs the statement on the connection; false (logged) when it fails.</summary>
             public static bool Excute_SQLOLE(OleDbConnection conn, string sql)
             {
-                try
-                {
-                    using (OleDbCommand cmd = conn.CreateCommand())
-                    {
-                        cmd.CommandText = sql;
-                        cmd.ExecuteNonQuery();
-                    }
-                    return true;
-                }
-                catch (Exception ex)
-                {
-                    AddToLog("Excute_SQLOLE:" + ex.Message + ":" + sql, 0);
-                    ErrorException = ex.Message;
-                    return false;
-                }
+                return SqliteHelper2.Excute_SQLOLE("", conn, sql);
             }
 
             private const string EncodedMark = "~";
@@ -472,15 +430,8 @@ namespace Dal
             public static string DecryptStr(string text)
             {
                 if (string.IsNullOrEmpty(text) || !text.StartsWith(EncodedMark))
-                    return text ?? "";
-                try
-                {
-                    return Encoding.UTF8.GetString(Convert.FromBase64String(Rotate(text.Substring(EncodedMark.Length), 13)));
-                }
-                catch (FormatException)
-                {
                     return text;
-                }
+                return Encoding.UTF8.GetString(Convert.FromBase64String(Rotate(text.Substring(EncodedMark.Length), 13)));
             }
 
             private static string Rotate(string text, int by)

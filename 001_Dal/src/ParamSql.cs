@@ -87,7 +87,7 @@ namespace Dal
         /// <summary>A stored date/time column: DateTime.MinValue when empty.</summary>
         public static DateTime AsDate(object value)
         {
-            if (value == null || value is DBNull || CommonClass.T11.AsstringF(value).Trim() == "")
+            if (CommonClass.T11.AsstringF(value).Trim() == "")
                 return DateTime.MinValue;
             return value is DateTime ? (DateTime)value : Convert.ToDateTime(value, CultureInfo.InvariantCulture);
         }

@@ -159,7 +159,7 @@ namespace Dal
         {
             string sql = "delete from Workcode";
 
-            // Unlike the other methods, this goes through SqliteHelper rather than SqliteHelper2.
+            // Unlike the other methods, this goes to the local SQLite store (ExecuteNonQuery) rather than Exec_S_Access.
             return SqliteHelper2.ExecuteNonQuery (dbname,sql);
 
             

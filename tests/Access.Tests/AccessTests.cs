@@ -1,5 +1,4 @@
 using System;
-using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -100,31 +99,6 @@ namespace Access.Tests
                 Assert.False(valid("20:00", "24:01"));
                 Assert.Equal(new[] { "Hours should not exceed 24:00", "Minutes should not exceed 59", "Hours should not exceed 24:00" }, boxes.Texts);
             }
-        }
-    }
-
-    /// <summary>Closes each message box the screen opens and keeps its text.</summary>
-    class MessageBoxes : IDisposable
-    {
-        public readonly List<string> Texts = new List<string>();
-        readonly Timer _timer = new Timer { Interval = 50 };
-
-        public MessageBoxes()
-        {
-            _timer.Tick += delegate
-            {
-                foreach (Form box in Application.OpenForms.Cast<Form>().Where(b => b.GetType().Name == "MessageBoxForm").ToList())
-                {
-                    Texts.Add((string)box.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(box));
-                    box.Close();
-                }
-            };
-            _timer.Start();
-        }
-
-        public void Dispose()
-        {
-            _timer.Dispose();
         }
     }
 }

@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.Text.RegularExpressions
 Imports Xunit
 
@@ -17,11 +16,11 @@ Public Class OperationsTests
     Public Sub New(site As Site)
         Me.Site = site
         If Not Seeded Then
-            Exec("INSERT INTO Firms (Firm_id, Parent_id, Name_a, Name_e, Firm_Code) VALUES (1, 0, N'الرئيسي', 'Main', '1')")
-            Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Total_duty, Shift_Type) VALUES (1, N'دوام', 'Day shift', 480, 1)")
-            Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Total_duty, Shift_Type) VALUES (2, N'مسائي', 'Evening shift', 480, 1)")
+            site.Exec("INSERT INTO Firms (Firm_id, Parent_id, Name_a, Name_e, Firm_Code) VALUES (1, 0, N'الرئيسي', 'Main', '1')")
+            site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Total_duty, Shift_Type) VALUES (1, N'دوام', 'Day shift', 480, 1)")
+            site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Total_duty, Shift_Type) VALUES (2, N'مسائي', 'Evening shift', 480, 1)")
             For d As Integer = 1 To 7
-                Exec("INSERT INTO Times_b (Dur_id, Day_id, Total_duty, BeginIn_1, nStart_1, EndIn_1, BeginOut_1, nEnd_1, EndOut_1) VALUES (1, " & d & ", 480, 420, 480, 600, 840, 960, 1080)")
+                site.Exec("INSERT INTO Times_b (Dur_id, Day_id, Total_duty, BeginIn_1, nStart_1, EndIn_1, BeginOut_1, nEnd_1, EndOut_1) VALUES (1, @p0, 480, 420, 480, 600, 840, 960, 1080)", d)
             Next
             Seeded = True
         End If
@@ -30,14 +29,14 @@ Public Class OperationsTests
     <Fact>
     Public Sub ReadingATransactionFileStoresItsPunchesAndTransListShowsThem()
         Employee(10, "101")
-        Dim u As New User(Site)
+        Dim u As Browser = Site.Admin()
         ' An IDTI clock's file: yyyymmdd, hhmm and the badge in columns 17-32.
         Dim file As String = Ymd(Today) & " 0805   0000000000000101" & vbCrLf & Ymd(Today) & " 1602   0000000000000101" & vbCrLf
         Dim read As Page = u.Upload(u.Open("Main/Operations/GenTransRead.aspx"), "btnRead", "FileUploader", "punches.txt", file,
                                     "ddlClockType", "4", "cbReadFromFile", "on")
         Assert.Contains("alert('Process complete ')", read.Html)
-        Assert.Equal("485|962", Rows("SELECT TransTime FROM Emp_ACTrans WHERE Emp_id = 10 AND Trans_date = " & Ymd(Today) & " ORDER BY TransTime"))
-        Assert.Equal("485 962", Rows("SELECT Time_in, Time_out FROM Emp_Trans WHERE Emp_id = 10 AND Trans_date = " & Ymd(Today)))
+        Assert.Equal("485|962", Site.Rows("SELECT TransTime FROM Emp_ACTrans WHERE Emp_id = 10 AND Trans_date = @p0 ORDER BY TransTime", Ymd(Today)))
+        Assert.Equal("485 962", Site.Rows("SELECT Time_in, Time_out FROM Emp_Trans WHERE Emp_id = 10 AND Trans_date = @p0", Ymd(Today)))
         Dim list As Page = u.Open("Main/Operations/Trans_List.aspx")
         Assert.Matches("(?s)Employee 10.*08:05.*16:02", Regex.Replace(list.Html, "<[^>]*>", " "))
         Dim acList As Page = u.Open("Main/Operations/ACTrans_List.aspx")
@@ -47,34 +46,35 @@ Public Class OperationsTests
     <Fact>
     Public Sub EditingAPunchInTransListSavesIt()
         Employee(11, "111")
-        Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Time_in, Time_out, Check_in, Check_out, Dur_id) VALUES (11, " & Ymd(Today.AddDays(-1)) & ", 1, 480, 960, 1, 1, 1)")
-        Dim u As New User(Site)
-        Dim list As Page = u.Click(u.Open("Main/Operations/Trans_List.aspx"), "btn_Prev")
+        Site.Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Time_in, Time_out, Check_in, Check_out, Dur_id) VALUES (11, @p0, 1, 480, 960, 1, 1, 1)", Ymd(Today.AddDays(-1)))
+        Dim u As Browser = Site.Admin()
+        Dim list As Page = u.Submit(u.Open("Main/Operations/Trans_List.aspx"), "btn_Prev")
         Dim edit As Page = u.PostBack(list, "gvTransList", "Edit$0")
-        Dim saved As Page = u.Follow(edit, "Update", Box(edit, "Txtime_IN_"), "09:15")
-        Assert.Equal("555 960 True True", Rows("SELECT Time_in, Time_out, Check_in, ManualEdit FROM Emp_Trans WHERE Emp_id = 11"))
+        ' The edit row's Update link validates, so it posts back as itself.
+        Dim saved As Page = u.PostBack(edit, "gvTransList$ctl02$ctl00", "", Box(edit, "Txtime_IN_"), "09:15")
+        Assert.Equal("555 960 True True", Site.Rows("SELECT Time_in, Time_out, Check_in, ManualEdit FROM Emp_Trans WHERE Emp_id = 11"))
         Assert.Contains("09:15", saved.Html)
     End Sub
 
     <Fact>
     Public Sub AnUncompleteTransactionIsListedAndCompletedFromItsShift()
         Employee(12, "121")
-        Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Time_in, Time_out, Check_in, Check_out, Dur_id) VALUES (12, " & Ymd(Today) & ", 1, 470, 0, 1, 0, 1)")
-        Dim u As New User(Site)
+        Site.Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Time_in, Time_out, Check_in, Check_out, Dur_id) VALUES (12, @p0, 1, 470, 0, 1, 0, 1)", Ymd(Today))
+        Dim u As Browser = Site.Admin()
         Dim list As Page = u.Open("Main/Operations/UncompleteTrans.aspx")
         Dim rowLinks As MatchCollection = Regex.Matches(list.Html.Substring(0, list.Html.IndexOf("Employee 12")), "Select\$\d+")
-        Dim done As Page = u.Click(u.PostBack(list, "gvUncompleteTrans", rowLinks(rowLinks.Count - 1).Value), "Button4")
-        Assert.Equal("470 960 True True", Rows("SELECT Time_in, Time_out, Check_out, ManualEdit FROM Emp_Trans WHERE Emp_id = 12"))
+        Dim done As Page = u.Submit(u.PostBack(list, "gvUncompleteTrans", rowLinks(rowLinks.Count - 1).Value), "Button4")
+        Assert.Equal("470 960 True True", Site.Rows("SELECT Time_in, Time_out, Check_out, ManualEdit FROM Emp_Trans WHERE Emp_id = 12"))
         Assert.DoesNotContain("Employee 12", done.Html)
     End Sub
 
     <Fact>
     Public Sub APermissionIsAddedAndListed()
         Employee(13, "131")
-        Dim u As New User(Site)
+        Dim u As Browser = Site.Admin()
         Dim open As Page = u.Open("Main/Operations/Permissions_List.aspx")
-        Dim page As Page = u.Click(open, "btn_Add", "ddlEmpName", User.Choice(open, "ddlEmpName", 13), "txtDate", Today.ToString("dd/MM/yyyy"), "txttimeIN", "10:00", "TxtTimeOut", "11:30", "txtRemarks", "Bank visit")
-        Assert.Equal(Ymd(Today) & " 600 690 Bank visit", Rows("SELECT Trans_date, Time_in, Time_out, Remarks FROM Table_03 WHERE Emp_id = 13"))
+        Dim page As Page = u.Submit(open, "btn_Add", "ddlEmpName", open.OptionValue("ddlEmpName", "موظف 13"), "txtDate", Today.ToString("dd/MM/yyyy"), "txttimeIN", "10:00", "TxtTimeOut", "11:30", "txtRemarks", "Bank visit")
+        Assert.Equal(Ymd(Today) & " 600 690 Bank visit", Site.Rows("SELECT Trans_date, Time_in, Time_out, Remarks FROM Table_03 WHERE Emp_id = 13"))
         Assert.Contains("Bank visit", page.Html)
     End Sub
 
@@ -84,146 +84,121 @@ Public Class OperationsTests
     <InlineData("Emp_BuzTrip.aspx", 2)>
     Public Sub AVacationTrainingOrBusinessTripIsAddedAndListed(url As String, transType As Integer)
         Employee(20 + transType, CStr(200 + transType))
-        Dim u As New User(Site)
+        Dim u As Browser = Site.Admin()
         Dim open As Page = u.Open("Main/Operations/" & url)
-        Dim page As Page = u.Click(open, "btnAdd", "ddlEmpName", User.Choice(open, "ddlEmpName", 20 + transType),
+        Dim page As Page = u.Submit(open, "btnAdd", "ddlEmpName", open.OptionValue("ddlEmpName", "موظف " & (20 + transType)),
                                    "txtStartDate", "01/03/2026", "txtPeriod", "3", "ddlVacType", "2", "txtDesc", "Entry " & url)
-        Assert.Equal("20260301 20260303 3 2 " & transType, Rows("SELECT nDate, EDate, Days, Vac_Type, Trans_Type FROM Emp_Vac WHERE Emp_ID = " & (20 + transType)))
+        Assert.Equal("20260301 20260303 3 2 " & transType, Site.Rows("SELECT nDate, EDate, Days, Vac_Type, Trans_Type FROM Emp_Vac WHERE Emp_ID = @p0", 20 + transType))
         Assert.Contains("Entry " & url, page.Html)
     End Sub
 
     <Fact>
     Public Sub CorrectingTheShiftRewritesTheRecordsOfThePeriodOnly()
         For Each d As Integer In {20040105, 20040205}
-            Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Dur_id) VALUES (18, " & d & ", 1, 1)")
-            Exec("INSERT INTO Emp_days (Emp_id, nDate, Dur_id) VALUES (18, " & d & ", 1)")
+            Site.Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Dur_id) VALUES (18, @p0, 1, 1)", d)
+            Site.Exec("INSERT INTO Emp_days (Emp_id, nDate, Dur_id) VALUES (18, @p0, 1)", d)
         Next
-        Dim u As New User(Site)
+        Dim u As Browser = Site.Admin()
         Dim page As Page = u.PostBack(u.Open("Main/Operations/Correct_Shift.aspx"), "Search_CRI1$ChDuration", "", "Search_CRI1$ChDuration", "on")
-        page = u.Click(page, "Button1", "Date_From_TO1$txtDate", "01/01/2004", "Date_From_TO1$txtTo", "31/01/2004", "Search_CRI1$cmbDuration", "2")
+        page = u.Submit(page, "Button1", "Date_From_TO1$txtDate", "01/01/2004", "Date_From_TO1$txtTo", "31/01/2004", "Search_CRI1$cmbDuration", "2")
         Assert.Equal("Update completed", page.Text("Label7"))
-        Assert.Equal("20040105 2|20040205 1", Rows("SELECT Trans_date, Dur_id FROM Emp_Trans WHERE Emp_id = 18 ORDER BY Trans_date"))
-        Assert.Equal("20040105 2|20040205 1", Rows("SELECT nDate, Dur_id FROM Emp_days WHERE Emp_id = 18 ORDER BY nDate"))
+        Assert.Equal("20040105 2|20040205 1", Site.Rows("SELECT Trans_date, Dur_id FROM Emp_Trans WHERE Emp_id = 18 ORDER BY Trans_date"))
+        Assert.Equal("20040105 2|20040205 1", Site.Rows("SELECT nDate, Dur_id FROM Emp_days WHERE Emp_id = 18 ORDER BY nDate"))
     End Sub
 
     <Fact>
     Public Sub PostingAnswersThatTheCopyIsUnregisteredAndPostsNothing()
         Employee(14, "141")
-        Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Time_in, Time_out, Check_in, Check_out, Dur_id) VALUES (14, 20250105, 1, 480, 960, 1, 1, 1)")
-        Dim u As New User(Site)
+        Site.Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Time_in, Time_out, Check_in, Check_out, Dur_id) VALUES (14, 20250105, 1, 480, 960, 1, 1, 1)")
+        Dim u As Browser = Site.Admin()
         Dim open As Page = u.Open("Main/Operations/Trans_Post.aspx")
         Assert.DoesNotContain("disabled", Regex.Match(open.Html, "<input[^>]*name=""btn_Ok""[^>]*>").Value)
         Assert.NotEqual("0", open.Value("Unpostedrecords"))
-        Dim posted As Page = u.Click(open, "btn_Ok")
+        Dim posted As Page = u.Submit(open, "btn_Ok")
         Assert.Equal("0", posted.Value("Unpostedrecords"))
-        Assert.Equal("False", Rows("SELECT Posted FROM Emp_Trans WHERE Emp_id = 14"))
-        Assert.Equal("0", Rows("SELECT COUNT(*) FROM Emp_days WHERE Emp_id = 14"))
+        Assert.Equal("False", Site.Rows("SELECT Posted FROM Emp_Trans WHERE Emp_id = 14"))
+        Assert.Equal("0", Site.Rows("SELECT COUNT(*) FROM Emp_days WHERE Emp_id = 14"))
     End Sub
 
     <Fact>
     Public Sub CancellingPostingUnpostsThePeriodAndDropsItsDailyRecords()
         For Each d As Integer In {20050110, 20050210}
-            Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Check_in, Check_out, Posted) VALUES (19, " & d & ", 1, 1, 1, 1)")
-            Exec("INSERT INTO Emp_days (Emp_id, nDate, Posted) VALUES (19, " & d & ", 1)")
+            Site.Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Check_in, Check_out, Posted) VALUES (19, @p0, 1, 1, 1, 1)", d)
+            Site.Exec("INSERT INTO Emp_days (Emp_id, nDate, Posted) VALUES (19, @p0, 1)", d)
         Next
-        Exec("INSERT INTO Employees (Emp_id, Firm_id, Dur_id, Name_e) VALUES (19, 1, 1, 'Employee 19')")
-        Dim u As New User(Site)
-        u.Click(u.Open("Main/Operations/PostTrans_Cancel.aspx"), "Button1", "txtFromDate", "01/01/2005", "txtToDate", "31/01/2005")
-        Assert.Equal("20050110 False|20050210 True", Rows("SELECT Trans_date, Posted FROM Emp_Trans WHERE Emp_id = 19 ORDER BY Trans_date"))
-        Assert.Equal("20050210", Rows("SELECT nDate FROM Emp_days WHERE Emp_id = 19"))
+        Site.Exec("INSERT INTO Employees (Emp_id, Firm_id, Dur_id, Name_e) VALUES (19, 1, 1, 'Employee 19')")
+        Dim u As Browser = Site.Admin()
+        u.Submit(u.Open("Main/Operations/PostTrans_Cancel.aspx"), "Button1", "txtFromDate", "01/01/2005", "txtToDate", "31/01/2005")
+        Assert.Equal("20050110 False|20050210 True", Site.Rows("SELECT Trans_date, Posted FROM Emp_Trans WHERE Emp_id = 19 ORDER BY Trans_date"))
+        Assert.Equal("20050210", Site.Rows("SELECT nDate FROM Emp_days WHERE Emp_id = 19"))
     End Sub
 
     <Fact>
     Public Sub RepairingTheDatabaseDropsEmptyDailyRecords()
-        Exec("INSERT INTO Emp_days (Emp_id, nDate, Total_duty, Total_Late, Total_Over) VALUES (31, 20060101, 480, 0, 0)")
-        Exec("INSERT INTO Emp_days (Emp_id, nDate, Total_duty, Total_Late, Total_Over) VALUES (31, 20060102, 480, 15, 0)")
-        Dim u As New User(Site)
-        u.Click(u.Open("Main/Operations/Repair_DB.aspx"), "Button1")
-        Assert.Equal("20060102", Rows("SELECT nDate FROM Emp_days WHERE Emp_id = 31"))
+        Site.Exec("INSERT INTO Emp_days (Emp_id, nDate, Total_duty, Total_Late, Total_Over) VALUES (31, 20060101, 480, 0, 0)")
+        Site.Exec("INSERT INTO Emp_days (Emp_id, nDate, Total_duty, Total_Late, Total_Over) VALUES (31, 20060102, 480, 15, 0)")
+        Dim u As Browser = Site.Admin()
+        u.Submit(u.Open("Main/Operations/Repair_DB.aspx"), "Button1")
+        Assert.Equal("20060102", Site.Rows("SELECT nDate FROM Emp_days WHERE Emp_id = 31"))
     End Sub
 
     <Fact>
     Public Sub DeletingTheTransactionsOfAPeriodDeletesOnlyThatPeriodAndNothingForAReversedOne()
         For Each d As Integer In {20010101, 20010102, 20010103}
-            Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id) VALUES (15, " & d & ", 1)")
-            Exec("INSERT INTO Emp_days (Emp_id, nDate) VALUES (15, " & d & ")")
+            Site.Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id) VALUES (15, @p0, 1)", d)
+            Site.Exec("INSERT INTO Emp_days (Emp_id, nDate) VALUES (15, @p0)", d)
         Next
-        Dim u As New User(Site)
+        Dim u As Browser = Site.Admin()
         Dim page As Page = u.Open("Main/Operations/EmptyDatabaseTransactions.aspx")
-        u.Click(page, "Button1", "Date_From_TO1$txtDate", "03/01/2001", "Date_From_TO1$txtTo", "02/01/2001")
-        Assert.Equal("20010101|20010102|20010103", Rows("SELECT Trans_date FROM Emp_Trans WHERE Emp_id = 15 ORDER BY Trans_date"))
-        u.Click(page, "Button1", "Date_From_TO1$txtDate", "02/01/2001", "Date_From_TO1$txtTo", "02/01/2001")
-        Assert.Equal("20010101|20010103", Rows("SELECT Trans_date FROM Emp_Trans WHERE Emp_id = 15 ORDER BY Trans_date"))
-        Assert.Equal("20010101|20010103", Rows("SELECT nDate FROM Emp_days WHERE Emp_id = 15 ORDER BY nDate"))
+        u.Submit(page, "Button1", "Date_From_TO1$txtDate", "03/01/2001", "Date_From_TO1$txtTo", "02/01/2001")
+        Assert.Equal("20010101|20010102|20010103", Site.Rows("SELECT Trans_date FROM Emp_Trans WHERE Emp_id = 15 ORDER BY Trans_date"))
+        u.Submit(page, "Button1", "Date_From_TO1$txtDate", "02/01/2001", "Date_From_TO1$txtTo", "02/01/2001")
+        Assert.Equal("20010101|20010103", Site.Rows("SELECT Trans_date FROM Emp_Trans WHERE Emp_id = 15 ORDER BY Trans_date"))
+        Assert.Equal("20010101|20010103", Site.Rows("SELECT nDate FROM Emp_days WHERE Emp_id = 15 ORDER BY nDate"))
     End Sub
 
     <Fact>
     Public Sub DeletingPhotosClearsOnlyThePeriodsPhotos()
         For Each d As Integer In {20020101, 20020102}
-            Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Photo_in, Photo_out) VALUES (16, " & d & ", 1, 'in" & d & "', 'out" & d & "')")
+            Site.Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Photo_in, Photo_out) VALUES (16, @p0, 1, @p1, @p2)", d, "in" & d, "out" & d)
         Next
-        Dim u As New User(Site)
-        u.Click(u.Open("Main/Operations/Delete_Photos.aspx"), "Button1", "Date_From_TO1$txtDate", "02/01/2002", "Date_From_TO1$txtTo", "31/01/2002")
-        Assert.Equal("20020101", Rows("SELECT Trans_date FROM Emp_Trans WHERE Emp_id = 16 AND Photo_in + Photo_out <> ''"))
-        Assert.Equal("2", Rows("SELECT COUNT(*) FROM Emp_Trans WHERE Emp_id = 16"))
+        Dim u As Browser = Site.Admin()
+        u.Submit(u.Open("Main/Operations/Delete_Photos.aspx"), "Button1", "Date_From_TO1$txtDate", "02/01/2002", "Date_From_TO1$txtTo", "31/01/2002")
+        Assert.Equal("20020101", Site.Rows("SELECT Trans_date FROM Emp_Trans WHERE Emp_id = 16 AND Photo_in + Photo_out <> ''"))
+        Assert.Equal("2", Site.Rows("SELECT COUNT(*) FROM Emp_Trans WHERE Emp_id = 16"))
     End Sub
 
     <Fact>
     Public Sub DeletingUncompleteTransactionsKeepsTheCompleteOnes()
-        Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Check_in, Check_out) VALUES (17, 20030101, 1, 1, 1)")
-        Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Check_in, Check_out) VALUES (17, 20030101, 2, 1, 0)")
-        Dim u As New User(Site)
-        u.Click(u.Open("Main/Operations/Kill_Uncomplete_Trans.aspx"), "Button1")
-        Assert.Equal("1", Rows("SELECT Trans_id FROM Emp_Trans WHERE Emp_id = 17"))
+        Site.Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Check_in, Check_out) VALUES (17, 20030101, 1, 1, 1)")
+        Site.Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Check_in, Check_out) VALUES (17, 20030101, 2, 1, 0)")
+        Dim u As Browser = Site.Admin()
+        u.Submit(u.Open("Main/Operations/Kill_Uncomplete_Trans.aspx"), "Button1")
+        Assert.Equal("1", Site.Rows("SELECT Trans_id FROM Emp_Trans WHERE Emp_id = 17"))
     End Sub
 
     <Fact>
     Public Sub AccessControlSetsATimeZoneOnTheZkClockAndReadsItBack()
-        Exec("INSERT INTO Clocks (Clock_ID, Terminal_ID, Clock_Name, Clock_Type, Connection_Type, Settings) VALUES (5, '1', 'Door', 6, 2, 'IP=127.0.0.1" & vbCrLf & "Port=4370" & vbCrLf & "User=" & vbCrLf & "Password=')")
-        Dim u As New User(Site)
+        Site.Exec("INSERT INTO Clocks (Clock_ID, Terminal_ID, Clock_Name, Clock_Type, Connection_Type, Settings) VALUES (5, '1', 'Door', 6, 2, @p0)", "IP=127.0.0.1" & vbCrLf & "Port=4370" & vbCrLf & "User=" & vbCrLf & "Password=")
+        Dim u As Browser = Site.Admin()
         Dim page As Page = u.PostBack(u.Open("Main/Operations/Access_Control.aspx"), "cmbType", "", "cmbType", "6")
-        page = u.PostBack(u.Click(page, "btnOk", "CmbClocks", "5"), "Menu1", "1")
-        Dim set_ As Page = u.Click(page, "cmdTzInfo", "txtTzIndex", "3", "txt7", "0800", "txt77", "1700", "txt1", "0900", "txt11", "1800")
+        page = u.PostBack(u.Submit(page, "btnOk", "CmbClocks", "5"), "Menu1", "1")
+        Dim set_ As Page = u.Submit(page, "cmdTzInfo", "txtTzIndex", "3", "txt7", "0800", "txt77", "1700", "txt1", "0900", "txt11", "1800")
         Assert.Contains("alert('set TZ info successful!')", set_.Html)
-        Dim read As Page = u.Click(set_, "cmdTzInfo0", "txtTzIndex", "3")
+        Dim read As Page = u.Submit(set_, "cmdTzInfo0", "txtTzIndex", "3")
         Assert.Matches("<option[^>]*>0800-1700</option>\s*<option[^>]*>0900-1800</option>", read.Html)
     End Sub
 
     Private Sub Employee(id As Integer, badge As String)
-        Exec("INSERT INTO Employees (Emp_id, Firm_id, Dur_id, Name_a, Name_e, Badge, Admin, YearPermissions) VALUES (" & id & ", 1, 1, N'موظف " & id & "', 'Employee " & id & "', '" & badge & "', 0, 5)")
+        Site.Exec("INSERT INTO Employees (Emp_id, Firm_id, Dur_id, Name_a, Name_e, Badge, Admin, YearPermissions) VALUES (@p0, 1, 1, @p1, @p2, @p3, 0, 5)", id, "موظف " & id, "Employee " & id, badge)
     End Sub
 
-    Private Shared Function Ymd(d As Date) As String
-        Return d.ToString("yyyyMMdd")
+    Private Shared Function Ymd(d As Date) As Integer
+        Return CInt(d.ToString("yyyyMMdd"))
     End Function
 
     ''' <summary>The name a grid's text box in its edit row is posted under.</summary>
     Private Shared Function Box(page As Page, id As String) As String
         Return Regex.Match(page.Html, "name=""([^""]*\$" & id & ")""").Groups(1).Value
-    End Function
-
-    Private Sub Exec(sql As String)
-        Using conn As New SqlConnection(Site.DbConnection), cmd As New SqlCommand(sql, conn)
-            conn.Open()
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
-    ''' <summary>The rows of a query, fields joined by spaces and rows by |.</summary>
-    Private Function Rows(sql As String) As String
-        Dim result As New List(Of String)
-        Using conn As New SqlConnection(Site.DbConnection), cmd As New SqlCommand(sql, conn)
-            conn.Open()
-            Using r As SqlDataReader = cmd.ExecuteReader()
-                While r.Read()
-                    Dim fields(r.FieldCount - 1) As String
-                    For i As Integer = 0 To r.FieldCount - 1
-                        fields(i) = Convert.ToString(r(i), Globalization.CultureInfo.InvariantCulture)
-                    Next
-                    result.Add(String.Join(" ", fields))
-                End While
-            End Using
-        End Using
-        Return String.Join("|", result)
     End Function
 End Class

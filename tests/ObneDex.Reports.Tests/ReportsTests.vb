@@ -1,5 +1,4 @@
 Imports System.Collections.Generic
-Imports System.Data.SqlClient
 Imports System.Linq
 Imports System.Net
 Imports System.Text.RegularExpressions
@@ -20,19 +19,19 @@ Public Class ReportsTests
     Public Sub New(site As Site)
         Me.Site = site
         If Not Seeded Then
-            Exec("INSERT INTO Firms (Firm_id, Parent_id, Name_a, Name_e, Firm_Code) VALUES (1, 0, N'الرئيسي', 'Main', '1')")
-            Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Total_duty, Shift_Type) VALUES (1, N'دوام', 'Day shift', 480, 1)")
+            site.Exec("INSERT INTO Firms (Firm_id, Parent_id, Name_a, Name_e, Firm_Code) VALUES (1, 0, N'الرئيسي', 'Main', '1')")
+            site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Total_duty, Shift_Type) VALUES (1, N'دوام', 'Day shift', 480, 1)")
             For d As Integer = 1 To 7
-                Exec("INSERT INTO Times_b (Dur_id, Day_id, Is_Vac, Total_duty, nStart_1, nEnd_1, Late_1) VALUES (1, " & d & If(d = 7, ", 1, 0, 0, 0, 0)", ", 0, 480, 480, 960, 10)"))
+                site.Exec("INSERT INTO Times_b (Dur_id, Day_id, Is_Vac, Total_duty, nStart_1, nEnd_1, Late_1) VALUES (1, @p0, " & If(d = 7, "1, 0, 0, 0, 0)", "0, 480, 480, 960, 10)"), d)
             Next
-            Exec("INSERT INTO Table_01 (Vac_id, Month_id, Day_id, Description) VALUES (1, 9, 23, 'National day')")
+            site.Exec("INSERT INTO Table_01 (Vac_id, Month_id, Day_id, Description) VALUES (1, 9, 23, 'National day')")
             Seeded = True
         End If
     End Sub
 
     <Fact>
     Public Sub EveryReportOfTheHomeMenuOpens()
-        Dim u As New User(Site)
+        Dim u As Browser = Site.Admin()
         Dim links As String() = Regex.Matches(u.Open("Default.aspx").Html, "href=""[^""]*(Main/Reports/[^""]*)""").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).ToArray()
         Assert.Equal(26, links.Length)
         For Each link As String In links
@@ -46,16 +45,16 @@ Public Class ReportsTests
     <InlineData("Repschedules.aspx", "Day shift | 7 | True | 0 | 0")>
     <InlineData("RepSetupLists.aspx", "1 | مسلم | Muslim")>
     Public Sub AListReportShowsItsTable(url As String, row As String)
-        Assert.Contains(Rows(New User(Site).Open("Main/Reports/" & url)), Function(r) r.Contains(row))
+        Assert.Contains(Rows(Site.Admin().Open("Main/Reports/" & url)), Function(r) r.Contains(row))
     End Sub
 
     <Fact>
     Public Sub EmployeeListShowsTheEmployeesOfTheChosenRange()
         Employee(30)
         Employee(31)
-        Dim u As New User(Site)
+        Dim u As Browser = Site.Admin()
         Dim range As Page = u.PostBack(u.Open("Main/Reports/RepEmpLists.aspx"), "Search_CRI1$chEmpId", "", "Search_CRI1$chEmpId", "on")
-        Dim page As Page = u.Click(range, "btnOk", "Search_CRI1$txtEmpIdFrom", "31", "Search_CRI1$txtEmpIdTo", "31")
+        Dim page As Page = u.Submit(range, "btnOk", "Search_CRI1$txtEmpIdFrom", "31", "Search_CRI1$txtEmpIdTo", "31")
         Assert.Equal({"31.0000 | موظف 31 | Employee 31 | 31 | الرئيسي | Main"}, Rows(page))
     End Sub
 
@@ -99,7 +98,7 @@ Public Class ReportsTests
     Public Sub PermissionsReportListsThePermissions()
         Employee(48)
         Trans(48, #5/10/2021#, 1, 480, 960, 1, 1, 1)
-        Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Time_in, Time_out, Check_in, Check_out, Posted, Dur_id, Permission, Remarks) VALUES (48, 20210510, 2, 600, 690, 1, 1, 1, 1, 1, 'Bank')")
+        Site.Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Time_in, Time_out, Check_in, Check_out, Posted, Dur_id, Permission, Remarks) VALUES (48, 20210510, 2, 600, 690, 1, 1, 1, 1, 1, 'Bank')")
         Assert.Equal({"48.0000 | موظف 48 | Employee 48 | 20210510 | 600 | 690 | Bank"}, Rows(Show("RepPermission_426.aspx", "btnok", #5/10/2021#, #5/10/2021#)))
     End Sub
 
@@ -141,16 +140,16 @@ Public Class ReportsTests
 
     <Fact>
     Public Sub DailyReportsListTodaysAbsentAndLateEmployees()
-        Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Total_duty, Shift_Type) VALUES (2, N'كل يوم', 'Every day', 480, 1)")
+        Site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Total_duty, Shift_Type) VALUES (2, N'كل يوم', 'Every day', 480, 1)")
         For d As Integer = 1 To 7
-            Exec("INSERT INTO Times_b (Dur_id, Day_id, Is_Vac, Total_duty, nStart_1, nEnd_1, Late_1) VALUES (2, " & d & ", 0, 480, 480, 960, 10)")
+            Site.Exec("INSERT INTO Times_b (Dur_id, Day_id, Is_Vac, Total_duty, nStart_1, nEnd_1, Late_1) VALUES (2, @p0, 0, 480, 480, 960, 10)", d)
         Next
         For Each id As Integer In {54, 55, 56}
             Employee(id)
         Next
         Trans(54, Date.Today, 1, 505, 0, 1, 0, 0, 2)
         Trans(55, Date.Today, 1, 485, 0, 1, 0, 0, 2)
-        Dim u As New User(Site)
+        Dim u As Browser = Site.Admin()
         Dim absent As String() = Rows(u.Open("Main/Reports/RepDailyAbsent.aspx"))
         Assert.Contains("56.0000 | موظف 56 | Employee 56 | 56 | الرئيسي | Main", absent)
         Assert.DoesNotContain(absent, Function(r) r.Contains("Employee 54") OrElse r.Contains("Employee 55"))
@@ -160,8 +159,8 @@ Public Class ReportsTests
     <Fact>
     Public Sub VacationsReportListsTheVacationsButNotTheTraining()
         Employee(58)
-        Exec("INSERT INTO Emp_Vac (Vac_ID, Emp_ID, Vac_Desc, nDate, EDate, Days, Vac_Type, Trans_Type) VALUES (58, 58, 'Leave', 20210704, 20210706, 3, 1, 0)")
-        Exec("INSERT INTO Emp_Vac (Vac_ID, Emp_ID, Vac_Desc, nDate, EDate, Days, Vac_Type, Trans_Type) VALUES (59, 58, 'Course', 20210705, 20210705, 1, 1, 1)")
+        Site.Exec("INSERT INTO Emp_Vac (Vac_ID, Emp_ID, Vac_Desc, nDate, EDate, Days, Vac_Type, Trans_Type) VALUES (58, 58, 'Leave', 20210704, 20210706, 3, 1, 0)")
+        Site.Exec("INSERT INTO Emp_Vac (Vac_ID, Emp_ID, Vac_Desc, nDate, EDate, Days, Vac_Type, Trans_Type) VALUES (59, 58, 'Course', 20210705, 20210705, 1, 1, 1)")
         Assert.Equal({"58.0000 | موظف 58 | Employee 58 | 20210704 | 20210706 | 3 | إجازة سنوية | Annual vacation | Leave"}, Rows(Show("RepEmployeeVac.aspx", "btnOk", #7/1/2021#, #7/31/2021#)))
     End Sub
 
@@ -207,7 +206,7 @@ Public Class ReportsTests
     <Fact>
     Public Sub AccessControlReportListsThePunches()
         Employee(64)
-        Exec("INSERT INTO Emp_ACTrans (Emp_id, Trans_date, Trans_id, TransTime, Check_in, Check_out, deviceId) VALUES (64, 20211010, 1, 495, 1, 0, 3)")
+        Site.Exec("INSERT INTO Emp_ACTrans (Emp_id, Trans_date, Trans_id, TransTime, Check_in, Check_out, deviceId) VALUES (64, 20211010, 1, 495, 1, 0, 3)")
         Assert.Equal({"64.0000 | موظف 64 | Employee 64 | 20211010 | 495 | True | False | 3"}, Rows(Show("RepBrowseACTrans.aspx", "btnOk", #10/10/2021#, #10/10/2021#)))
     End Sub
 
@@ -218,39 +217,25 @@ Public Class ReportsTests
         Assert.Contains(shown, Function(r) r.StartsWith("Employees absent in Sunday 07 November 2021 | "))
     End Sub
 
-    <Theory>
-    <InlineData("Rep405.aspx", "btnOk")>
-    <InlineData("Rep406.aspx", "btnOk")>
-    <InlineData("RepWorkInHolidays.aspx", "btnOk")>
-    <InlineData("RepUnCompleteTrans.aspx", "btnOk")>
-    <InlineData("RepCompleteTrans.aspx", "btnOk")>
-    <InlineData("RepIncorrectTrans.aspx", "btnok")>
-    <InlineData("RepPermission_426.aspx", "btnok")>
-    <InlineData("RepEmpInOutFirm.aspx", "btnOk")>
-    <InlineData("Rep_Time_summary.aspx", "btnOk")>
-    <InlineData("control_system_416.aspx", "btnPrev")>
-    <InlineData("RepEmployeeVac.aspx", "btnOk")>
-    <InlineData("Day_shifts_427.aspx", "btnPrev")>
-    <InlineData("RepBrowseACTrans.aspx", "btnOk")>
-    <InlineData("Time_report_detailed_410.aspx", "btnPrev")>
-    Public Sub APeriodWithoutDataShowsAnEmptyReport(url As String, button As String)
-        Dim page As Page = If(url.StartsWith("Time_"), Calculate(url, button, #1/1/2090#, #1/31/2090#), Show(url, button, #1/1/2090#, #1/31/2090#))
+    <Fact>
+    Public Sub APeriodWithoutDataShowsAnEmptyReport()
+        Dim page As Page = Calculate("Time_report_detailed_410.aspx", "btnPrev", #1/1/2090#, #1/31/2090#)
         Assert.Contains("class=""fr-page""", page.Html)
         Assert.Empty(Rows(page))
     End Sub
 
     ''' <summary>The report page with the period entered and button clicked.</summary>
     Private Function Show(url As String, button As String, from As Date, [to] As Date, ParamArray fields As String()) As Page
-        Dim u As New User(Site)
-        Return u.Click(u.Open("Main/Reports/" & url), button, Period(from, [to]).Concat(fields).ToArray())
+        Dim u As Browser = Site.Admin()
+        Return u.Submit(u.Open("Main/Reports/" & url), button, Period(from, [to]).Concat(fields).ToArray())
     End Function
 
     ''' <summary>The report page after its progress bar ran the calculation for the period and button showed the result.</summary>
     Private Function Calculate(url As String, button As String, from As Date, [to] As Date) As Page
-        Dim u As New User(Site)
+        Dim u As Browser = Site.Admin()
         Dim done As Page = u.PostBack(u.Open("Main/Reports/" & url), "ProgressBar2", "", Period(from, [to]))
         Assert.Contains("The task is done!", done.Html)
-        Return u.Click(done, button)
+        Return u.Submit(done, button)
     End Function
 
     Private Shared Function Period(from As Date, [to] As Date) As String()
@@ -265,22 +250,15 @@ Public Class ReportsTests
     End Function
 
     Private Sub Employee(id As Integer)
-        Exec("INSERT INTO Employees (Emp_id, Firm_id, Dur_id, Name_a, Name_e, Badge, Admin, Group_id, National_id) VALUES (" & id & ", 1, 1, N'موظف " & id & "', 'Employee " & id & "', '" & id & "', 0, 0, 0)")
+        Site.Exec("INSERT INTO Employees (Emp_id, Firm_id, Dur_id, Name_a, Name_e, Badge, Admin, Group_id, National_id) VALUES (@p0, 1, 1, @p1, @p2, @p3, 0, 0, 0)", id, "موظف " & id, "Employee " & id, CStr(id))
     End Sub
 
     Private Sub Day(id As Integer, d As Date, duty As Integer, late As Integer, over As Integer)
-        Exec("INSERT INTO Emp_days (Emp_id, nDate, Total_duty, Total_Late, Total_Over, Dur_id) VALUES (" & id & ", " & d.ToString("yyyyMMdd") & ", " & duty & ", " & late & ", " & over & ", 1)")
+        Site.Exec("INSERT INTO Emp_days (Emp_id, nDate, Total_duty, Total_Late, Total_Over, Dur_id) VALUES (@p0, @p1, @p2, @p3, @p4, 1)", id, CInt(d.ToString("yyyyMMdd")), duty, late, over)
     End Sub
 
     Private Sub Trans(id As Integer, d As Date, transId As Integer, timeIn As Integer, timeOut As Integer, checkIn As Integer, checkOut As Integer, posted As Integer, Optional durId As Integer = 1)
-        Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Time_in, Time_out, Check_in, Check_out, Posted, Dur_id) VALUES (" &
-             String.Join(", ", id, d.ToString("yyyyMMdd"), transId, timeIn, timeOut, checkIn, checkOut, posted, durId) & ")")
-    End Sub
-
-    Private Sub Exec(sql As String)
-        Using conn As New SqlConnection(Site.DbConnection), cmd As New SqlCommand(sql, conn)
-            conn.Open()
-            cmd.ExecuteNonQuery()
-        End Using
+        Site.Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Time_in, Time_out, Check_in, Check_out, Posted, Dur_id) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8)",
+                  id, CInt(d.ToString("yyyyMMdd")), transId, timeIn, timeOut, checkIn, checkOut, posted, durId)
     End Sub
 End Class

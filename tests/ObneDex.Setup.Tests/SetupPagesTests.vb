@@ -3,15 +3,20 @@ Imports Xunit
 
 ''' <summary>ObneDex's setup and security pages over HTTP, each doing its job for the logged-in admin.</summary>
 Public Class SetupPagesTests
-    Implements IClassFixture(Of SetupSite)
+    Implements IClassFixture(Of Site)
 
-    Private ReadOnly Site As SetupSite
+    Private ReadOnly Site As Site
     Private ReadOnly B As Browser
+    Private Shared Seeded As Boolean
 
-    Public Sub New(site As SetupSite)
+    Public Sub New(site As Site)
         Me.Site = site
-        B = New Browser(site)
-        B.LogIn("admin", "123")
+        ' One department, the root of the departments tree the pages open on.
+        If Not Seeded Then
+            site.Exec("INSERT INTO Firms (Firm_id, Parent_id, Name_a, Name_e) VALUES (@p0, 0, @p1, @p2)", 1, "الإدارة العامة", "Head office")
+            Seeded = True
+        End If
+        B = site.Admin()
     End Sub
 
     Private Function Open(page As String) As Page
@@ -32,24 +37,24 @@ Public Class SetupPagesTests
 
     <Fact>
     Public Sub GroupsListAddsEditsAndDeletesAGroup()
-        Dim page As Page = B.Submit(Open("SetupForms/GroupsList"), "btnNew", Fields("txtGroupID", "41", "txtNameA", "المبيعات", "txtNameE", "Sales"))
+        Dim page As Page = B.Submit(Open("SetupForms/GroupsList"), "btnNew", "txtGroupID", "41", "txtNameA", "المبيعات", "txtNameE", "Sales")
         Assert.Contains("Select|41|المبيعات|Sales", Rows(page, "gvGroups"))
-        page = PostBack(B, page, "gvGroups", "Select$" & RowIndex(page, "gvGroups", "41"))
+        page = B.PostBack(page, "gvGroups", "Select$" & RowIndex(page, "gvGroups", "41"))
         Assert.Equal("Sales", page.Value("txtNameE"))
-        page = B.Submit(page, "btnUpdate", Fields("txtNameE", "Sales team"))
+        page = B.Submit(page, "btnUpdate", "txtNameE", "Sales team")
         Assert.Contains("Select|41|المبيعات|Sales team", Rows(Open("SetupForms/GroupsList"), "gvGroups"))
-        page = B.Submit(page, "btnDel", Nothing)
+        page = B.Submit(page, "btnDel")
         Assert.Equal(-1, RowIndex(Open("SetupForms/GroupsList"), "gvGroups", "41"))
     End Sub
 
     <Fact>
     Public Sub NationalitiesListAddsEditsAndDeletesANationality()
-        Dim page As Page = B.Submit(Open("SetupForms/Nationals_lists"), "btnNew", Fields("txtNationalID", "5", "txtNameA", "مصري", "txtNameE", "Egyptian"))
+        Dim page As Page = B.Submit(Open("SetupForms/Nationals_lists"), "btnNew", "txtNationalID", "5", "txtNameA", "مصري", "txtNameE", "Egyptian")
         Assert.Equal({"New Row Inserted"}, Alerts(page))
-        page = PostBack(B, page, "GridView1", "Select$" & RowIndex(page, "GridView1", "5"))
-        page = B.Submit(page, "btnUpdate", Fields("txtNameE", "Egypt"))
+        page = B.PostBack(page, "GridView1", "Select$" & RowIndex(page, "GridView1", "5"))
+        page = B.Submit(page, "btnUpdate", "txtNameE", "Egypt")
         Assert.Contains("Select|5|مصري|Egypt", Rows(page, "GridView1"))
-        page = B.Submit(page, "btnDel", Nothing)
+        page = B.Submit(page, "btnDel")
         Assert.Equal(-1, RowIndex(Open("SetupForms/Nationals_lists"), "GridView1", "5"))
     End Sub
 
@@ -57,83 +62,83 @@ Public Class SetupPagesTests
     Public Sub SetupListAddsEditsAndDeletesAnItemOfAList()
         Dim page As Page = Open("SetupForms/SetupList")
         Dim jobs As String = "Select$" & RowIndex(page, "gvMaster", "Jobs")
-        page = PostBack(B, page, "gvMaster", jobs)
+        page = B.PostBack(page, "gvMaster", jobs)
         Assert.Contains("Select|1|موظف|Employee", Rows(page, "gvDetails"))
-        page = B.Submit(page, "btnNew", Fields("txtItemID", "6", "txtNameA", "محاسب", "txtNameE", "Accountant"))
-        page = PostBack(B, page, "gvMaster", jobs)
+        page = B.Submit(page, "btnNew", "txtItemID", "6", "txtNameA", "محاسب", "txtNameE", "Accountant")
+        page = B.PostBack(page, "gvMaster", jobs)
         Assert.Contains("Select|6|محاسب|Accountant", Rows(page, "gvDetails"))
-        page = B.Submit(page, "btnUpdate", Fields("txtItemID", "6", "txtNameA", "محاسب", "txtNameE", "Accounts clerk"))
-        Assert.Contains("Select|6|محاسب|Accounts clerk", Rows(PostBack(B, page, "gvMaster", jobs), "gvDetails"))
-        page = B.Submit(page, "btnDel", Fields("txtItemID", "6"))
-        Assert.Equal(-1, RowIndex(PostBack(B, page, "gvMaster", jobs), "gvDetails", "6"))
+        page = B.Submit(page, "btnUpdate", "txtItemID", "6", "txtNameA", "محاسب", "txtNameE", "Accounts clerk")
+        Assert.Contains("Select|6|محاسب|Accounts clerk", Rows(B.PostBack(page, "gvMaster", jobs), "gvDetails"))
+        page = B.Submit(page, "btnDel", "txtItemID", "6")
+        Assert.Equal(-1, RowIndex(B.PostBack(page, "gvMaster", jobs), "gvDetails", "6"))
     End Sub
 
     <Fact>
     Public Sub HolidaysListNumbersANewHolidayAndEditsAndDeletesIt()
-        Dim page As Page = B.Submit(Open("SetupForms/HolidaysList"), "btnNew", Fields("txtVacID", "", "txtDay", "23", "txtMonth", "9", "txtDesc", "National day"))
+        Dim page As Page = B.Submit(Open("SetupForms/HolidaysList"), "btnNew", "txtVacID", "", "txtDay", "23", "txtMonth", "9", "txtDesc", "National day")
         Assert.Equal({"New Row Inserted successfully"}, Alerts(page))
         Dim row As String = Rows(page, "gvHolidays").Single(Function(r) r.EndsWith("|9|23|National day"))
         Dim id As String = row.Split("|"c)(1)
         Assert.NotEqual("0", id)
-        page = PostBack(B, page, "gvHolidays", "Select$" & RowIndex(page, "gvHolidays", id))
+        page = B.PostBack(page, "gvHolidays", "Select$" & RowIndex(page, "gvHolidays", id))
         Assert.Equal("23", page.Value("txtDay"))
-        page = B.Submit(page, "btnUpdate", Fields("txtDay", "24"))
+        page = B.Submit(page, "btnUpdate", "txtDay", "24")
         Assert.Contains("Select|" & id & "|9|24|National day", Rows(page, "gvHolidays"))
-        page = B.Submit(page, "btnDel", Nothing)
+        page = B.Submit(page, "btnDel")
         Assert.Equal(-1, RowIndex(page, "gvHolidays", id))
     End Sub
 
     <Fact>
     Public Sub DepartmentsTreeAddsADepartmentUnderTheChosenOneAndEditsAndDeletesIt()
         Dim page As Page = Open("SetupForms/DepartmentsTree")
-        page = PostBack(B, page, "TreeView1", Node(page, "Head office"))
-        page = B.Submit(page, "btnNew", Fields("txtFirmID", "12", "txtNameA", "المالية", "txtNameE", "Finance"))
+        page = B.PostBack(page, "TreeView1", Node(page, "Head office"))
+        page = B.Submit(page, "btnNew", "txtFirmID", "12", "txtNameA", "المالية", "txtNameE", "Finance")
         Assert.Contains("Select|12|المالية|Finance", Rows(page, "gvDepartments"))
-        page = PostBack(B, page, "TreeView1", Node(page, "Finance"))
+        page = B.PostBack(page, "TreeView1", Node(page, "Finance"))
         Assert.Equal("Finance", page.Value("txtNameE"))
         Assert.Matches("^sel\|0_\d+$", Node(page, "Finance"))
-        page = B.Submit(page, "btnUpdate", Fields("txtNameE", "Finance dept"))
+        page = B.Submit(page, "btnUpdate", "txtNameE", "Finance dept")
         Assert.Contains("Select|12|المالية|Finance dept", Rows(page, "gvDepartments"))
-        page = B.Submit(page, "btnDel", Nothing)
+        page = B.Submit(page, "btnDel")
         Assert.Equal("", Node(page, "Finance dept"))
     End Sub
 
     <Fact>
     Public Sub EmployeesPageAddsFindsEditsAndDeletesAnEmployee()
         Dim page As Page = Open("SetupForms/Employees")
-        page = B.Submit(page, "btnAdd", Fields("txtEmpID", "201", "txtBadgeID", "201", "txtEmpNameA", "أحمد", "txtEmpNameE", "Ahmed",
-                                               "dlDepartment", OptionValue(page, "dlDepartment", "الإدارة العامة"), "dlNational", "0"))
+        page = B.Submit(page, "btnAdd", "txtEmpID", "201", "txtBadgeID", "201", "txtEmpNameA", "أحمد", "txtEmpNameE", "Ahmed",
+                                        "dlDepartment", page.OptionValue("dlDepartment", "الإدارة العامة"), "dlNational", "0")
         Assert.Contains("Select|201.0000|أحمد|Ahmed", Rows(page, "gvEmployees"))
-        page = B.Submit(page, "btnSearch", Fields("SearchBy", "rbName", "txtSearch", "Ahm%"))
+        page = B.Submit(page, "btnSearch", "SearchBy", "rbName", "txtSearch", "Ahm%")
         Assert.Equal({"|Emp_id|Name_a|Name_e", "Select|201.0000|أحمد|Ahmed"}, Rows(page, "gvEmployees"))
-        page = PostBack(B, page, "gvEmployees", "Select$0")
+        page = B.PostBack(page, "gvEmployees", "Select$0")
         Assert.Equal("201", page.Value("txtBadgeID"))
-        Assert.Equal("الإدارة العامة", Selected(page, "dlDepartment"))
-        page = B.Submit(page, "btnUpdate", Fields("txtEmpNameE", "Ahmad"))
+        Assert.Equal("الإدارة العامة", page.Selected("dlDepartment"))
+        page = B.Submit(page, "btnUpdate", "txtEmpNameE", "Ahmad")
         Assert.Contains("Select|201.0000|أحمد|Ahmad", Rows(page, "gvEmployees"))
-        page = B.Submit(PostBack(B, page, "gvEmployees", "Select$" & RowIndex(page, "gvEmployees", "201.0000")), "btnDelete", Nothing)
+        page = B.Submit(B.PostBack(page, "gvEmployees", "Select$" & RowIndex(page, "gvEmployees", "201.0000")), "btnDelete")
         Assert.Equal(-1, RowIndex(Open("SetupForms/Employees"), "gvEmployees", "201.0000"))
     End Sub
 
     <Fact>
     Public Sub ASchedulesDayTimesAreSavedRepeatedAndTotalled()
         Dim page As Page = B.Submit(Open("SetupForms/DurationGroups"), "btnNew",
-                                    Fields("txtDur_id", "", "txtNameA", "مسائي", "txtNameE", "Evening", "dlShifttype", "1", "txtstDate", "01/01/2026", "txtenddate", "31/12/2026"))
+                                    "txtDur_id", "", "txtNameA", "مسائي", "txtNameE", "Evening", "dlShifttype", "1", "txtstDate", "01/01/2026", "txtenddate", "31/12/2026")
         Dim row As String = Rows(page, "gvDurGroups").Single(Function(r) r.Contains("|Evening|"))
         Assert.EndsWith("|Evening|Fixed shift|00:00|01-01-2026|31-12-2026", row)
         Dim id As String = row.Split("|"c)(1)
-        page = B.Submit(PostBack(B, page, "gvDurGroups", "Select$" & RowIndex(page, "gvDurGroups", id)), "btnDurDetails", Nothing)
+        page = B.Submit(B.PostBack(page, "gvDurGroups", "Select$" & RowIndex(page, "gvDurGroups", id)), "btnDurDetails")
         Assert.EndsWith("/Main/SetupForms/Schedules.aspx", page.Url.AbsolutePath)
-        page = B.Submit(page, "Button8", Fields("txtIN_1", "16:00", "txtOut_1", "18:00", "txtLate_1", "10"))
-        page = B.Submit(page, "btnRepeat", Nothing)
-        page = B.Submit(page, "btnSun", Nothing)
+        page = B.Submit(page, "Button8", "txtIN_1", "16:00", "txtOut_1", "18:00", "txtLate_1", "10")
+        page = B.Submit(page, "btnRepeat")
+        page = B.Submit(page, "btnSun")
         Assert.Equal({"16:00", "18:00", "10"}, {page.Value("txtIN_1"), page.Value("txtOut_1"), page.Value("txtLate_1")})
-        page = B.Submit(page, "btnDurrations", Nothing)
+        page = B.Submit(page, "btnDurrations")
         ' Seven days of two hours.
         Assert.Contains("Select|" & id & "|مسائي|Evening|Fixed shift|14:00|01-01-2026|31-12-2026", Rows(page, "gvDurGroups"))
-        page = B.Submit(PostBack(B, page, "gvDurGroups", "Select$" & RowIndex(page, "gvDurGroups", id)), "btnUpdate", Fields("txtNameE", "Late shift"))
+        page = B.Submit(B.PostBack(page, "gvDurGroups", "Select$" & RowIndex(page, "gvDurGroups", id)), "btnUpdate", "txtNameE", "Late shift")
         Assert.Contains("|Late shift|", Rows(page, "gvDurGroups").Single(Function(r) r.StartsWith("Select|" & id & "|")))
-        page = B.Submit(page, "btnDel", Nothing)
+        page = B.Submit(page, "btnDel")
         Assert.Equal(-1, RowIndex(page, "gvDurGroups", id))
     End Sub
 
@@ -142,15 +147,15 @@ Public Class SetupPagesTests
         Site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Shift_Type, Start_Date, End_Date) VALUES (@p0, @p1, @p2, 1, 20260101, 20261231)", 61, "ليلي", "Night")
         Site.Exec("INSERT INTO Employees (Emp_id, Firm_id, Dur_id, Name_a, Name_e) VALUES (@p0, 1, 0, @p1, @p2)", 601, "سالم", "Salem")
         Dim page As Page = Open("SetupForms/DurationGroups")
-        page = B.Submit(PostBack(B, page, "gvDurGroups", "Select$" & RowIndex(page, "gvDurGroups", "61")), "btnDurDetails0", Nothing)
+        page = B.Submit(B.PostBack(page, "gvDurGroups", "Select$" & RowIndex(page, "gvDurGroups", "61")), "btnDurDetails0")
         Assert.EndsWith("/Main/SetupForms/Dur_Emp_List.aspx", page.Url.AbsolutePath)
-        page = PostBack(B, page, "TreeView1", Node(page, "Head office"))
-        page = B.Submit(PostBack(B, page, "gvEmployees", "Select$" & RowIndex(page, "gvEmployees", "601")), "btn_Add", Nothing)
+        page = B.PostBack(page, "TreeView1", Node(page, "Head office"))
+        page = B.Submit(B.PostBack(page, "gvEmployees", "Select$" & RowIndex(page, "gvEmployees", "601")), "btn_Add")
         Assert.Equal({"Edit|Delete|601|سالم|Salem|61|01/01/2026|31/12/2026"}, Rows(page, "gvTransList").Skip(1).Select(Function(r) r.Replace("تعديل / ", "").Replace("حذف / ", "")))
-        page = PostBack(B, page, "gvTransList", "Edit$0")
-        page = PostBack(B, page, "gvTransList", "Update$0", Fields("gvTransList$ctl02$TxtEnd_Date_", "30/06/2026"))
+        page = B.PostBack(page, "gvTransList", "Edit$0")
+        page = B.PostBack(page, "gvTransList", "Update$0", "gvTransList$ctl02$TxtEnd_Date_", "30/06/2026")
         Assert.EndsWith("|601|سالم|Salem|61|01/01/2026|30/06/2026", Rows(page, "gvTransList")(1))
-        page = PostBack(B, page, "gvTransList", "Delete$0")
+        page = B.PostBack(page, "gvTransList", "Delete$0")
         Assert.Empty(Rows(page, "gvTransList"))
     End Sub
 
@@ -159,11 +164,11 @@ Public Class SetupPagesTests
         Site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Shift_Type) VALUES (@p0, @p1, @p2, 1)", 62, "مرن", "Flexible")
         Site.Exec("INSERT INTO Employees (Emp_id, Firm_id, Dur_id, Name_a, Name_e, Badge) VALUES (@p0, 1, 0, @p1, @p2, @p3)", 602, "خالد", "Khaled", "602")
         Dim page As Page = Open("SetupForms/Emp_No_Dur")
-        page = PostBack(B, page, "gvEmployees", "Select$" & RowIndex(page, "gvEmployees", "602.0000"))
+        page = B.PostBack(page, "gvEmployees", "Select$" & RowIndex(page, "gvEmployees", "602.0000"))
         Assert.Equal({"602.0000", "602", "Khaled"}, {page.Value("txtEmpID"), page.Value("txtBadgeID"), page.Value("txtEmpNameE")})
-        page = B.Submit(page, "btnSave", Fields("dlSchedule", "62"))
+        page = B.Submit(page, "btnSave", "dlSchedule", "62")
         Assert.Equal(-1, RowIndex(page, "gvEmployees", "602.0000"))
-        Assert.Equal("مرن", Selected(PostBack(B, Open("SetupForms/Employees"), "gvEmployees", "Select$" & RowIndex(Open("SetupForms/Employees"), "gvEmployees", "602.0000")), "dlSchedule"))
+        Assert.Equal("مرن", B.PostBack(Open("SetupForms/Employees"), "gvEmployees", "Select$" & RowIndex(Open("SetupForms/Employees"), "gvEmployees", "602.0000")).Selected("dlSchedule"))
     End Sub
 
     <Fact>
@@ -171,10 +176,10 @@ Public Class SetupPagesTests
         Site.Exec("INSERT INTO Table_02 (Group_id, Name_a, Name_e) VALUES (@p0, @p1, @p2)", 63, "الحراسة", "Guards")
         Site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Shift_Type) VALUES (@p0, @p1, @p2, 1)", 63, "حراسة", "Guard shift")
         Site.Exec("INSERT INTO Employees (Emp_id, Firm_id, Dur_id, Group_id, Name_a, Name_e) VALUES (@p0, 1, 0, 63, @p1, @p2)", 603, "ماجد", "Majed")
-        Dim page As Page = B.Submit(Open("SetupForms/Dur_Change"), "Button1", Fields("ddlEmpGroup", "63", "ddlScheduleGroup", "63"))
+        Dim page As Page = B.Submit(Open("SetupForms/Dur_Change"), "Button1", "ddlEmpGroup", "63", "ddlScheduleGroup", "63")
         Assert.EndsWith("/Main/SetupForms/Dur_Change.aspx", page.Url.AbsolutePath)
         Dim employees As Page = Open("SetupForms/Employees")
-        Assert.Equal("حراسة", Selected(PostBack(B, employees, "gvEmployees", "Select$" & RowIndex(employees, "gvEmployees", "603.0000")), "dlSchedule"))
+        Assert.Equal("حراسة", B.PostBack(employees, "gvEmployees", "Select$" & RowIndex(employees, "gvEmployees", "603.0000")).Selected("dlSchedule"))
     End Sub
 
     <Fact>
@@ -185,36 +190,36 @@ Public Class SetupPagesTests
         Dim page As Page = Open("SetupForms/Emp_Durations")
         Assert.Equal(Date.Today.ToString("dd/MM/yyyy"), page.Value("txtDate"))
         Assert.Contains(today & "|فهد|Fahd|604|08:00|00:15|01:30|checked", Rows(page, "gvTransList"))
-        page = B.Submit(page, "btn_Prev", Nothing)
+        page = B.Submit(page, "btn_Prev")
         Assert.Equal(Date.Today.AddDays(-1).ToString("dd/MM/yyyy"), page.Value("txtDate"))
         Assert.DoesNotContain(Rows(page, "gvTransList"), Function(r) r.Contains("|Fahd|"))
-        page = B.Submit(page, "btn_Next", Nothing)
+        page = B.Submit(page, "btn_Next")
         Assert.Contains(today & "|فهد|Fahd|604|08:00|00:15|01:30|checked", Rows(page, "gvTransList"))
     End Sub
 
     <Fact>
     Public Sub ClockSetupAddsATcpClockReadsItsSettingsBackEditsAndDeletesIt()
-        Dim page As Page = PostBack(B, Open("SetupForms/Setup_Clock"), "ddlConnType", "", Fields("ddlConnType", "TCP/IP"))
+        Dim page As Page = B.PostBack(Open("SetupForms/Setup_Clock"), "ddlConnType", "", "ddlConnType", "TCP/IP")
         Assert.Contains("txtTCPIPAddress", page.Html)
         Assert.DoesNotContain("txtSerialCOM", page.Html)
-        page = B.Submit(page, "btnAdd", Fields("txtClockID", "7", "txtTerminalID", "T7", "txtClockname", "Gate", "ddlClocktype", "6",
-                                               "txtTCPIPAddress", "192.168.1.20", "txtTCPPort", "4370"))
-        page = PostBack(B, Open("SetupForms/Setup_Clock"), "gvClocks", "Select$" & RowIndex(page, "gvClocks", "7"))
+        page = B.Submit(page, "btnAdd", "txtClockID", "7", "txtTerminalID", "T7", "txtClockname", "Gate", "ddlClocktype", "6",
+                                               "txtTCPIPAddress", "192.168.1.20", "txtTCPPort", "4370")
+        page = B.PostBack(Open("SetupForms/Setup_Clock"), "gvClocks", "Select$" & RowIndex(page, "gvClocks", "7"))
         Assert.Equal({"T7", "Gate", "ZKTeco", "TCP/IP", "192.168.1.20", "4370"},
-                     {page.Value("txtTerminalID"), page.Value("txtClockname"), Selected(page, "ddlClocktype"), Selected(page, "ddlConnType"), page.Value("txtTCPIPAddress"), page.Value("txtTCPPort")})
-        page = B.Submit(page, "btnUpdate", Fields("txtClockname", "Main gate"))
+                     {page.Value("txtTerminalID"), page.Value("txtClockname"), page.Selected("ddlClocktype"), page.Selected("ddlConnType"), page.Value("txtTCPIPAddress"), page.Value("txtTCPPort")})
+        page = B.Submit(page, "btnUpdate", "txtClockname", "Main gate")
         Assert.Contains("Select|7|Main gate", Rows(page, "gvClocks"))
-        page = B.Submit(PostBack(B, page, "gvClocks", "Select$" & RowIndex(page, "gvClocks", "7")), "btnDelete", Nothing)
+        page = B.Submit(B.PostBack(page, "gvClocks", "Select$" & RowIndex(page, "gvClocks", "7")), "btnDelete")
         Assert.Equal(-1, RowIndex(Open("SetupForms/Setup_Clock"), "gvClocks", "7"))
     End Sub
 
     <Fact>
     Public Sub ProgramOptionsAreSavedAndShownAgain()
         Dim page As Page = Open("SetupForms/RecordOptions_Edit")
-        page = B.Submit(page, "btnOk", Fields("txtFirmName", "ObneDex Trading", "txtPhone", "0114567890"))
+        page = B.Submit(page, "btnOk", "txtFirmName", "ObneDex Trading", "txtPhone", "0114567890")
         page = Open("SetupForms/RecordOptions_Edit")
         Assert.Equal({"ObneDex Trading", "0114567890"}, {page.Value("txtFirmName"), page.Value("txtPhone")})
-        page = PostBack(B, page, "Menu1", "4")
+        page = B.PostBack(page, "Menu1", "4")
         Assert.Contains("txtHost", page.Html)
         Assert.DoesNotContain("txtFirmName", page.Html)
     End Sub
@@ -223,24 +228,24 @@ Public Class SetupPagesTests
     Public Sub InitializingDeletesTheTickedData()
         Site.Exec("INSERT INTO Clocks (Clock_ID, Clock_Name, Clock_Type, Connection_Type, Autopoll) VALUES (@p0, @p1, 1, 0, 0)", 9, "Old clock")
         Assert.NotEqual(-1, RowIndex(Open("SetupForms/Setup_Clock"), "gvClocks", "Old clock"))
-        B.Submit(Open("SetupForms/Init_settings"), "Button1", Fields("CheckBox1", "on"))
+        B.Submit(Open("SetupForms/Init_settings"), "Button1", "CheckBox1", "on")
         Assert.Empty(Rows(Open("SetupForms/Setup_Clock"), "gvClocks"))
     End Sub
 
     <Fact>
     Public Sub AUserWithoutTheRightToOpenAScreenIsSentHome()
         Dim page As Page = Open("SecForm/Group_User_Details")
-        page = B.Submit(PostBack(B, page, "TreeView1", Node(page, "admin")), "btnAddUser", Nothing)
-        page = B.Submit(page, "btnSave", Fields("xUser_name", "clerk", "xUser_pass", "456", "xpass", "456"))
+        page = B.Submit(B.PostBack(page, "TreeView1", Node(page, "admin")), "btnAddUser")
+        page = B.Submit(page, "btnSave", "xUser_name", "clerk", "xUser_pass", "456", "xpass", "456")
         page = Open("SecForm/Group_User_Details")
         Dim clerk As String = Node(page, "clerk")
         Assert.Matches("^sel\|0_\d+$", clerk)
-        page = PostBack(B, PostBack(B, page, "TreeView1", clerk), "TreeView1", clerk)
+        page = B.PostBack(B.PostBack(page, "TreeView1", clerk), "TreeView1", clerk)
         Assert.Equal("clerk", page.Value("xUser_name"))
         Dim row As Integer = RowIndex(page, "gvTransList", "Group_Sec")
-        page = PostBack(B, page, "gvTransList", "Edit$" & row)
+        page = B.PostBack(page, "gvTransList", "Edit$" & row)
         Uncheck(page, "$cb_CanOperate")
-        page = PostBack(B, page, "gvTransList", "Update$" & row)
+        page = B.PostBack(page, "gvTransList", "Update$" & row)
         Assert.Contains("Group_Sec", Rows(page, "gvTransList")(row + 1))
 
         Dim c As New Browser(Site)
@@ -253,8 +258,8 @@ Public Class SetupPagesTests
 
     <Fact>
     Public Sub AnEmptyUserNameIsRefusedWithThePagesMessage()
-        Dim page As Page = B.Submit(Open("SecForm/Group_User_Details"), "btnAddGroup", Nothing)
-        page = B.Submit(page, "btnSave", Fields("xUser_name", "", "xUser_pass", "x", "xpass", "x"))
+        Dim page As Page = B.Submit(Open("SecForm/Group_User_Details"), "btnAddGroup")
+        page = B.Submit(page, "btnSave", "xUser_name", "", "xUser_pass", "x", "xpass", "x")
         Assert.Equal("الاسم مطلوب / The name is required", page.Text("RequiredFieldValidator1"))
         Assert.Null(page.Text("RequiredFieldValidator4"))
     End Sub

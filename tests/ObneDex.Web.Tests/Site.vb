@@ -1,4 +1,5 @@
 Imports System.Collections.Generic
+Imports System.Data.SqlClient
 Imports System.Diagnostics
 Imports System.IO
 Imports System.Net
@@ -60,15 +61,55 @@ Public Class Site
                 Thread.Sleep(1000)
             Loop
             SetupLogin = b.LogIn("setup", "admin")
-            WizardStep1 = b.Submit(SetupLogin, "StartNextButton", New Dictionary(Of String, String) From {
-                {"Wizard1$txtServer", SqlServer}, {"Wizard1$txtDBName", "Intime"},
-                {"Wizard1$ddlAuthenticationMode", "0"}, {"Wizard1$txtUserID", "sa"}, {"Wizard1$txtPassword", "Standin.1"}})
-            WizardFinish = b.Submit(WizardStep1, "FinishButton", Nothing)
+            WizardStep1 = b.Submit(SetupLogin, "StartNextButton", "Wizard1$txtServer", SqlServer, "Wizard1$txtDBName", "Intime",
+                                   "Wizard1$ddlAuthenticationMode", "0", "Wizard1$txtUserID", "sa", "Wizard1$txtPassword", "Standin.1")
+            WizardFinish = b.Submit(WizardStep1, "FinishButton")
         Catch
             Dispose()
             Throw
         End Try
     End Sub
+
+    ''' <summary>A browser session of the wizard's admin, logged in.</summary>
+    Public Function Admin() As Browser
+        Dim b As New Browser(Me)
+        b.LogIn("admin", "123")
+        Return b
+    End Function
+
+    ''' <summary>Runs a statement on the site's database, its values as @p0, @p1, ...</summary>
+    Public Sub Exec(sql As String, ParamArray values As Object())
+        Using conn As New SqlConnection(DbConnection), cmd As SqlCommand = Command(sql, conn, values)
+            conn.Open()
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+
+    ''' <summary>The rows of a query (its values as @p0, @p1, ...), fields joined by spaces and rows by |.</summary>
+    Public Function Rows(sql As String, ParamArray values As Object()) As String
+        Dim result As New List(Of String)
+        Using conn As New SqlConnection(DbConnection), cmd As SqlCommand = Command(sql, conn, values)
+            conn.Open()
+            Using r As SqlDataReader = cmd.ExecuteReader()
+                While r.Read()
+                    Dim fields(r.FieldCount - 1) As String
+                    For i As Integer = 0 To r.FieldCount - 1
+                        fields(i) = Convert.ToString(r(i), Globalization.CultureInfo.InvariantCulture)
+                    Next
+                    result.Add(String.Join(" ", fields))
+                End While
+            End Using
+        End Using
+        Return String.Join("|", result)
+    End Function
+
+    Private Shared Function Command(sql As String, conn As SqlConnection, values As Object()) As SqlCommand
+        Dim cmd As New SqlCommand(sql, conn)
+        For i As Integer = 0 To values.Length - 1
+            cmd.Parameters.AddWithValue("@p" & i, values(i))
+        Next
+        Return cmd
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
@@ -115,12 +156,29 @@ Public Class Page
         Return WebUtility.HtmlDecode(Attr(Regex.Match(Html, "<input[^>]*name=""" & Regex.Escape(name) & """[^>]*>").Value, "value"))
     End Function
 
+    ''' <summary>The value of the option of the list that shows text.</summary>
+    Public Function OptionValue(list As String, text As String) As String
+        Return WebUtility.HtmlDecode(Regex.Match(Options(list), "<option[^>]*value=""([^""]*)""[^>]*>" & Regex.Escape(text) & "<").Groups(1).Value)
+    End Function
+
+    ''' <summary>The text of the list's selected option.</summary>
+    Public Function Selected(list As String) As String
+        Return WebUtility.HtmlDecode(Regex.Match(Options(list), "<option[^>]*selected[^>]*>([^<]*)<").Groups(1).Value)
+    End Function
+
+    Private Function Options(list As String) As String
+        Return Regex.Match(Html, "<select[^>]*name=""" & Regex.Escape(list) & """.*?</select>", RegexOptions.Singleline).Value
+    End Function
+
     Friend Shared Function Attr(tag As String, name As String) As String
         Return Regex.Match(tag, "\s" & name & "=""([^""]*)""").Groups(1).Value
     End Function
 End Class
 
-''' <summary>One browser session (its own cookies) that fills in and posts the pages' forms.</summary>
+''' <summary>
+''' One browser session (its own cookies): opens pages and posts their forms back as a button, a link, a grid
+''' command or an auto-postback control does, optionally with a file.
+''' </summary>
 Public Class Browser
     Private ReadOnly Client As HttpClient
     Private ReadOnly Base As Uri
@@ -135,68 +193,74 @@ Public Class Browser
     End Function
 
     Public Function LogIn(user As String, password As String) As Page
-        Return Submit(Open("FormLogin.aspx"), "btnSinIn", New Dictionary(Of String, String) From {{"txtUserName", user}, {"txtUserPassword", password}})
+        Return Submit(Open("FormLogin.aspx"), "btnSinIn", "txtUserName", user, "txtUserPassword", password)
     End Function
 
-    ''' <summary>Posts the page's form as the button whose name ends with button does, with fields changed.</summary>
-    Public Function Submit(page As Page, button As String, fields As Dictionary(Of String, String)) As Page
-        Dim form As Dictionary(Of String, String) = Inputs(page)
-        For Each m As Match In Regex.Matches(page.Html, "<input[^>]*type=""submit""[^>]*>")
-            Dim name As String = Page.Attr(m.Value, "name")
-            If name.EndsWith(button) Then form(name) = Page.Attr(m.Value, "value")
+    ''' <summary>Posts the form as the submit button whose name ends with button does, with fields (name, value, ...) changed.</summary>
+    Public Function Submit(page As Page, button As String, ParamArray fields As String()) As Page
+        Return Post(page, Form(page, fields, SubmitButton(page, button)), Nothing)
+    End Function
+
+    ''' <summary>Posts the form back as __doPostBack(target, argument) does: a link, a grid command, an auto-postback control.</summary>
+    Public Function PostBack(page As Page, target As String, argument As String, ParamArray fields As String()) As Page
+        Return Post(page, Form(page, fields, "__EVENTTARGET", target, "__EVENTARGUMENT", argument), Nothing)
+    End Function
+
+    ''' <summary>Posts the form as button does, with a file chosen in the file box fileBox.</summary>
+    Public Function Upload(page As Page, button As String, fileBox As String, fileName As String, content As String, ParamArray fields As String()) As Page
+        Dim body As New MultipartFormDataContent()
+        For Each f As KeyValuePair(Of String, String) In Form(page, fields, SubmitButton(page, button))
+            body.Add(New StringContent(f.Value), f.Key)
         Next
-        Return Post(page, form, fields)
+        body.Add(New ByteArrayContent(Text.Encoding.ASCII.GetBytes(content)), fileBox, fileName)
+        Return Post(page, Nothing, body)
     End Function
 
-    ''' <summary>Posts the page back as a click on the link button whose name ends with button does.</summary>
-    Public Function Click(page As Page, button As String) As Page
-        Dim target As Match = Regex.Match(page.Html, "__doPostBack\(&#39;([^&]*" & Regex.Escape(button) & ")&#39;")
-        Dim form As Dictionary(Of String, String) = Inputs(page)
-        form("__EVENTTARGET") = target.Groups(1).Value
-        form("__EVENTARGUMENT") = ""
-        Return Post(page, form, Nothing)
-    End Function
-
-    Private Function Post(page As Page, form As Dictionary(Of String, String), fields As Dictionary(Of String, String)) As Page
-        If fields IsNot Nothing Then
-            For Each f As KeyValuePair(Of String, String) In fields
-                form(f.Key) = f.Value
-            Next
-        End If
-        Dim action As String = WebUtility.HtmlDecode(Page.Attr(Regex.Match(page.Html, "<form[^>]*>").Value, "action"))
-        Return Read(Client.PostAsync(New Uri(page.Url, action), New FormUrlEncodedContent(form)).Result)
-    End Function
-
-    ''' <summary>The values a browser sends for the form: hidden and text inputs, checked boxes, selected options.</summary>
-    Private Shared Function Inputs(page As Page) As Dictionary(Of String, String)
-        Dim form As New Dictionary(Of String, String)
+    ''' <summary>What a browser sends for the form (hidden and text inputs, checked boxes, selected options), then the changes.</summary>
+    Private Shared Function Form(page As Page, fields As String(), ParamArray more As String()) As Dictionary(Of String, String)
+        Dim values As New Dictionary(Of String, String)
         For Each m As Match In Regex.Matches(page.Html, "<input[^>]*>")
             Dim type As String = Page.Attr(m.Value, "type")
-            If type = "submit" OrElse type = "image" OrElse ((type = "checkbox" OrElse type = "radio") AndAlso Not m.Value.Contains("checked")) Then Continue For
-            If Page.Attr(m.Value, "name") <> "" Then form(Page.Attr(m.Value, "name")) = WebUtility.HtmlDecode(Page.Attr(m.Value, "value"))
+            If type = "submit" OrElse type = "image" OrElse type = "file" OrElse m.Value.Contains("disabled") OrElse ((type = "checkbox" OrElse type = "radio") AndAlso Not m.Value.Contains("checked")) Then Continue For
+            If Page.Attr(m.Value, "name") <> "" Then values(Page.Attr(m.Value, "name")) = If(type = "checkbox", "on", WebUtility.HtmlDecode(Page.Attr(m.Value, "value")))
         Next
         For Each m As Match In Regex.Matches(page.Html, "<select[^>]*>.*?</select>", RegexOptions.Singleline)
             Dim selected As Match = Regex.Match(m.Value, "<option[^>]*selected[^>]*>")
-            If selected.Success Then form(Page.Attr(m.Value, "name")) = WebUtility.HtmlDecode(Page.Attr(selected.Value, "value"))
+            If selected.Success Then values(Page.Attr(m.Value, "name")) = WebUtility.HtmlDecode(Page.Attr(selected.Value, "value"))
         Next
-        Return form
+        For Each list As String() In {fields, more}
+            For i As Integer = 0 To list.Length - 2 Step 2
+                values(list(i)) = list(i + 1)
+            Next
+        Next
+        Return values
+    End Function
+
+    ''' <summary>The name and value the submit button whose name ends with button sends.</summary>
+    Private Shared Function SubmitButton(page As Page, button As String) As String()
+        For Each m As Match In Regex.Matches(page.Html, "<input[^>]*type=""submit""[^>]*>")
+            If Page.Attr(m.Value, "name").EndsWith(button) Then Return {Page.Attr(m.Value, "name"), WebUtility.HtmlDecode(Page.Attr(m.Value, "value"))}
+        Next
+        Throw New ArgumentException("no button " & button & " on " & page.Url.ToString())
+    End Function
+
+    Private Function Post(page As Page, form As Dictionary(Of String, String), body As HttpContent) As Page
+        Dim action As String = WebUtility.HtmlDecode(Page.Attr(Regex.Match(page.Html, "<form[^>]*>").Value, "action"))
+        Return Read(Client.PostAsync(New Uri(page.Url, action), If(body, New FormUrlEncodedContent(form))).Result)
     End Function
 
     Private Function Read(response As HttpResponseMessage) As Page
-        Dim page As New Page With {.Url = response.RequestMessage.RequestUri, .Html = response.Content.ReadAsStringAsync().Result}
+        Dim html As String = response.Content.ReadAsStringAsync().Result
         ' Mono's host now and then fails a plain GET (often the one that follows a redirect) with a
         ' ThreadAbort left over from an earlier Response.Redirect on its thread: a browser's reload.
-        If response.RequestMessage.Method = HttpMethod.Get AndAlso page.Html.Contains("Unable to reset abort") Then
-            Return Read2(Client.GetAsync(page.Url).Result)
+        If response.RequestMessage.Method = HttpMethod.Get AndAlso html.Contains("Unable to reset abort") Then
+            response = Client.GetAsync(response.RequestMessage.RequestUri).Result
+            html = response.Content.ReadAsStringAsync().Result
         End If
-        Return Read2(response, page)
-    End Function
-
-    Private Shared Function Read2(response As HttpResponseMessage, Optional page As Page = Nothing) As Page
-        If page Is Nothing Then page = New Page With {.Url = response.RequestMessage.RequestUri, .Html = response.Content.ReadAsStringAsync().Result}
+        Dim page As New Page With {.Url = response.RequestMessage.RequestUri, .Html = html}
         ' The error page's exception, not only its status, tells what broke.
         If Not response.IsSuccessStatusCode Then Throw New HttpRequestException(CInt(response.StatusCode) & " " & page.Url.AbsolutePath & ": " &
-            WebUtility.HtmlDecode(Regex.Match(page.Html, "<!--\s*(.{1,1500})", RegexOptions.Singleline).Groups(1).Value))
+            WebUtility.HtmlDecode(Regex.Match(html, "<!--\s*(.{1,1500})", RegexOptions.Singleline).Groups(1).Value))
         Return page
     End Function
 End Class

@@ -1,5 +1,4 @@
 Imports System.Collections.Generic
-Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Text.RegularExpressions
 Imports Xunit
@@ -27,12 +26,9 @@ Public Class WebTests
         Assert.Contains("alert('SQL Script Execute Successfully..')", Site.WizardStep1.Html)
         Assert.Contains("Wizard1$txtUserName", Site.WizardStep1.Html)
         Assert.EndsWith("/Default.aspx", Site.WizardFinish.Url.AbsolutePath)
-        Using conn As New SqlConnection(Site.DbConnection)
-            conn.Open()
-            Assert.Equal("0 Administrators الإدارة|1 admin", Rows(conn, "SELECT Parent_id, User_name FROM secUsers ORDER BY User_id"))
-            Assert.Equal("1 Fixed shift|2 Open shift", Rows(conn, "SELECT Item_id, Name_e FROM Lists WHERE List_id = 7 ORDER BY Item_id"))
-            Assert.Equal("9", Rows(conn, "SELECT COUNT(*) FROM Clock_Types"))
-        End Using
+        Assert.Equal("0 Administrators الإدارة|1 admin", Site.Rows("SELECT Parent_id, User_name FROM secUsers ORDER BY User_id"))
+        Assert.Equal("1 Fixed shift|2 Open shift", Site.Rows("SELECT Item_id, Name_e FROM Lists WHERE List_id = 7 ORDER BY Item_id"))
+        Assert.Equal("9", Site.Rows("SELECT COUNT(*) FROM Clock_Types"))
     End Sub
 
     <Fact>
@@ -46,7 +42,7 @@ Public Class WebTests
     Public Sub RegistrationRefusesATypedKey()
         Dim b As New Browser(Site)
         Dim reg As Page = b.LogIn("admin", "123")
-        Dim page As Page = b.Submit(reg, "btnOk", New Dictionary(Of String, String) From {{"F2", "Owner"}, {"F3", "1234-5678-9ABC"}})
+        Dim page As Page = b.Submit(reg, "btnOk", "F2", "Owner", "F3", "1234-5678-9ABC")
         Assert.EndsWith("/Main/SecForm/App_Reg.aspx", page.Url.AbsolutePath)
         Assert.Equal(" Error register", page.Text("Label22"))
     End Sub
@@ -60,9 +56,7 @@ Public Class WebTests
 
     <Fact>
     Public Sub TheHomePageMenuLinksThePages()
-        Dim b As New Browser(Site)
-        b.LogIn("admin", "123")
-        Dim home As Page = b.Open("Default.aspx")
+        Dim home As Page = Site.Admin().Open("Default.aspx")
         Assert.Equal("User Name : admin", home.Text("Master1_LblUserName"))
         Dim links As New HashSet(Of String)
         For Each m As Match In Regex.Matches(home.Html, "href=""([^""#:]*\.aspx)""")
@@ -81,10 +75,9 @@ Public Class WebTests
         ' The choice is kept in the ini for the user, whom the other tests share.
         Dim ini As Byte() = File.ReadAllBytes(Site.IniPath)
         Try
-            Dim b As New Browser(Site)
-            b.LogIn("admin", "123")
-            Dim arabic As Page = b.Click(b.Open("Default.aspx"), "LanguageArabic")
-            Dim english As Page = b.Click(arabic, "LanguageEnglish")
+            Dim b As Browser = Site.Admin()
+            Dim arabic As Page = b.PostBack(b.Open("Default.aspx"), "Master1$LanguageArabic", "")
+            Dim english As Page = b.PostBack(arabic, "Master1$LanguageEnglish", "")
             Assert.EndsWith("/Default.aspx", arabic.Url.AbsolutePath)
             Assert.Equal("المستخدم : admin", arabic.Text("Master1_LblUserName"))
             Assert.Equal("User Name : admin", english.Text("Master1_LblUserName"))
@@ -92,18 +85,4 @@ Public Class WebTests
             File.WriteAllBytes(Site.IniPath, ini)
         End Try
     End Sub
-
-    Private Shared Function Rows(conn As SqlConnection, sql As String) As String
-        Dim lines As New List(Of String)
-        Using cmd As New SqlCommand(sql, conn), r As SqlDataReader = cmd.ExecuteReader()
-            While r.Read()
-                Dim cells As New List(Of String)
-                For i As Integer = 0 To r.FieldCount - 1
-                    cells.Add(Convert.ToString(r(i)))
-                Next
-                lines.Add(String.Join(" ", cells))
-            End While
-        End Using
-        Return String.Join("|", lines)
-    End Function
 End Class

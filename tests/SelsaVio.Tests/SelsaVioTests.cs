@@ -1,5 +1,4 @@
 using System;
-using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
@@ -234,31 +233,6 @@ namespace SelsaVio.Tests
             {
                 Directory.Delete(capture, true);
             }
-        }
-    }
-
-    /// <summary>Closes every message box the program opens, keeping its text.</summary>
-    sealed class MessageBoxes : IDisposable
-    {
-        public readonly List<string> Texts = new List<string>();
-        readonly Timer timer = new Timer { Interval = 50 };
-
-        public MessageBoxes()
-        {
-            timer.Tick += (s, e) =>
-            {
-                foreach (Form box in Application.OpenForms.Cast<Form>().Where(b => b.GetType().Name == "MessageBoxForm").ToList())
-                {
-                    Texts.Add((string)box.GetType().GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(box));
-                    box.Close();
-                }
-            };
-            timer.Start();
-        }
-
-        public void Dispose()
-        {
-            timer.Dispose();
         }
     }
 }

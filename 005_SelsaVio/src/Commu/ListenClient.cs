@@ -429,8 +429,6 @@ namespace SelsaVio.Commu
                 Dictionary<string, string> v = Pairs(line, '&');
                 int id = CommonClass.T11.AsIntegerF(v["ID"]);
                 DeviceCmdModel cmd = DeviceCmdDal.Get(db).Find(c => c.ID == id);
-                if (cmd == null)
-                    throw new KeyNotFoundException("no command " + v["ID"]);
                 cmd.ResponseTime = DateTime.Now;
                 cmd.ReturnValue = Val(v, "Return");
                 DeviceCmdDal.Update(db, cmd);

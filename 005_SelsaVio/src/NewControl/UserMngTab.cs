@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
-using System.Linq;
 using System.Windows.Forms;
 using Dal;
 using Model;
@@ -102,37 +101,25 @@ namespace SelsaVio.NewControl
             {
                 string db = CommonClass.GetlistDatabaseName(cmb_DBID);
                 List<UserInfoModel> users = UserInfoDal.Get(db);
-                Dictionary<string, int> fp9 = CountByPin(FPVer9Dal.Get(db).Select(t => t.PIN));
-                Dictionary<string, int> fp10 = CountByPin(FPVer10Dal.Get(db).Select(t => t.PIN));
-                Dictionary<string, int> face = CountByPin(FaceDal.Get(db).Select(t => t.PIN));
-                Dictionary<string, int> bio = CountByPin(BioDataDal.Get(db).Select(t => t.PIN));
                 lvUserInfo.Items.Clear();
                 foreach (UserInfoModel user in users)
                 {
                     lstUserInfoAdd(user);
-                    ListViewItem item = lvUserInfo.Items[lvUserInfo.Items.Count - 1];
-                    item.SubItems[colFP9Count].Text = Count(fp9, user.PIN);
-                    item.SubItems[colFP10Count].Text = Count(fp10, user.PIN);
-                    item.SubItems[colFaceCount].Text = Count(face, user.PIN);
-                    item.SubItems[colBioDataCount].Text = Count(bio, user.PIN);
                     Application.DoEvents();
                 }
+                foreach (FPVer9Model fp in FPVer9Dal.Get(db))
+                    AddToUserCount(fp.PIN, colFP9Count);
+                foreach (FPVer10Model fp in FPVer10Dal.Get(db))
+                    AddToUserCount(fp.PIN, colFP10Count);
+                foreach (FaceModel face in FaceDal.Get(db))
+                    AddToUserCount(face.PIN, colFaceCount);
+                foreach (BioData bio in BioDataDal.Get(db))
+                    AddToUserCount(bio.PIN, colBioDataCount);
             }
             catch (Exception ex)
             {
                 MessageBox.Show("Load user info error:" + ex.ToString());
             }
-        }
-
-        private static Dictionary<string, int> CountByPin(IEnumerable<string> pins)
-        {
-            return pins.GroupBy(p => p ?? "").ToDictionary(g => g.Key, g => g.Count());
-        }
-
-        private static string Count(Dictionary<string, int> counts, string pin)
-        {
-            int n;
-            return counts.TryGetValue(pin ?? "", out n) ? n.ToString() : "0";
         }
 
         private void btnClearUser_Click(object sender, EventArgs e)

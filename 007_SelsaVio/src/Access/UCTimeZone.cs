@@ -417,7 +417,7 @@ namespace Access
         }
 
         /// <summary>
-        /// Checks one start/end pair and returns true only when both parse as H:M, hours are 0–23,
+        /// Checks one start/end pair and returns true only when both parse as H:M, times are at most 24:00,
         /// minutes are 0–59 and start is before end. Any out-of-range part shows its own message
         /// box before returning false. Example: "08:30","17:00" gives true; "17:00","08:30" gives
         /// false.
