@@ -12,7 +12,7 @@ using Microsoft.Data.Sqlite;
 
 namespace SqlServerStandIn;
 
-enum SqlKind { TinyInt, SmallInt, Int, BigInt, Bit, Money, Float, Decimal, DateTime, NVarChar, VarBinary }
+enum SqlKind { SmallInt, Int, BigInt, Bit, Money, Float, Decimal, DateTime, NVarChar, VarBinary }
 
 /// <summary>A SQL Server column type, parsed from the declared type name ("nvarchar(50)", "money", "numeric(9,2)").</summary>
 sealed class ColType
@@ -22,7 +22,7 @@ sealed class ColType
     public byte Precision = 18, Scale;
     public ColType(SqlKind kind, int length = 0) { Kind = kind; Length = length; }
     public bool IsText => Kind == SqlKind.NVarChar;
-    public bool IsInteger => Kind is SqlKind.TinyInt or SqlKind.SmallInt or SqlKind.Int or SqlKind.BigInt;
+    public bool IsInteger => Kind is SqlKind.SmallInt or SqlKind.Int or SqlKind.BigInt;
 
     public static ColType Parse(string decl)
     {
@@ -32,22 +32,18 @@ sealed class ColType
         int? a = m.Groups[2].Success ? (m.Groups[2].Value == "max" ? -1 : int.Parse(m.Groups[2].Value)) : null;
         switch (m.Groups[1].Value)
         {
-            case "tinyint": return new ColType(SqlKind.TinyInt);
             case "smallint": return new ColType(SqlKind.SmallInt);
             case "int": case "integer": return new ColType(SqlKind.Int);
             case "bigint": return new ColType(SqlKind.BigInt);
             case "bit": return new ColType(SqlKind.Bit);
-            case "money": case "smallmoney": return new ColType(SqlKind.Money);
-            case "float": case "real": case "double": case "double precision": return new ColType(SqlKind.Float);
+            case "money": return new ColType(SqlKind.Money);
+            case "float": return new ColType(SqlKind.Float);
             case "decimal": case "numeric":
                 return new ColType(SqlKind.Decimal) { Precision = (byte)(a ?? 18), Scale = (byte)(m.Groups[3].Success ? int.Parse(m.Groups[3].Value) : 0) };
-            case "datetime": case "smalldatetime": case "date": case "datetime2": return new ColType(SqlKind.DateTime);
-            case "char": case "varchar": case "nchar": case "nvarchar": case "character varying":
-                return new ColType(SqlKind.NVarChar, a is null ? 30 : a.Value > 4000 ? -1 : a.Value);
-            case "text": case "ntext": case "xml": case "sysname": return new ColType(SqlKind.NVarChar, m.Groups[1].Value == "sysname" ? 128 : -1);
-            case "uniqueidentifier": return new ColType(SqlKind.NVarChar, 36);
-            case "binary": case "varbinary": return new ColType(SqlKind.VarBinary, a is null ? 30 : a.Value > 8000 ? -1 : a.Value);
-            case "image": case "timestamp": case "rowversion": return new ColType(SqlKind.VarBinary, -1);
+            case "datetime": return new ColType(SqlKind.DateTime);
+            case "varchar": case "nvarchar": return new ColType(SqlKind.NVarChar, a is null ? 30 : a.Value > 4000 ? -1 : a.Value);
+            case "text": case "ntext": return new ColType(SqlKind.NVarChar, -1);
+            case "varbinary": return new ColType(SqlKind.VarBinary, a is null ? 30 : a.Value > 8000 ? -1 : a.Value);
         }
         return null;
     }
@@ -117,27 +113,18 @@ sealed class Catalog
 
     public void Create(string name)
     {
-        if (name.Length == 0 || name.Length > 128 || name.IndexOfAny(Path.GetInvalidFileNameChars()) >= 0 || name.StartsWith('.'))
-            throw new SqlError(102, $"Incorrect syntax near '{name}'.");
         if (FileOf(name) != null) throw new SqlError(1801, $"Database '{name}' already exists. Choose a different database name.");
-        using var c = Open(Path.Combine(dir, name + ".db"), "master");
+        using var c = Open(Path.Combine(dir, name + ".db"));
         using var cmd = c.CreateCommand();
         cmd.CommandText = "PRAGMA user_version = 1"; // writes the file
         cmd.ExecuteNonQuery();
     }
 
-    public void Drop(string name)
-    {
-        var f = FileOf(name) ?? throw new SqlError(3701, $"Cannot drop the database '{name}', because it does not exist or you do not have permission.", 11);
-        if (name.Equals("master", StringComparison.OrdinalIgnoreCase)) throw new SqlError(3708, "Cannot drop the database 'master' because it is a system database.");
-        File.Delete(f);
-    }
-
-    public static SqliteConnection Open(string file, string dbName)
+    public static SqliteConnection Open(string file)
     {
         var c = new SqliteConnection(new SqliteConnectionStringBuilder { DataSource = file, Pooling = false }.ToString());
         c.Open();
-        Functions.Register(c, dbName);
+        Functions.Register(c);
         return c;
     }
 }
@@ -166,14 +153,14 @@ static class Values
         string s = v as string;
         switch (ct.Kind)
         {
-            case SqlKind.TinyInt: case SqlKind.SmallInt: case SqlKind.Int: case SqlKind.BigInt:
+            case SqlKind.SmallInt: case SqlKind.Int: case SqlKind.BigInt:
                 {
                     long n;
                     if (v is long l) n = l;
                     else if (v is double d) n = (long)Math.Truncate(d);
                     else if (s != null && s.Trim().Length == 0) n = 0;
                     else if (s == null || !long.TryParse(s.Trim(), NumberStyles.AllowLeadingSign, Inv, out n)) throw Failed(v, ct);
-                    var (lo, hi) = ct.Kind switch { SqlKind.TinyInt => (0L, 255L), SqlKind.SmallInt => (-32768L, 32767L), SqlKind.Int => (int.MinValue, (long)int.MaxValue), _ => (long.MinValue, long.MaxValue) };
+                    var (lo, hi) = ct.Kind switch { SqlKind.SmallInt => (-32768L, 32767L), SqlKind.Int => (int.MinValue, (long)int.MaxValue), _ => (long.MinValue, long.MaxValue) };
                     if (n < lo || n > hi) throw new SqlError(8115, $"Arithmetic overflow error converting expression to data type {ct.Name}.");
                     return n;
                 }
@@ -293,7 +280,6 @@ static class Functions
     {
         if (Null(a) || Null(b)) return DBNull.Value;
         if (a is string sa && b is string sb) return sa + sb;
-        if (a is byte[] ba && b is byte[] bb) return ba.Concat(bb).ToArray();
         object Num(object v, object other) => v is string s
             ? Values.Convert(s, new ColType(other is double ? SqlKind.Float : SqlKind.Int))
             : v;
@@ -312,43 +298,23 @@ static class Functions
         return System.Convert.ToDouble(a, Inv) / System.Convert.ToDouble(b, Inv);
     }
 
-    public static object ConvertTo(string type, object v, object style)
+    public static object ConvertTo(string type, object v)
     {
         var ct = ColType.Parse(type) ?? throw new SqlError(243, $"Type {type} is not a defined system type.");
-        if (!Null(style) && v is string s)
-        {
-            var f = StyleFormat(System.Convert.ToInt32(style));
-            if (ct.IsText && DateTime.TryParseExact(s, Values.DateFormat, Inv, DateTimeStyles.None, out var d)) v = d.ToString(f, Inv);
-            else if (ct.Kind == SqlKind.DateTime && DateTime.TryParseExact(s.Trim(), new[] { f, f + " HH:mm:ss", f + " H:m:s" }, Inv, DateTimeStyles.AllowWhiteSpaces, out d))
-                return d.ToString(Values.DateFormat, Inv);
-        }
         return Values.Convert(v, ct) ?? DBNull.Value;
     }
 
-    static string StyleFormat(int style) => style switch
-    {
-        1 => "MM/dd/yy", 101 => "MM/dd/yyyy", 3 => "dd/MM/yy", 103 => "dd/MM/yyyy", 5 => "dd-MM-yy", 105 => "dd-MM-yyyy",
-        11 => "yy/MM/dd", 111 => "yyyy/MM/dd", 12 => "yyMMdd", 112 => "yyyyMMdd", 8 or 108 => "HH:mm:ss", _ => "yyyy-MM-dd HH:mm:ss",
-    };
-
-    public static void Register(SqliteConnection c, string dbName)
+    public static void Register(SqliteConnection c)
     {
         c.CreateCollation("CI_AI", (x, y) => string.CompareOrdinal(Fold(x), Fold(y)));
         c.CreateFunction("like", (object p, object v) => Null(p) || Null(v) ? (object)DBNull.Value : Like(Str(v), Str(p), null) ? 1L : 0L, true);
         c.CreateFunction("like", (object p, object v, object e) => Null(p) || Null(v) ? (object)DBNull.Value : Like(Str(v), Str(p), Null(e) ? null : Str(e)) ? 1L : 0L, true);
         c.CreateFunction("tsql_add", (object a, object b) => Wrap(() => Add(a, b)), true);
         c.CreateFunction("tsql_div", (object a, object b) => Wrap(() => Divide(a, b)), true);
-        c.CreateFunction("tsql_convert", (string t, object v) => Wrap(() => ConvertTo(t, v, null)), true);
-        c.CreateFunction("tsql_convert", (string t, object v, object s) => Wrap(() => ConvertTo(t, v, s)), true);
-        c.CreateFunction("tsql_cast", (object v, string t) => Wrap(() => ConvertTo(t, v, null)), true);
-        c.CreateFunction("tsql_left", (object s, object n) => Null(s) || Null(n) ? (object)DBNull.Value : new string(Str(s).Take(System.Convert.ToInt32(n)).ToArray()), true);
+        c.CreateFunction("tsql_convert", (string t, object v) => Wrap(() => ConvertTo(t, v)), true);
+        c.CreateFunction("tsql_convert", (string t, object v, object style) => Wrap(() => ConvertTo(t, v)), true); // the style of the dates the Dal writes changes nothing
+        c.CreateFunction("tsql_cast", (object v, string t) => Wrap(() => ConvertTo(t, v)), true);
         c.CreateFunction("tsql_right", (object s, object n) => Null(s) || Null(n) ? (object)DBNull.Value : Right(Str(s), System.Convert.ToInt32(n)), true);
-        c.CreateFunction("tsql_len", (object s) => Null(s) ? (object)DBNull.Value : (long)Str(s).TrimEnd(' ').Length, true);
-        c.CreateFunction("charindex", (object f, object s) => Null(f) || Null(s) ? (object)DBNull.Value : (long)Fold(Str(s)).IndexOf(Fold(Str(f)), StringComparison.Ordinal) + 1, true);
-        c.CreateFunction("getdate", () => DateTime.Now.ToString(Values.DateFormat, Inv));
-        c.CreateFunction("db_name", () => dbName);
-        c.CreateFunction("ceiling", (double d) => Math.Ceiling(d), true);
-        c.CreateFunction("floor", (double d) => Math.Floor(d), true);
     }
 
     static string Right(string s, int n) => n >= s.Length ? s : s.Substring(s.Length - Math.Max(n, 0));

@@ -1,6 +1,6 @@
 // Stand-in for Microsoft SQL Server: a TDS server on 127.0.0.1 that hands each statement on to SQLite (one SQLite file per database).
-//   dotnet SqlServer.dll --port 14330 --data DIR [--logins FILE] [--login user:password]...
-// The SQL logins come from FILE (default: logins.txt beside this program; lines "user=password") and from --login.
+//   dotnet SqlServer.dll --port 14330 --data DIR
+// The SQL logins come from logins.txt beside this program (lines "user=password").
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -10,23 +10,18 @@ using System.Threading;
 using SqlServerStandIn;
 
 int port = 1433;
-string data = "data", loginFile = Path.Combine(AppContext.BaseDirectory, "logins.txt");
+string data = "data";
 var logins = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
-var extra = new List<string>();
 for (int i = 0; i + 1 < args.Length; i += 2)
 {
     switch (args[i])
     {
         case "--port": port = int.Parse(args[i + 1]); break;
         case "--data": data = args[i + 1]; break;
-        case "--logins": loginFile = args[i + 1]; break;
-        case "--login": extra.Add(new System.Text.RegularExpressions.Regex(":").Replace(args[i + 1], "=", 1)); break;
-        default: Console.Error.WriteLine("usage: SqlServer --port N --data DIR [--logins FILE] [--login user:password]"); return 2;
+        default: Console.Error.WriteLine("usage: SqlServer --port N --data DIR"); return 2;
     }
 }
-var lines = new List<string>(File.Exists(loginFile) ? File.ReadAllLines(loginFile) : Array.Empty<string>());
-lines.AddRange(extra);
-foreach (var line in lines)
+foreach (var line in File.ReadAllLines(Path.Combine(AppContext.BaseDirectory, "logins.txt")))
 {
     int eq = line.IndexOf('=');
     if (eq > 0 && !line.TrimStart().StartsWith('#')) logins[line.Substring(0, eq).Trim()] = line.Substring(eq + 1);

@@ -1,4 +1,4 @@
-// Stand-in for Microsoft SQL Server: one client connection: PRELOGIN, LOGIN7, SQL batches, RPC sp_executesql and transactions,
+// Stand-in for Microsoft SQL Server: one client connection: PRELOGIN, LOGIN7, SQL batches and RPC sp_executesql,
 // each statement carried out on the SQLite file of the current database.
 using System;
 using System.Collections.Generic;
@@ -18,10 +18,9 @@ sealed class Session : IDisposable
     readonly Catalog catalog;
     readonly IReadOnlyDictionary<string, string> logins;
     SqliteConnection db;
-    SqliteTransaction tran;
     Schema schema;
     string dbName, loginDb;
-    bool fmtOnly, browse, noCount;
+    bool fmtOnly, browse;
     readonly TokenWriter tw = new();
     (byte Token, ushort Status, ushort Cmd, long Count)? pending;
 
@@ -32,7 +31,7 @@ sealed class Session : IDisposable
         this.logins = logins;
     }
 
-    public void Dispose() { tran?.Dispose(); db?.Dispose(); }
+    public void Dispose() { db?.Dispose(); }
 
     public void Run()
     {
@@ -47,7 +46,6 @@ sealed class Session : IDisposable
                 case PacketType.Login7: if (!(loggedIn = Login(data))) return; break;
                 case PacketType.Batch when loggedIn: Execute(Encoding.Unicode.GetString(data, Headers(data), data.Length - Headers(data)), null, false); break;
                 case PacketType.Rpc when loggedIn: Rpc(data); break;
-                case PacketType.TransactionManager when loggedIn: Transaction(data); break;
                 case PacketType.Attention: tw.Done(DoneToken, Done.Attention, 0, 0); io.Write(PacketType.Reply, tw.ToArray()); break;
                 default: return;
             }
@@ -85,8 +83,7 @@ sealed class Session : IDisposable
             fail = new SqlError(4060, $"Cannot open database \"{database}\" requested by the login. The login failed.", 11);
         if (fail != null)
         {
-            tw.Error(fail.Number, fail.Class, fail.Message);
-            tw.Done(DoneToken, Done.Error, 0, 0);
+            Fail(fail, DoneToken);
             io.Write(PacketType.Reply, tw.ToArray());
             return false;
         }
@@ -106,57 +103,30 @@ sealed class Session : IDisposable
     void Use(string name)
     {
         var file = catalog.FileOf(name) ?? throw new SqlError(911, $"Database '{name}' does not exist. Make sure that the name is entered correctly.");
-        if (tran != null) throw new SqlError(226, "USE statement not allowed within multi-statement transaction.");
         db?.Dispose();
         dbName = Path.GetFileNameWithoutExtension(file);
-        db = Catalog.Open(file, dbName);
+        db = Catalog.Open(file);
         schema = new Schema(db);
     }
 
     /// <summary>A pooled connection taken up again: back to the login's database and default options.</summary>
     void Reset()
     {
-        tran?.Rollback(); tran = null;
-        fmtOnly = browse = noCount = false;
+        fmtOnly = browse = false;
         if (dbName != loginDb) Use(loginDb);
     }
 
     void Rpc(byte[] data)
     {
         var r = new BinaryReader(new MemoryStream(data, Headers(data), data.Length - Headers(data)), Encoding.Unicode);
-        int nameLen = r.ReadUInt16();
-        string proc = nameLen == 0xFFFF ? (r.ReadUInt16() == 10 ? "sp_executesql" : "?") : Encoding.Unicode.GetString(r.ReadBytes(nameLen * 2));
-        r.ReadUInt16(); // option flags
+        r.ReadBytes(6); // ProcID 10 (sp_executesql, the procedure SqlClient calls for a command with parameters) and option flags
         var ps = new List<(string Name, object Value)>();
         try
         {
             while (r.BaseStream.Position < r.BaseStream.Length && r.PeekChar() is not (0xFF or 0x80)) ps.Add(Wire.Param(r));
-            string bare = proc.Split('.').Last().Trim('[', ']');
-            if (!bare.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase)) throw new SqlError(2812, $"Could not find stored procedure '{proc}'.");
-            if (ps.Count == 0 || ps[0].Value is not string sql) throw new SqlError(201, "Procedure or function 'sp_executesql' expects parameter '@statement', which was not supplied.");
-            Execute(sql, ps.Skip(2).ToDictionary(p => p.Name.ToLowerInvariant(), p => p.Value), true);
+            Execute((string)ps[0].Value, ps.Skip(2).ToDictionary(p => p.Name.ToLowerInvariant(), p => p.Value), true);
         }
         catch (SqlError e) { Fail(e, DoneProc); io.Write(PacketType.Reply, tw.ToArray()); }
-    }
-
-    void Transaction(byte[] data)
-    {
-        int at = Headers(data);
-        int request = BitConverter.ToUInt16(data, at);
-        var id = BitConverter.GetBytes(1L);
-        try
-        {
-            switch (request)
-            {
-                case 5: tran = db.BeginTransaction(); tw.EnvChange(8, id, new byte[0]); break;
-                case 7: tran?.Commit(); tran = null; tw.EnvChange(9, new byte[0], id); break;
-                case 8: tran?.Rollback(); tran = null; tw.EnvChange(10, new byte[0], id); break;
-                default: throw new SqlError(3971, "The server failed to resume the transaction.");
-            }
-            tw.Done(DoneToken, Done.Final, 0, 0);
-        }
-        catch (SqlError e) { Fail(e, DoneToken); }
-        io.Write(PacketType.Reply, tw.ToArray());
     }
 
     void Emit(byte token, ushort status, ushort cmd, long count)
@@ -217,8 +187,6 @@ sealed class Session : IDisposable
             {
                 case "FMTONLY": fmtOnly = on; break;
                 case "NO_BROWSETABLE": browse = on; break;
-                case "NOCOUNT": noCount = on; break;
-                default: if (t[1].Kind == Tk.Param) throw new SqlError(137, $"Must declare the scalar variable \"{t[1].Text}\"."); break;
             }
             Emit(done, 0, 0, 0);
             return;
@@ -232,34 +200,20 @@ sealed class Session : IDisposable
             Emit(done, 0, 0, 0);
             return;
         }
-        if (t.Count > 1 && t[1].Is("DATABASE") && (first.Is("CREATE") || first.Is("DROP") || first.Is("ALTER")))
+        if (t.Count > 1 && t[1].Is("DATABASE") && (first.Is("CREATE") || first.Is("ALTER")))
         {
             string name = Name(2);
             if (first.Is("CREATE")) catalog.Create(name);
-            else if (first.Is("DROP"))
-            {
-                if (name.Equals(dbName, StringComparison.OrdinalIgnoreCase)) throw new SqlError(3702, $"Cannot drop database \"{name}\" because it is currently in use.");
-                catalog.Drop(name);
-            }
             else if (catalog.FileOf(name) == null) // ALTER DATABASE: the stand-in always compares as Arabic_CI_AI does
                 throw new SqlError(5011, $"User does not have permission to alter database '{name}', the database does not exist, or the database is not in a state that allows access checks.", 14);
             Emit(done, 0, 0, 0);
             return;
         }
-        if (first.Is("BEGIN") || first.Is("COMMIT") || first.Is("ROLLBACK"))
-        {
-            if (first.Is("BEGIN") && !(t.Count > 1 && (t[1].Is("TRAN") || t[1].Is("TRANSACTION")))) throw new SqlError(102, "Incorrect syntax near 'BEGIN'.");
-            if (first.Is("BEGIN")) tran ??= db.BeginTransaction();
-            else if (tran == null) throw new SqlError(first.Is("COMMIT") ? 3902 : 3903, $"The {first.Text.ToUpperInvariant()} TRANSACTION request has no corresponding BEGIN TRANSACTION.");
-            else { if (first.Is("COMMIT")) tran.Commit(); else tran.Rollback(); tran = null; }
-            Emit(done, 0, 0, 0);
-            return;
-        }
-        if (!(first.Is("SELECT") || first.Is("INSERT") || first.Is("UPDATE") || first.Is("DELETE") || first.Is("CREATE") || first.Is("ALTER") || first.Is("DROP") || first.Is("TRUNCATE")))
-            throw new SqlError(first.Is("EXEC") || first.Is("EXECUTE") ? 2812 : 102, first.Is("EXEC") || first.Is("EXECUTE") ? $"Could not find stored procedure '{Name(1)}'." : $"Incorrect syntax near '{first.Text}'.");
+        if (!(first.Is("SELECT") || first.Is("INSERT") || first.Is("UPDATE") || first.Is("DELETE") || first.Is("CREATE") || first.Is("ALTER") || first.Is("DROP")))
+            throw new SqlError(102, $"Incorrect syntax near '{first.Text}'.");
         SysDatabases(t);
         var translator = new Translator(schema);
-        foreach (var sql in translator.Translate(t)) Run(sql, ps, done, Command(first), translator.AggregateTypes);
+        Run(translator.Translate(t), ps, done, Command(first), translator.AggregateTypes);
     }
 
     /// <summary>sys.databases: the database files of the data folder, as a temporary table of this connection.</summary>
@@ -268,16 +222,13 @@ sealed class Session : IDisposable
         int i = t.FindIndex(x => x.IsName && x.Text.Equals("sys", StringComparison.OrdinalIgnoreCase));
         if (i < 0 || i + 2 >= t.Count || t[i + 1].Kind != Tk.Dot || !t[i + 2].Text.Equals("databases", StringComparison.OrdinalIgnoreCase)) return;
         using var cmd = db.CreateCommand();
-        cmd.Transaction = tran;
-        cmd.CommandText = "CREATE TEMP TABLE IF NOT EXISTS sys_databases (name nvarchar(128) COLLATE CI_AI, database_id int, collation_name nvarchar(128), state_desc nvarchar(60)); DELETE FROM temp.sys_databases";
+        cmd.CommandText = "CREATE TEMP TABLE IF NOT EXISTS sys_databases (name nvarchar(128) COLLATE CI_AI); DELETE FROM temp.sys_databases";
         cmd.ExecuteNonQuery();
-        int id = 5;
+        cmd.CommandText = "INSERT INTO temp.sys_databases VALUES (@n)";
         foreach (var n in catalog.Names())
         {
-            cmd.CommandText = "INSERT INTO temp.sys_databases VALUES (@n, @i, 'Arabic_CI_AI', 'ONLINE')";
             cmd.Parameters.Clear();
             cmd.Parameters.AddWithValue("@n", n);
-            cmd.Parameters.AddWithValue("@i", n.Equals("master", StringComparison.OrdinalIgnoreCase) ? 1 : id++);
             cmd.ExecuteNonQuery();
         }
         t.RemoveRange(i, 3);
@@ -287,7 +238,6 @@ sealed class Session : IDisposable
     void Run(string sql, Dictionary<string, object> ps, byte done, ushort cmdCode, string[] aggregateTypes)
     {
         using var cmd = db.CreateCommand();
-        cmd.Transaction = tran;
         cmd.CommandText = sql;
         if (ps != null)
             foreach (var (k, v) in ps)
@@ -296,7 +246,7 @@ sealed class Session : IDisposable
         if (r.FieldCount == 0)
         {
             while (r.Read()) { }
-            Emit(done, noCount || cmdCode == 0 ? (ushort)0 : Done.Count, cmdCode, Math.Max(r.RecordsAffected, 0));
+            Emit(done, cmdCode == 0 ? (ushort)0 : Done.Count, cmdCode, Math.Max(r.RecordsAffected, 0));
             return;
         }
         ResultSet(r, done, aggregateTypes);
@@ -307,8 +257,7 @@ sealed class Session : IDisposable
     void ResultSet(SqliteDataReader r, byte done, string[] aggregateTypes)
     {
         int n = r.FieldCount;
-        DataTable st = null;
-        try { st = r.GetSchemaTable(); } catch (SqliteException) { }
+        var st = r.GetSchemaTable();
         var rows = new List<object[]>();
         if (!fmtOnly)
             while (r.Read())
@@ -321,7 +270,7 @@ sealed class Session : IDisposable
         for (int i = 0; i < n; i++)
         {
             var c = cols[i] = new Col { Name = r.GetName(i) };
-            if (st != null && st.Rows[i]["BaseTableName"] is string bt && st.Rows[i]["BaseColumnName"] is string bc && schema.Table(bt) is { } table && table.Columns.TryGetValue(bc, out var ci))
+            if (st.Rows[i]["BaseTableName"] is string bt && st.Rows[i]["BaseColumnName"] is string bc && schema.Table(bt) is { } table && table.Columns.TryGetValue(bc, out var ci))
             {
                 c.BaseTable = table.Name; c.BaseColumn = ci.Name; c.Key = ci.Key;
                 c.Type = ColType.Parse(ci.Type);
@@ -367,7 +316,7 @@ sealed class Session : IDisposable
             w.Write((byte)0xD1);
             for (int i = 0; i < n; i++) Wire.Value(w, cols[i].Type, cols[i].Nullable, row[i]);
         }
-        Emit(done, noCount ? (ushort)0 : Done.Count, 0xC1, rows.Count);
+        Emit(done, Done.Count, 0xC1, rows.Count);
     }
 
     /// <summary>SQLite's error, told as SQL Server tells it.</summary>

@@ -32,13 +32,13 @@ sealed class SqlError : Exception
 static class TSql
 {
     static readonly HashSet<string> StatementStarts = new(StringComparer.OrdinalIgnoreCase)
-    { "SELECT", "INSERT", "UPDATE", "DELETE", "SET", "CREATE", "ALTER", "DROP", "USE", "EXEC", "EXECUTE", "TRUNCATE", "BEGIN", "COMMIT", "ROLLBACK", "DECLARE", "PRINT" };
+    { "SELECT", "INSERT", "UPDATE", "DELETE", "SET", "CREATE", "ALTER", "DROP", "USE" };
 
     // Words that are no names: they end an arithmetic run when '+' chains are rewritten, and a '(' after them is no call.
     public static readonly HashSet<string> Keywords = new(StringComparer.OrdinalIgnoreCase)
     { "SELECT", "FROM", "WHERE", "AND", "OR", "NOT", "AS", "ON", "JOIN", "INNER", "LEFT", "RIGHT", "FULL", "OUTER", "CROSS", "GROUP", "ORDER", "BY", "HAVING",
       "CASE", "WHEN", "THEN", "ELSE", "END", "IN", "IS", "NULL", "LIKE", "BETWEEN", "ESCAPE", "EXISTS", "SET", "VALUES", "INTO", "DISTINCT", "TOP", "UNION", "ALL",
-      "ASC", "DESC", "UPDATE", "DELETE", "INSERT", "LIMIT", "COLLATE", "EXCEPT", "INTERSECT", "WITH" };
+      "ASC", "DESC", "UPDATE", "DELETE", "INSERT", "LIMIT" };
 
     public static List<Token> Tokenize(string sql)
     {
@@ -138,14 +138,8 @@ static class TSql
     {
         var first = cur[0];
         var prev = cur[cur.Count - 1];
-        if ((prev.Is("ON") && (t.Is("DELETE") || t.Is("UPDATE"))) || (t.Is("SET") && (prev.Is("DELETE") || prev.Is("UPDATE")))) return true; // ON DELETE SET NULL
-        if (t.Is("SELECT"))
-            return prev.Is("UNION") || prev.Is("ALL") || prev.Is("EXCEPT") || prev.Is("INTERSECT")
-                || (first.Is("INSERT") && !sawValues && !sawSelect) || (first.Is("CREATE") && !sawSelect);
-        if (t.Is("SET")) return (first.Is("UPDATE") && !sawSet) || first.Is("ALTER");
-        if (t.Is("DROP")) return first.Is("ALTER");
-        if (t.Is("TRANSACTION")) return true;
-        return false;
+        if (t.Is("SELECT")) return prev.Is("UNION") || prev.Is("ALL") || (first.Is("INSERT") && !sawValues && !sawSelect);
+        return t.Is("SET") && first.Is("UPDATE") && !sawSet;
     }
 
     public static string Render(IEnumerable<Token> tokens)
@@ -170,14 +164,14 @@ static class TSql
         return sb.ToString();
     }
 
-    /// <summary>Index of the ')' closing the '(' at i.</summary>
+    /// <summary>Index of the ')' closing the '(' at i, or of the END closing the CASE at i.</summary>
     public static int Close(List<Token> t, int i)
     {
         int depth = 0;
         for (int j = i; j < t.Count; j++)
         {
-            if (t[j].Kind == Tk.LParen) depth++;
-            else if (t[j].Kind == Tk.RParen && --depth == 0) return j;
+            if (t[j].Kind == Tk.LParen || t[j].Is("CASE")) depth++;
+            else if ((t[j].Kind == Tk.RParen || t[j].Is("END")) && --depth == 0) return j;
         }
         throw new SqlError(102, "Incorrect syntax near '('.");
     }
@@ -211,7 +205,7 @@ static class TSql
     }
 }
 
-/// <summary>Rewrites one T-SQL statement (SELECT, INSERT, UPDATE, DELETE, CREATE TABLE/INDEX/VIEW, ALTER TABLE, DROP TABLE) into SQLite.</summary>
+/// <summary>Rewrites one T-SQL statement (SELECT, INSERT, UPDATE, DELETE, CREATE TABLE/INDEX, DROP TABLE) into SQLite.</summary>
 sealed class Translator
 {
     readonly Schema schema;
@@ -223,19 +217,18 @@ sealed class Translator
 
     static Token W(string s) => new(Tk.Word, s);
 
-    public List<string> Translate(List<Token> tokens)
+    public string Translate(List<Token> tokens)
     {
         t = new List<Token>(tokens);
         foreach (var bad in t.Where(x => x.Kind == Tk.Bad)) throw new SqlError(102, $"Incorrect syntax near '{bad.Text}'.");
         var first = t[0];
         if (first.Is("CREATE") || first.Is("ALTER") || first.Is("DROP")) return Ddl();
-        if (first.Is("TRUNCATE") && t.Count >= 3 && t[1].Is("TABLE")) { t.RemoveRange(0, 2); t.InsertRange(0, new[] { W("DELETE"), W("FROM") }); }
         if (first.Is("SELECT")) Aggregates();
         Common();
         if (first.Is("INSERT")) Insert();
         else if (first.Is("UPDATE")) Update();
         else if (first.Is("DELETE")) Delete();
-        return new List<string> { TSql.Render(t) };
+        return TSql.Render(t);
     }
 
     void Aggregates()
@@ -264,29 +257,18 @@ sealed class Translator
         }).ToArray();
     }
 
-    /// <summary>The rewrites every statement gets: dbo. prefixes, table hints, function names, CONVERT/CAST, TOP, '+', and literals compared with typed columns.</summary>
+    /// <summary>The rewrites every statement gets: function names, CONVERT/CAST, TOP, '+', and literals compared with typed columns.</summary>
     void Common()
     {
         for (int i = 0; i < t.Count; i++)
         {
             var x = t[i];
-            if (x.IsName && x.Text.Equals("dbo", StringComparison.OrdinalIgnoreCase) && i + 1 < t.Count && t[i + 1].Kind == Tk.Dot)
-            {
-                t.RemoveRange(i, 2);
-                if (i >= 2 && t[i - 1].Kind == Tk.Dot && t[i - 2].IsName) { t.RemoveRange(i - 2, 2); i -= 2; }
-                i--; continue;
-            }
-            if (x.Is("WITH") && i + 2 < t.Count && t[i + 1].Kind == Tk.LParen && t[i + 2].Kind == Tk.Word
-                && new[] { "NOLOCK", "ROWLOCK", "READUNCOMMITTED", "UPDLOCK", "HOLDLOCK", "TABLOCK", "NOWAIT", "READPAST" }.Contains(t[i + 2].Text.ToUpperInvariant()))
-            { t.RemoveRange(i, TSql.Close(t, i + 1) - i + 1); i--; continue; }
             if (x.Kind == Tk.Word && i + 1 < t.Count && t[i + 1].Kind == Tk.LParen)
             {
                 switch (x.Text.ToUpperInvariant())
                 {
                     case "ISNULL": t[i] = W("IFNULL"); break;
-                    case "LEFT": t[i] = W("tsql_left"); break;
                     case "RIGHT": t[i] = W("tsql_right"); break;
-                    case "LEN": t[i] = W("tsql_len"); break;
                     case "CONVERT":
                         {
                             int close = TSql.Close(t, i + 1), comma = i + 2;
@@ -333,13 +315,13 @@ sealed class Translator
         {
             if (t[j].Kind == Tk.LParen) depth++;
             else if (t[j].Kind == Tk.RParen && --depth < 0) return j;
-            else if (depth == 0 && (t[j].Is("UNION") || t[j].Is("EXCEPT") || t[j].Is("INTERSECT"))) return j;
+            else if (depth == 0 && t[j].Is("UNION")) return j;
         }
         return t.Count;
     }
 
     static bool Operand(Token x) => x.Kind is Tk.Ident or Tk.Str or Tk.Num or Tk.Bin or Tk.Param or Tk.Dot or Tk.LParen
-        || (x.Kind == Tk.Word && !Keywords(x)) || (x.Kind == Tk.Op && "+-*/%".Contains(x.Text));
+        || (x.Kind == Tk.Word && !Keywords(x)) || x.Is("CASE") || (x.Kind == Tk.Op && "+-*/%".Contains(x.Text));
     static bool Keywords(Token x) => x.Kind == Tk.Word && TSql.Keywords.Contains(x.Text);
 
     /// <summary>Rewrites a + b as tsql_add(a, b) (string concatenation or addition, decided on the values as SQL Server decides on the types), level by level.</summary>
@@ -354,13 +336,13 @@ sealed class Translator
             var cuts = new List<int>(); // indexes of binary '+'/'-' at this level
             while (j < to && Operand(t[j]))
             {
-                if (t[j].Kind == Tk.LParen) { j = TSql.Close(t, j) + 1; continue; }
+                if (t[j].Kind == Tk.LParen || t[j].Is("CASE")) { j = TSql.Close(t, j) + 1; continue; }
                 if (t[j].Kind == Tk.Op && (t[j].Text == "+" || t[j].Text == "-") && j > i && !(t[j - 1].Kind == Tk.Op)) cuts.Add(j);
                 j++;
             }
             // inner levels first
             for (int k = i; k < j; k++)
-                if (t[k].Kind == Tk.LParen) { int c = TSql.Close(t, k); int before = t.Count; Plus(k + 1, c); int grew = t.Count - before; j += grew; to += grew; k = c + grew; for (int q = 0; q < cuts.Count; q++) if (cuts[q] > k - grew) cuts[q] += grew; }
+                if (t[k].Kind == Tk.LParen || t[k].Is("CASE")) { int c = TSql.Close(t, k); int before = t.Count; Plus(k + 1, c); int grew = t.Count - before; j += grew; to += grew; k = c + grew; for (int q = 0; q < cuts.Count; q++) if (cuts[q] > k - grew) cuts[q] += grew; }
             var terms = new List<List<Token>>(); var ops = new List<string>();
             int s = i;
             foreach (var c in cuts) { terms.Add(t.GetRange(s, c - s)); ops.Add(t[c].Text); s = c + 1; }
@@ -394,7 +376,7 @@ sealed class Translator
         var factors = new List<List<Token>> { new() }; var ops = new List<string>();
         for (int k = 0; k < term.Count; k++)
         {
-            if (term[k].Kind == Tk.LParen) { int c = TSql.Close(term, k); factors[^1].AddRange(term.GetRange(k, c - k + 1)); k = c; continue; }
+            if (term[k].Kind == Tk.LParen || term[k].Is("CASE")) { int c = TSql.Close(term, k); factors[^1].AddRange(term.GetRange(k, c - k + 1)); k = c; continue; }
             if (term[k].Kind == Tk.Op && term[k].Text is "*" or "/" or "%" && factors[^1].Count > 0) { ops.Add(term[k].Text); factors.Add(new List<Token>()); continue; }
             factors[^1].Add(term[k]);
         }
@@ -538,39 +520,20 @@ sealed class Translator
     }
 
     /// <summary>CREATE TABLE keeps SQL Server's type names (the stand-in reads them back for the column metadata); text columns compare case- and accent-insensitively.</summary>
-    List<string> Ddl()
+    string Ddl()
     {
-        // storage clauses SQLite has no use for
-        for (int i = 0; i < t.Count; i++)
-        {
-            if (t[i].Is("CLUSTERED") || t[i].Is("NONCLUSTERED")) { t.RemoveAt(i--); continue; }
-            if ((t[i].Is("ON") || t[i].Is("TEXTIMAGE_ON")) && i + 1 < t.Count && t[i + 1].Text.Equals("PRIMARY", StringComparison.OrdinalIgnoreCase)
-                && (i + 2 == t.Count || t[i + 2].Is("TEXTIMAGE_ON") || t[i + 2].Is("WITH") || t[i + 2].Kind is Tk.RParen or Tk.Comma))
-            { t.RemoveRange(i, 2); i--; continue; }
-            if (t[i].Is("WITH") && i + 1 < t.Count && t[i + 1].Kind == Tk.LParen && !t[0].Is("ALTER") && (t[1].Is("TABLE") || t[1].Is("INDEX") || t[1].Is("UNIQUE"))) { t.RemoveRange(i, TSql.Close(t, i + 1) - i + 1); i--; continue; }
-            if (t[i].Is("IDENTITY")) { int e = i + 1 < t.Count && t[i + 1].Kind == Tk.LParen ? TSql.Close(t, i + 1) : i; t.RemoveRange(i, e - i + 1); i--; continue; }
-            if (t[i].IsName && t[i].Text.Equals("dbo", StringComparison.OrdinalIgnoreCase) && i + 1 < t.Count && t[i + 1].Kind == Tk.Dot) { t.RemoveRange(i, 2); i--; }
-        }
-        if (t.Count > 1 && t[1].Is("VIEW")) { int a = TSql.Find(t, "AS"); var head = t.GetRange(0, a + 1); var body = new Translator(schema).Translate(t.GetRange(a + 1, t.Count - a - 1)); return new List<string> { TSql.Render(head) + " " + body[0] }; }
         if (t[0].Is("CREATE") && t.Count > 3 && t[1].Is("TABLE"))
         {
             int open = t.FindIndex(x => x.Kind == Tk.LParen);
             var items = TSql.Items(t, open + 1, TSql.Close(t, open));
-            return new List<string> { TSql.Render(t.GetRange(0, open)) + " (" + string.Join(", ", items.Select(ColumnDef)) + ")" };
+            return TSql.Render(t.GetRange(0, open)) + " (" + string.Join(", ", items.Select(ColumnDef)) + ")";
         }
-        if (t[0].Is("ALTER") && t.Count > 4 && t[1].Is("TABLE") && t[3].Is("ADD"))
-        {
-            var head = TSql.Render(t.GetRange(0, 3)) + " ADD COLUMN ";
-            return TSql.Items(t, 4, t.Count).Select(x => head + ColumnDef(x)).ToList();
-        }
-        if (t[0].Is("ALTER") && t.Count > 4 && t[1].Is("TABLE") && t[3].Is("ALTER"))
-            throw new SqlError(4922, "ALTER TABLE ALTER COLUMN is not served by this stand-in.");
-        return new List<string> { TSql.Render(t) };
+        return TSql.Render(t);
     }
 
     static string ColumnDef(List<Token> item)
     {
-        if (item.Count < 2 || item[0].Is("CONSTRAINT") || item[0].Is("PRIMARY") || item[0].Is("UNIQUE") || item[0].Is("FOREIGN") || item[0].Is("CHECK"))
+        if (item.Count < 2 || item[0].Is("PRIMARY"))
             return TSql.Render(item);
         // name, type words (with (n), (max) or (p,s)), then the constraints
         int i = 2;

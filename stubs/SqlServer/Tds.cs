@@ -8,7 +8,7 @@ using System.Text;
 
 namespace SqlServerStandIn;
 
-static class PacketType { public const byte Batch = 0x01, Rpc = 0x03, Reply = 0x04, Attention = 0x06, TransactionManager = 0x0E, Login7 = 0x10, PreLogin = 0x12; }
+static class PacketType { public const byte Batch = 0x01, Rpc = 0x03, Reply = 0x04, Attention = 0x06, Login7 = 0x10, PreLogin = 0x12; }
 
 /// <summary>Reads whole messages (packets up to end-of-message) and writes replies cut into packets.</summary>
 sealed class PacketStream
@@ -88,7 +88,7 @@ sealed class TokenWriter
     public void EnvChange(byte type, string now, string before) => Sized(0xE3, t => { t.W.Write(type); t.BVarChar(now); t.BVarChar(before); });
     public void EnvChange(byte type, byte[] now, byte[] before) => Sized(0xE3, t => { t.W.Write(type); t.W.Write((byte)now.Length); t.W.Write(now); t.W.Write((byte)before.Length); t.W.Write(before); });
 
-    public void Error(int number, byte cls, string message, byte token = 0xAA) => Sized(token, t =>
+    public void Error(int number, byte cls, string message) => Sized(0xAA, t =>
     {
         t.W.Write(number); t.W.Write((byte)1); t.W.Write(cls);
         t.UsVarChar(message); t.BVarChar("STANDIN"); t.BVarChar(""); t.W.Write(1);
@@ -100,11 +100,11 @@ sealed class TokenWriter
 /// <summary>Column types on the wire: TYPE_INFO and values for SQL Server's types, and reading the typed parameters of an RPC.</summary>
 static class Wire
 {
-    const byte Int1 = 0x30, Bit = 0x32, Int2 = 0x34, Int4 = 0x38, DateTime4 = 0x3D, Flt8 = 0x3E, Money = 0x3C, Int8 = 0x7F,
+    const byte Bit = 0x32, Int2 = 0x34, Int4 = 0x38, DateTime4 = 0x3D, Flt8 = 0x3E, Money = 0x3C, Int8 = 0x7F,
         IntN = 0x26, BitN = 0x68, FltN = 0x6D, MoneyN = 0x6E, DateTimeN = 0x6F, DecimalN = 0x6A, NumericN = 0x6C, NVarChar = 0xE7, VarBinary = 0xA5;
     static readonly DateTime Epoch = new(1900, 1, 1);
 
-    static int Size(SqlKind k) => k switch { SqlKind.TinyInt => 1, SqlKind.SmallInt => 2, SqlKind.Int => 4, SqlKind.Bit => 1, _ => 8 };
+    static int Size(SqlKind k) => k switch { SqlKind.SmallInt => 2, SqlKind.Int => 4, SqlKind.Bit => 1, _ => 8 };
 
     public static void TypeInfo(BinaryWriter w, ColType ct, bool nullable)
     {
@@ -121,7 +121,7 @@ static class Wire
         }
         else w.Write(ct.Kind switch
         {
-            SqlKind.TinyInt => Int1, SqlKind.SmallInt => Int2, SqlKind.Int => Int4, SqlKind.BigInt => Int8, SqlKind.Bit => Bit,
+            SqlKind.SmallInt => Int2, SqlKind.Int => Int4, SqlKind.BigInt => Int8, SqlKind.Bit => Bit,
             SqlKind.Float => Flt8, SqlKind.Money => Money, _ => DateTime4,
         });
     }
@@ -161,7 +161,6 @@ static class Wire
         catch (SqlError) { c = ct.Kind == SqlKind.DateTime ? Epoch.ToString(Values.DateFormat) : 0L; } // a stored value the type cannot hold reads as its zero
         switch (ct.Kind)
         {
-            case SqlKind.TinyInt: w.Write((byte)(long)c); break;
             case SqlKind.SmallInt: w.Write((short)(long)c); break;
             case SqlKind.Int: w.Write((int)(long)c); break;
             case SqlKind.BigInt: w.Write((long)c); break;
@@ -199,14 +198,6 @@ static class Wire
         byte type = r.ReadByte();
         switch (type)
         {
-            case Int1: return (name, (long)r.ReadByte());
-            case Bit: return (name, (long)r.ReadByte());
-            case Int2: return (name, (long)r.ReadInt16());
-            case Int4: return (name, (long)r.ReadInt32());
-            case Int8: return (name, r.ReadInt64());
-            case Flt8: return (name, r.ReadDouble());
-            case Money: return (name, MoneyValue(r, 8));
-            case DateTime4: return (name, DateValue(r, 8));
             case IntN: case BitN: case FltN: case MoneyN: case DateTimeN:
                 {
                     r.ReadByte(); // max length
@@ -215,8 +206,8 @@ static class Wire
                     return (name, type switch
                     {
                         FltN => len == 4 ? (double)r.ReadSingle() : r.ReadDouble(),
-                        MoneyN => MoneyValue(r, len),
-                        DateTimeN => DateValue(r, len),
+                        MoneyN => MoneyValue(r),
+                        DateTimeN => DateValue(r),
                         BitN => (long)r.ReadByte(),
                         _ => len == 1 ? r.ReadByte() : len == 2 ? r.ReadInt16() : len == 4 ? r.ReadInt32() : r.ReadInt64(),
                     });
@@ -231,50 +222,19 @@ static class Wire
                     double d = (double)mag / Math.Pow(10, scale);
                     return (name, Values.Convert(positive ? d : -d, new ColType(SqlKind.Decimal) { Scale = scale }));
                 }
-            case 0x24: // uniqueidentifier
-                {
-                    r.ReadByte(); int len = r.ReadByte();
-                    return (name, len == 0 ? null : new Guid(r.ReadBytes(16)).ToString());
-                }
-            case 0x28: // date
-                {
-                    int len = r.ReadByte();
-                    return (name, len == 0 ? null : Days(r).ToString(Values.DateFormat, CultureInfo.InvariantCulture));
-                }
-            case 0x2A: // datetime2
-                {
-                    byte scale = r.ReadByte(); int len = r.ReadByte();
-                    if (len == 0) return (name, null);
-                    var tb = r.ReadBytes(len - 3); var tt = new byte[8]; Array.Copy(tb, tt, tb.Length);
-                    long ticks = BitConverter.ToInt64(tt) * (long)Math.Pow(10, 7 - scale);
-                    return (name, Days(r).AddTicks(ticks).ToString(Values.DateFormat, CultureInfo.InvariantCulture));
-                }
-            case NVarChar: case 0xEF: case 0xA7: case 0xAF: case VarBinary: case 0xAD:
+            case NVarChar: case VarBinary:
                 {
                     int max = r.ReadUInt16();
-                    bool text = type != VarBinary && type != 0xAD;
-                    if (text) r.ReadBytes(5);
+                    if (type == NVarChar) r.ReadBytes(5); // collation
                     byte[] b;
                     if (max == 0xFFFF) b = Plp(r);
                     else { int len = r.ReadUInt16(); b = len == 0xFFFF ? null : r.ReadBytes(len); }
-                    if (b == null) return (name, null);
-                    if (!text) return (name, b);
-                    return (name, type is NVarChar or 0xEF ? Encoding.Unicode.GetString(b) : Encoding.Latin1.GetString(b));
-                }
-            case 0x63: case 0x23: case 0x22: // ntext, text, image
-                {
-                    r.ReadInt32();
-                    if (type != 0x22) r.ReadBytes(5);
-                    int len = r.ReadInt32();
-                    if (len == -1) return (name, null);
-                    var b = r.ReadBytes(len);
-                    return (name, type == 0x63 ? Encoding.Unicode.GetString(b) : type == 0x23 ? Encoding.Latin1.GetString(b) : b);
+                    if (b == null || type == VarBinary) return (name, b);
+                    return (name, Encoding.Unicode.GetString(b));
                 }
         }
         throw new SqlError(8016, $"The incoming tabular data stream (TDS) remote procedure call (RPC) protocol stream is incorrect. Parameter '{name}': type 0x{type:X2} is not served by this stand-in.");
     }
-
-    static DateTime Days(BinaryReader r) { var b = r.ReadBytes(3); return DateTime.MinValue.AddDays(b[0] | (b[1] << 8) | (b[2] << 16)); }
 
     static byte[] Plp(BinaryReader r)
     {
@@ -285,15 +245,15 @@ static class Wire
         return ms.ToArray();
     }
 
-    static object MoneyValue(BinaryReader r, int len)
+    static object MoneyValue(BinaryReader r)
     {
-        long m = len == 4 ? r.ReadInt32() : ((long)r.ReadInt32() << 32) | r.ReadUInt32();
+        long m = ((long)r.ReadInt32() << 32) | r.ReadUInt32();
         return Values.Convert(m / 10000.0, new ColType(SqlKind.Money));
     }
 
-    static object DateValue(BinaryReader r, int len)
+    static object DateValue(BinaryReader r)
     {
-        var d = len == 4 ? Epoch.AddDays(r.ReadUInt16()).AddMinutes(r.ReadUInt16()) : Epoch.AddDays(r.ReadInt32()).AddMilliseconds(r.ReadUInt32() / 0.3);
+        var d = Epoch.AddDays(r.ReadInt32()).AddMilliseconds(r.ReadUInt32() / 0.3);
         return d.ToString(Values.DateFormat, CultureInfo.InvariantCulture);
     }
 }

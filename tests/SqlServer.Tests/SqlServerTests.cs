@@ -1,6 +1,6 @@
 // Tests of the SQL Server stand-in (stubs/SqlServer) as the web application and the data layer use it:
 // System.Data.SqlClient with their connection strings, plain batches, sp_executesql, SqlDataAdapter + SqlCommandBuilder.
-// The stand-in must be running on SQLSERVER_PORT (default 14330) with the login sa / SQLSERVER_PASSWORD (default Standin.1).
+// The stand-in must be running on SQLSERVER_PORT (default 14330) with the login of its logins.txt (sa / Standin.1).
 using System;
 using System.Data;
 using System.Data.SqlClient;
@@ -32,7 +32,7 @@ namespace SqlServer.Tests
         static SqlConnection Connect(string database, string password = null, string more = "")
         {
             string port = Environment.GetEnvironmentVariable("SQLSERVER_PORT") ?? "14330";
-            password = password ?? Environment.GetEnvironmentVariable("SQLSERVER_PASSWORD") ?? "Standin.1";
+            password = password ?? "Standin.1";
             var c = new SqlConnection("data source=127.0.0.1," + port + ";initial catalog=" + database + ";persist security info=False;Password=" + password + ";User ID=sa;packet size=4096" + more);
             c.Open();
             return c;
@@ -135,6 +135,7 @@ namespace SqlServer.Tests
             // Permissions_List.aspx.vb's time column
             Assert.Equal("8:05", Scalar("Select CONVERT(VARCHAR,[Time_in] / 60) + ':' + RIGHT('00' + CONVERT(VARCHAR,[Time_in] % 60),2) As TimeIN From (Select 485 As Time_in) As x"));
             Assert.Equal(11, Scalar("Select Badge + 1 From Employees Where Emp_id = 1"));
+            Assert.Equal(7, Scalar("Select (5 + CASE WHEN Emp_id = 1 THEN 2 ELSE 3 END) From Employees Where Emp_id = 1"));
             Assert.Equal(0, Scalar("Select ISNULL(Max(Dur_id), 0) From Employees Where Emp_id = 99"));
             Assert.Equal("Sara", Scalar("select top 1 Name_a from Employees order by Emp_id desc"));
             Assert.Equal(2m, Scalar("Select Max (Emp_id) As The_Max_Value From Employees"));
