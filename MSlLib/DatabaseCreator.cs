@@ -79,7 +79,7 @@ namespace MSlLib.MSlLib
             StringBuilder batch = new StringBuilder();
             foreach (string line in script.Replace("\r\n", "\n").Split('\n'))
             {
-                if (Regex.IsMatch(line, @"^\s*GO\s*(--.*)?$", RegexOptions.IgnoreCase))
+                if (Regex.IsMatch(line, @"^\s*GO\s*$", RegexOptions.IgnoreCase))
                 {
                     if (batch.ToString().Trim() != "")
                         batches.Add(batch.ToString());

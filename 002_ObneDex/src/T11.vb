@@ -30,8 +30,7 @@ Module T11
 
     '------------------------------------------------------------ conversions
     Public Function IIf(ByVal Expression As Boolean, ByVal TruePart As Object, ByVal FalsePart As Object) As Object
-        If Expression Then Return TruePart
-        Return FalsePart
+        Return Interaction.IIf(Expression, TruePart, FalsePart)
     End Function
 
     Public Function Asstring(ByVal Value As Object) As String
@@ -149,7 +148,7 @@ Module T11
     End Sub
 
     Public Sub FillChar(ByRef Arr() As Byte, ByVal Count As Integer, ByVal Value As Byte)
-        For I As Integer = 0 To Math.Min(Count, Arr.Length) - 1
+        For I As Integer = 0 To Count - 1
             Arr(I) = Value
         Next
     End Sub
@@ -578,15 +577,10 @@ Module T11
     ''' machine's serial.
     ''' </summary>
     Public Function IsRegistered() As Boolean
-        Try
-            Dim AccessKey As String = "", OwnerName As String = ""
-            GetKeyStr(AccessKey, OwnerName)
-            If AccessKey = "" Then Return False
-            Return AccessKey = SLGen.GetAccessKey(GetAppSerial(), 3755243355L)
-        Catch ex As Exception
-            AddToLog("IsRegistered:" & ex.Message, errlog.InfoLog)
-            Return False
-        End Try
+        Dim AccessKey As String = "", OwnerName As String = ""
+        GetKeyStr(AccessKey, OwnerName)
+        If AccessKey = "" Then Return False
+        Return AccessKey = SLGen.GetAccessKey(GetAppSerial(), 3755243355L)
     End Function
 
 End Module

@@ -3,17 +3,12 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
-using System.Text;
 
 namespace MSlLib.MSlLib.Ini
 {
     public class IniFile
     {
         public string path;
-
-        public IniFile()
-        {
-        }
 
         public IniFile(string INIPath)
         {
@@ -31,10 +26,7 @@ namespace MSlLib.MSlLib.Ini
             int at = FindKey(lines, Section, Key);
             if (at < 0)
                 return def;
-            string value = lines[at].Substring(lines[at].IndexOf('=') + 1).Trim();
-            if (value.Length > 1 && value[0] == '"' && value[value.Length - 1] == '"')
-                value = value.Substring(1, value.Length - 2);
-            return value;
+            return lines[at].Substring(lines[at].IndexOf('=') + 1).Trim();
         }
 
         /// <summary>
@@ -43,18 +35,9 @@ namespace MSlLib.MSlLib.Ini
         /// </summary>
         public void IniWriteValue(string Section, string Key, string Value)
         {
-            Encoding enc = new UTF8Encoding(false);
             List<string> lines = new List<string>();
             if (File.Exists(path))
-            {
-                using (StreamReader reader = new StreamReader(path, enc, true))
-                {
-                    string line;
-                    while ((line = reader.ReadLine()) != null)
-                        lines.Add(line);
-                    enc = reader.CurrentEncoding;
-                }
-            }
+                lines.AddRange(File.ReadAllLines(path));
             string entry = Key + "=" + Value;
             int at = FindKey(lines.ToArray(), Section, Key);
             if (at >= 0)
@@ -72,12 +55,10 @@ namespace MSlLib.MSlLib.Ini
                     int end = sec + 1;
                     while (end < lines.Count && !lines[end].TrimStart().StartsWith("["))
                         end++;
-                    while (end > sec + 1 && lines[end - 1].Trim() == "")
-                        end--;
                     lines.Insert(end, entry);
                 }
             }
-            File.WriteAllLines(path, lines.ToArray(), enc);
+            File.WriteAllLines(path, lines.ToArray());
         }
 
         private static int FindSection(string[] lines, string section)

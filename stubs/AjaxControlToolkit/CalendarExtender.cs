@@ -2,7 +2,6 @@
 // No client script here: the box stays a plain text box, and the extender shows the date format
 // the box expects as the box's placeholder.
 using System;
-using System.ComponentModel;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 
@@ -18,14 +17,11 @@ namespace AjaxControlToolkit
 
         public string Format { get; set; }
 
-        [DefaultValue(true)]
-        public bool Enabled { get; set; } = true;
-
         protected override void OnPreRender(EventArgs e)
         {
             base.OnPreRender(e);
             var box = NamingContainer.FindControl(TargetControlID ?? "") as TextBox;
-            if (Enabled && box != null && !string.IsNullOrEmpty(Format))
+            if (box != null && !string.IsNullOrEmpty(Format))
                 box.Attributes["placeholder"] = Format;
         }
     }

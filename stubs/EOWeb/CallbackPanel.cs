@@ -30,13 +30,6 @@ namespace EO.Web
                 Execute(this, e);
         }
 
-        protected override void OnPreRender(EventArgs e)
-        {
-            base.OnPreRender(e);
-            // Makes the page carry __doPostBack for the callers' script.
-            Page.ClientScript.GetPostBackEventReference(this, "");
-        }
-
         protected override void AddAttributesToRender(HtmlTextWriter writer)
         {
             base.AddAttributesToRender(writer);

@@ -14,12 +14,6 @@ namespace EO.Web
     {
         public event ProgressTaskEventHandler RunTask;
 
-        public int Minimum
-        {
-            get { return (int?)ViewState["Minimum"] ?? 0; }
-            set { ViewState["Minimum"] = value; }
-        }
-
         public int Maximum
         {
             get { return (int?)ViewState["Maximum"] ?? 100; }
@@ -28,7 +22,7 @@ namespace EO.Web
 
         public int Value
         {
-            get { return (int?)ViewState["Value"] ?? Minimum; }
+            get { return (int?)ViewState["Value"] ?? 0; }
             set { ViewState["Value"] = value; }
         }
 
@@ -52,7 +46,7 @@ namespace EO.Web
 
         public void RaisePostBackEvent(string eventArgument)
         {
-            Value = Minimum;
+            Value = 0;
             Text = "";
             OnRunTask(new ProgressTaskEventArgs(this));
         }
@@ -65,8 +59,7 @@ namespace EO.Web
 
         protected override void RenderContents(HtmlTextWriter writer)
         {
-            int range = Math.Max(Maximum - Minimum, 1);
-            int percent = Math.Min(Math.Max((Value - Minimum) * 100 / range, 0), 100);
+            int percent = Math.Min(Math.Max(Value * 100 / Math.Max(Maximum, 1), 0), 100);
             writer.AddStyleAttribute(HtmlTextWriterStyle.BorderStyle, "solid");
             writer.AddStyleAttribute(HtmlTextWriterStyle.BorderWidth, "1px");
             writer.RenderBeginTag(HtmlTextWriterTag.Div);
@@ -106,11 +99,6 @@ namespace EO.Web
         {
             bar.Value = value;
             bar.Text = extraData ?? "";
-        }
-
-        public void UpdateProgress(int value)
-        {
-            UpdateProgress(value, bar.Text);
         }
     }
 }

@@ -30,7 +30,7 @@ using System.Xml;
 
 namespace FastReport
 {
-    public class Report : IDisposable
+    public class Report
     {
         private static readonly Regex Expression = new Regex(@"\[([^\[\]]+)\]");
 
@@ -39,13 +39,6 @@ namespace FastReport
         private readonly Dictionary<string, DataRow> currentRows = new Dictionary<string, DataRow>(StringComparer.OrdinalIgnoreCase);
         private XmlDocument definition;
         private int rowNumber;
-
-        public string FileName { get; set; }
-
-        public bool IsLoaded
-        {
-            get { return definition != null; }
-        }
 
         // True once Show or ShowPrepared asked for the prepared report to be shown.
         public bool IsShown { get; private set; }
@@ -58,27 +51,12 @@ namespace FastReport
             var doc = new XmlDocument();
             doc.Load(fileName);
             SetDefinition(doc);
-            FileName = fileName;
-        }
-
-        public void LoadFromString(string frx)
-        {
-            var doc = new XmlDocument();
-            doc.LoadXml(frx);
-            SetDefinition(doc);
         }
 
         public void RegisterData(DataTable table, string name)
         {
             data[name] = table;
             PreparedPages = null;
-        }
-
-        // Registers each table of the set under its own name.
-        public void RegisterData(DataSet dataSet, string name)
-        {
-            foreach (DataTable table in dataSet.Tables)
-                RegisterData(table, table.TableName);
         }
 
         public bool IsRegistered(string name)
@@ -90,12 +68,6 @@ namespace FastReport
         {
             parameters[name] = value;
             PreparedPages = null;
-        }
-
-        public object GetParameterValue(string name)
-        {
-            object value;
-            return parameters.TryGetValue(name, out value) ? value : null;
         }
 
         public bool Prepare()
@@ -126,12 +98,6 @@ namespace FastReport
         public void ShowPrepared()
         {
             IsShown = PreparedPages != null;
-        }
-
-        public void Dispose()
-        {
-            data.Clear();
-            PreparedPages = null;
         }
 
         private void SetDefinition(XmlDocument doc)

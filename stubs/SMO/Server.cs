@@ -1,7 +1,6 @@
-// Stands in for Microsoft.SqlServer.Management.Smo.Server, Database and DatabaseCollection of SQL
-// Server Management Objects (SMO): the server lists its databases through its ServerConnection.
+// Stands in for Microsoft.SqlServer.Management.Smo.Server and Database of SQL Server Management
+// Objects (SMO): the server lists its databases through its ServerConnection.
 using System.Collections.Generic;
-using System.Collections.ObjectModel;
 using System.Data.SqlClient;
 using Microsoft.SqlServer.Management.Common;
 
@@ -10,7 +9,6 @@ namespace Microsoft.SqlServer.Management.Smo
     public class Server
     {
         public Server()
-            : this(new ServerConnection())
         {
         }
 
@@ -21,7 +19,7 @@ namespace Microsoft.SqlServer.Management.Smo
 
         public ServerConnection ConnectionContext { get; private set; }
 
-        public DatabaseCollection Databases
+        public List<Database> Databases
         {
             get
             {
@@ -31,35 +29,15 @@ namespace Microsoft.SqlServer.Management.Smo
                 using (SqlDataReader reader = cmd.ExecuteReader())
                 {
                     while (reader.Read())
-                        list.Add(new Database(this, reader.GetString(0)));
+                        list.Add(new Database { Name = reader.GetString(0) });
                 }
-                return new DatabaseCollection(list);
+                return list;
             }
         }
     }
 
     public class Database
     {
-        public Database()
-        {
-        }
-
-        public Database(Server server, string name)
-        {
-            Parent = server;
-            Name = name;
-        }
-
-        public Server Parent { get; set; }
-
         public string Name { get; set; }
-    }
-
-    public class DatabaseCollection : ReadOnlyCollection<Database>
-    {
-        public DatabaseCollection(IList<Database> list)
-            : base(list)
-        {
-        }
     }
 }

@@ -34,14 +34,13 @@ namespace zkemkeeper
 
         private Device device;
         private string logFile;
-        private int commPassword;
         private Queue<Punch> logBuffer = new Queue<Punch>();
 
         public int CommPort { get; set; }
 
+        // The stand-in clock asks for no password.
         public bool SetCommPassword(int commKey)
         {
-            commPassword = commKey;
             return true;
         }
 

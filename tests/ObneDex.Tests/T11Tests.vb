@@ -12,7 +12,7 @@ Public Class T11Tests
         Assert.Equal("15/03/2024", T11.DateToString(20240315))
         Assert.Equal(New Date(2024, 3, 15), T11.StrToDate("15/03/2024"))
         Assert.Equal(New Date(2024, 3, 15), T11.StrToDate("2024-03-15"))
-        ' What is no date gives Delphi's day zero,.
+        ' What is no date gives Delphi's day zero.
         Assert.Equal(18991230, T11.DateToInt(T11.IntToDate(20230229)))
         Assert.Equal(18991230, T11.DateToInt(T11.StrToDate("")))
     End Sub

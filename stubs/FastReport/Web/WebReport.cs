@@ -3,9 +3,7 @@
 // ReportDataSources into it, and renders the prepared report (once Show or ShowPrepared asked for
 // it) as HTML tables, one per report page.
 using System;
-using System.Collections;
 using System.Data;
-using System.IO;
 using System.Web.UI;
 using System.Web.UI.WebControls;
 
@@ -26,10 +24,9 @@ namespace FastReport.Web
             }
         }
 
-        // The report file to load when the report has none (a path the page can map).
+        // The pages load the report themselves (LoadRep_2) and name its file or definition here too.
         public string ReportFile { get; set; }
 
-        // The report definition itself, used instead of ReportFile when given.
         public string ReportResourceString { get; set; }
 
         // The IDs of the page's data source controls (separated by ';') whose data the report shows,
@@ -51,13 +48,7 @@ namespace FastReport.Web
 
         protected override void RenderContents(HtmlTextWriter writer)
         {
-            if (report == null)
-                return;
-            if (!report.IsLoaded && !string.IsNullOrEmpty(ReportResourceString))
-                report.LoadFromString(ReportResourceString);
-            else if (!report.IsLoaded && !string.IsNullOrEmpty(ReportFile) && File.Exists(MapPathSecure(ReportFile)))
-                report.Load(MapPathSecure(ReportFile));
-            if (!report.IsShown)
+            if (report == null || !report.IsShown)
                 return;
             if ((RegisterDataSources() || report.PreparedPages == null) && !report.Prepare())
                 return;
