@@ -80,7 +80,7 @@ namespace SelsaVio.Commu
                         }
                         catch (Exception ex)
                         {
-                            OnOwner(() => OnError?.Invoke("Connection error: " + ex.Message));
+                            OnOwner(() => OnError?.Invoke("Connection error: " + ex.Message + "\r\n"));
                         }
                     }
                 }
@@ -89,7 +89,7 @@ namespace SelsaVio.Commu
             {
                 // AcceptTcpClient throws once StopListening has stopped the listener: that is no error.
                 if (listening)
-                    OnOwner(() => OnError?.Invoke("Listen error: " + ex.Message));
+                    OnOwner(() => OnError?.Invoke("Listen error: " + ex.Message + "\r\n"));
             }
             listening = false;
         }
@@ -171,7 +171,7 @@ namespace SelsaVio.Commu
             {
                 status = "500 Internal Server Error";
                 answer = "ERROR";
-                OnError?.Invoke(firstLine + ": " + ex.Message);
+                OnError?.Invoke(firstLine + ": " + ex.Message + "\r\n");
             }
 
             string response = "HTTP/1.1 " + status + "\r\nContent-Type: text/plain\r\nContent-Length: " + Encoding.UTF8.GetByteCount(answer) +
@@ -252,7 +252,7 @@ namespace SelsaVio.Commu
                 }
                 catch (Exception ex)
                 {
-                    OnError?.Invoke(table + " " + sn + " bad line \"" + line + "\": " + ex.Message);
+                    OnError?.Invoke(table + " " + sn + " bad line \"" + line + "\": " + ex.Message + "\r\n");
                 }
             }
 
