@@ -159,7 +159,7 @@ Public Class EmpTraining
         End If
         Dim sDate As String, eDate As String, period As Integer
         Dim enddate1 As DateTime
-        sDate = T11.DateToInteger(CDate(txtStartDate.Text))
+        sDate = T11.DateToInteger(T11.StrToDate(txtStartDate.Text))
         enddate1 = T11.StrToDate(txtStartDate.Text)
         ' to convert from date to integer
 

@@ -235,7 +235,7 @@ Partial Public Class EmpVacations
             Dim tnEdate As String = CStr(T11.AsIntegerF(T11.DateToInteger(tEdate)))
             Dim StrSql As String
             Try
-                StrSql = "UPDATE Emp_Vac SET [Vac_ID] = '1',Emp_ID = @Emp_ID" &
+                StrSql = "UPDATE Emp_Vac SET Emp_ID = @Emp_ID" &
                 ", Vac_Desc = @Vac_Desc, nDate = @nDate,EDate = @EDate" &
                 ", Days = @Days, V_Days = '',Vac_Type = @Vac_Type" &
                 ", Trans_Type = '0' Where [Vac_id] = @Vac_ID"

@@ -325,11 +325,12 @@ Module T11
     End Function
 
     ''' <summary>
-    ''' Reads "dd/mm/yyyy" or "yyyy/mm/dd" (also with "-" or "."). A Hijri year gives the
+    ''' Reads "dd/mm/yyyy" or "yyyy/mm/dd" (also with "-" or "."), or a stored yyyymmdd. A Hijri year gives the
     ''' Gregorian date of that Hijri day. Text that is no date gives 30/12/1899.
     ''' </summary>
     Public Function StrToDate(ByVal S As String) As Date
         Dim Parts() As String = Trim(S & "").Split("/"c, "-"c, "."c)
+        If Parts.Length = 1 AndAlso IsInteger(Parts(0)) Then Return IntToDate(CInt(Parts(0)))
         If Parts.Length <> 3 OrElse Not Parts.All(AddressOf IsInteger) Then Return ZeroDate
         Dim N As Integer = If(Parts(0).Length = 4, DateEncode(CInt(Parts(0)), CInt(Parts(1)), CInt(Parts(2))),
                                                    DateEncode(CInt(Parts(2)), CInt(Parts(1)), CInt(Parts(0))))
@@ -412,9 +413,9 @@ Module T11
         Return If(Minutes < 0, "-", "") & (Math.Abs(Minutes) \ 60).ToString("00") & ":" & (Math.Abs(Minutes) Mod 60).ToString("00")
     End Function
 
-    ''' <summary>Minutes after midnight as the "hh:mm" time of day; a time on the next day wraps.</summary>
+    ''' <summary>A number of minutes as "hh:mm"; durations go past 24 hours ("48:00" for 2880).</summary>
     Public Function IntToTimeString(ByVal Minutes As Integer) As String
-        Return Time2Str(((Minutes Mod OneDayMIns) + OneDayMIns) Mod OneDayMIns)
+        Return Time2Str(Minutes)
     End Function
 
     Public Function MinIndexStrToTimestr(ByVal S As String) As String

@@ -1058,6 +1058,7 @@ Exit_L1:
         Dim msgUnregE As String = "This is Unregistered Copy,for show only."
         ' An unregistered copy returns False before any database change.
         If Isregistered = False Then
+            Me.ErrorMessage = T11.IIf(RightLeft, msgUnregA, msgUnregE)
             PostTransActions = False
             Exit Function
         End If

@@ -115,6 +115,7 @@ Public Class OperationsTests
         Assert.DoesNotContain("disabled", Regex.Match(open.Html, "<input[^>]*name=""btn_Ok""[^>]*>").Value)
         Assert.NotEqual("0", open.Value("Unpostedrecords"))
         Dim posted As Page = u.Submit(open, "btn_Ok")
+        Assert.Contains("alert('This is Unregistered Copy,for show only.')", posted.Html)
         Assert.Equal("0", posted.Value("Unpostedrecords"))
         Assert.Equal("False", Site.Rows("SELECT Posted FROM Emp_Trans WHERE Emp_id = 14"))
         Assert.Equal("0", Site.Rows("SELECT COUNT(*) FROM Emp_days WHERE Emp_id = 14"))

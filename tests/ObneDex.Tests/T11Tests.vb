@@ -44,7 +44,7 @@ Public Class T11Tests
         Assert.Equal(510, T11.TimeToMinIndex(T11.TimeToInt(T11.STrToTime("08:30"))))
         Assert.Equal("510", T11.TimestrToMinIndexStr("08:30"))
         Assert.Equal("08:30", T11.MinIndexStrToTimestr("510"))
-        Assert.Equal("00:30", T11.IntToTimeString(1470))
+        Assert.Equal("24:30", T11.IntToTimeString(1470))
         Assert.Equal("25:30", T11.Time2Str(1530))
         ' A shift ending before it starts runs past midnight (Schedules' total duty).
         Assert.Equal(480, T11.MinBetween(T11.STrToTime("22:00"), T11.STrToTime("06:00")))

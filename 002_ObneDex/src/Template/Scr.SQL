@@ -147,10 +147,10 @@ CREATE TABLE [Table_03] (
   [Time_in] int NULL DEFAULT 0,
   [Time_out] int NULL DEFAULT 0,
   [Whole_Day] bit NULL DEFAULT 0,
-  [Remarks] nvarchar(255) NULL,
   [Posted] bit NULL DEFAULT 0,
-  [Is_Accepted] bit NULL DEFAULT 0,
+  [Remarks] nvarchar(255) NULL,
   [User_id] int NULL,
+  [Is_Accepted] bit NULL DEFAULT 0,
   [Added_Emp_ID] money NULL,
   [Managed_Emp_ID] money NULL)
 GO
