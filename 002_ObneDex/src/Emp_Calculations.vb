@@ -160,6 +160,7 @@ Public Class Emp_Calculations
         ResetTDays_Dur(dest.Days)
         Dim i, DayWeek As Integer
         For DayWeek = 0 To dest.Days.Length - 1
+            dest.Days(DayWeek).Total_duty = orgin.Days(DayWeek).Total_duty
             For i = 0 To 4
                 dest.Days(DayWeek).TStart(i) = AsIntegerF(orgin.Days(DayWeek).TStart(i))
             Next
@@ -263,12 +264,10 @@ Public Class Emp_Calculations
             If code <> dr(19) Then
                 Redim_TimeListData_Rec(TimeList, TimeList.Count() + 1)
                 code = dr(19)
-            Else
-                Continue For
             End If
             id = TimeList.Length - 1
             TimeList(id).Dur_id = AsIntegerF(dr(19))
-            For DayWeek = 1 To 7
+            For DayWeek = AsIntegerF(dr(0)) To AsIntegerF(dr(0))
                 TimeList(id).Days(DayWeek).Is_Vac = dr(1)
                 TimeList(id).Days(DayWeek).Total_duty = AsIntegerF(dr(18))
                 For i = 1 To 4
@@ -832,8 +831,6 @@ Public Class Emp_Calculations
                             Else
                                 EmpData(d).Total_DayVac = EmpData(d).Total_DayVac + 1
                             End If
-                            dStart = IncDay(dStart, 1)
-                            nDate1 = DateToInt(dStart)
 
                         ElseIf LocateDtTable(dt_, "Emp_ID;Trans_date", New Object() {EmpData(d).Emp_id, nDate1}, drtime) Then
                             i = 0
@@ -1042,12 +1039,10 @@ Public Class Emp_Calculations
                     ElseIf (dayM > 31) Or (dayM = 0) Then
                         Continue For
                     ElseIf (dayM <= 31) And (dayM > 28) Then
-                        If SetupData.UseHijri Then
                             If Not IsDate_(i) Then
                                 Continue For
                             End If
                             If Not IsDate_(i) Then Continue For
-                        End If
                     End If
 
                     If Not LocateDtTable(Dt_TimeData, "nDate;Emp_Id", New Object() {i, q("Emp_id")}, drs) Then

@@ -37,6 +37,9 @@ Public Class Employee_Absence_Record
 
     Public Function IsEmpVacation(ByVal Emp_id As Double, ByVal EDate As Date, ByVal Vdays() As TVdays_) As Boolean
         Dim i As Integer = Vdays.Count
+        For i = 0 To Vdays.Count - 1
+            If Vdays(i).Emp_id = Emp_id And EDate >= IntToDate(Vdays(i).nDate) And EDate <= IncDay(IntToDate(Vdays(i).nDate), Vdays(i).Days - 1) Then Return True
+        Next
         Return False
 
     End Function
@@ -161,7 +164,7 @@ Public Class Employee_Absence_Record
         If cri = "" Then
             RecSet = OpenRecordSet("Select Dur_id, Day_id From Times_b Where Is_Vac=" & Asstring(TRUE_VALUE))
         Else
-            RecSet = OpenRecordSet("Select Dur_id, Day_id From Times_b Where (Is_Vac=" & Asstring(TRUE_VALUE) & ") and " & cri)
+            RecSet = OpenRecordSet("Select Dur_id, Day_id From Times_b Where (Is_Vac=" & Asstring(TRUE_VALUE) & ") and Dur_id In (Select Dur_id From Employees Where " & cri & ")")
         End If
         If Not RecSet Is Nothing Then
             ReDim WDays(RecSet.Rows.Count - 1)
@@ -177,7 +180,7 @@ Public Class Employee_Absence_Record
         If cri = "" Then
             RecSet = OpenRecordSet("Select emp_id,ndate,Days From Emp_Vac")
         Else
-            RecSet = OpenRecordSet("Select emp_id,ndate,Days From Emp_Vac Where " & cri)
+            RecSet = OpenRecordSet("Select emp_id,ndate,Days From Emp_Vac Where emp_id In (Select Emp_id From Employees Where " & cri & ")")
         End If
         If Not RecSet Is Nothing Then
             ReDim Vdays(RecSet.Rows.Count - 1)
@@ -206,42 +209,45 @@ Public Class Employee_Absence_Record
             TempDate = FromDt
         End If
 
-        DecodeDate(TempDate, y, m, d)
-        If IsHoliday(m, d, HDays) Then TempDate = IncDay(TempDate, 1)
-        d = nDayofWeek(TempDate)
-        d = d + 1
-        If d > 7 Then d = 1
-        u = "Select Employees.Emp_id, Employees.Dur_id, Employees.Name_a, Employees.Name_e,Firms.Name_a, Firms.Name_e " & _
-            "From ( Employees " & _
-            "Inner Join Firms ON (Employees.Firm_id=Firms.Firm_id) )  " & _
-            "Where " & _
-            "((Emp_id Not In (Select Emp_id From Emp_days Where ((Total_Duty + Total_Late + Total_Over )>0 ) And nDate=" & _
-            IntToStr(DateToInt(TempDate)) & ")" & cri & _
-            ") And " & _
-            "(Emp_id Not In (Select Emp_id From Emp_Trans Where (Trans_Date=" & _
-            IntToStr(DateToInt(TempDate)) & ")" & cri & _
-            ")))"
-        RecSet = OpenRecordSet(u)
+        Do While TempDate <= ToDt
+            DecodeDate(TempDate, y, m, d)
+            If IsHoliday(m, d, HDays) Then
+                TempDate = IncDay(TempDate, 1)
+                Continue Do
+            End If
+            d = nDayofWeek(TempDate)
+            d = d + 1
+            If d > 7 Then d = 1
+            u = "Select Employees.Emp_id, Employees.Dur_id, Employees.Name_a, Employees.Name_e,Firms.Name_a, Firms.Name_e " & _
+                "From ( Employees " & _
+                "Inner Join Firms ON (Employees.Firm_id=Firms.Firm_id) )  " & _
+                "Where " & _
+                "((Emp_id Not In (Select Emp_id From Emp_days Where ((Total_Duty + Total_Late + Total_Over )>0 ) And nDate=" & _
+                IntToStr(DateToInt(TempDate)) & ")" & cri & _
+                ") And " & _
+                "(Emp_id Not In (Select Emp_id From Emp_Trans Where (Trans_Date=" & _
+                IntToStr(DateToInt(TempDate)) & ")" & cri & _
+                ")))"
+            RecSet = OpenRecordSet(u)
 
-        ReDim EData(j + RecSet.Rows.Count - 1)
-        i = 0
-        iCount = 0
-        If Not sender Is Nothing Then e.UpdateProgress(0, "Running...")
+            ReDim Preserve EData(j + RecSet.Rows.Count - 1)
+            i = 0
+            iCount = 0
+            If Not sender Is Nothing Then e.UpdateProgress(0, "Running...")
 
 
-        For Each CurEmp In RecSet.Rows
-            If Not sender Is Nothing Then
-                If e.IsStopped Then
-                    Exit For
+            For Each CurEmp In RecSet.Rows
+                If Not sender Is Nothing Then
+                    If e.IsStopped Then
+                        Exit For
+                    End If
                 End If
-            End If
-            i += 1
-            iCount += 1
-            If Not sender Is Nothing Then
-                If iCount >= sender.Maximum Then iCount = 0
-                e.UpdateProgress(iCount, "operating ....")
-            End If
-            Do While FromDt <= ToDt
+                i += 1
+                iCount += 1
+                If Not sender Is Nothing Then
+                    If iCount >= sender.Maximum Then iCount = 0
+                    e.UpdateProgress(iCount, "operating ....")
+                End If
                 If IsWeeklyHoliday(AsIntegerF(CurEmp(1)), d, WDays) Or IsEmpVacation(AscurrencyF(CurEmp(0)), TempDate, Vdays) Then
                 Else
 
@@ -249,18 +255,19 @@ Public Class Employee_Absence_Record
                     EData(j).TheEmp = AscurrencyF(CurEmp(0))
                     If IsArabic() Then
                         EData(j).TheName = Asstring(CurEmp(2))
-                        EData(j).TheFirm = CStr(AsIntegerF(CurEmp(4)))
+                        EData(j).TheFirm = Asstring(CurEmp(4))
                     Else
                         EData(j).TheName = Asstring(CurEmp(3))
-                        EData(j).TheFirm = CStr(AsIntegerF(CurEmp(5)))
+                        EData(j).TheFirm = Asstring(CurEmp(5))
                     End If
                     Inc(j, 1)
                 End If
-                FromDt = IncDay(FromDt, 1)
-            Loop
 
-        Next
-        RecSet.Dispose()
+            Next
+            RecSet.Dispose()
+            TempDate = IncDay(TempDate, 1)
+        Loop
+        ReDim Preserve EData(j - 1)
         RecSet = Nothing
 
         If IsSumaryRep Then
@@ -290,10 +297,10 @@ Public Class Employee_Absence_Record
                 TAbs(i).Totaldays = 0
                 If IsArabic() Then
                     TAbs(i).TheName = Asstring(EmpRec(1))
-                    TAbs(i).TheFirm = CStr(AsIntegerF(EmpRec(3)))
+                    TAbs(i).TheFirm = Asstring(EmpRec(3))
                 Else
                     TAbs(i).TheName = Asstring(EmpRec(2))
-                    TAbs(i).TheFirm = CStr(AsIntegerF(EmpRec(4)))
+                    TAbs(i).TheFirm = Asstring(EmpRec(4))
                 End If
 
 

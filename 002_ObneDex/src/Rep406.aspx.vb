@@ -34,7 +34,7 @@ Partial Public Class RepOverTime
         T11_AdoDB.Add("Emp_days.Total_over > 0", Cri)
         T11_AdoDB.Add("Employees.Admin= 0", Cri)
         ' firm ID.
-        If Search_CRI1.Ch_Group_ID And Not IsEmpty(Search_CRI1.Group_ID) Then
+        If Search_CRI1.Ch_Firm_ID And Not IsEmpty(Search_CRI1.Firm_ID) Then
             ' Val gives 0 for non-numeric text and 12 for "12abc". InvariantCulture keeps a dot as
             ' decimal separator under any server culture.
             T11_AdoDB.Add("[Firms].[Firm_id] =" + Val(Search_CRI1.Firm_ID).ToString(System.Globalization.CultureInfo.InvariantCulture), Cri)

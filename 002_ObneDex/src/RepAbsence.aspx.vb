@@ -121,7 +121,7 @@ Public Class RepAbsence
 
         absenceRecord = New Employee_Absence_Record
         absenceRecord.IsSumaryRep = cbSumaryReport.Checked
-        absenceRecord.GenData(Me.Cri, DateToInt(StrToDate(Date_From_TO1.DateFrom)), DateToInt(StrToDate(Date_From_TO1.DateTo)), CType(sender, EO.Web.ProgressBar), e)
+        absenceRecord.GenData(Trim(Txt), DateToInt(StrToDate(Date_From_TO1.DateFrom)), DateToInt(StrToDate(Date_From_TO1.DateTo)), CType(sender, EO.Web.ProgressBar), e)
         absenceRecord.FillEmpDb(db1, CType(sender, EO.Web.ProgressBar), e)
 
         System.Web.HttpContext.Current.Session("Absence_db1") = db1

@@ -27,12 +27,12 @@ Public Class RepIncorrectTrans
                                IIf(Setupdata.UseHijri, DateTo, Date_From_TO1.DateTo) + ")"
         VarLisT.VarLisT.Add(varstr)
 
-        Add(Cri, " (Emp_Trans.Posted=0) And (Check_in<>Check_out) ")
-        Add(Cri, " (Employees.Admin=0) ")
+        Add(" (Emp_Trans.Posted=0) And (Check_in<>Check_out) ", Cri)
+        Add(" (Employees.Admin=0) ", Cri)
 
         If Not IsEmpty(Date_From_TO1.DateFrom) And Not IsEmpty(Date_From_TO1.DateTo) Then
-            Cri = "( [Trans_Date] Between " & Asstring(DateToInt(StrToDate(Date_From_TO1.DateFrom))) & " And " & _
-                  Asstring(DateToInt(StrToDate(Date_From_TO1.DateTo))) & ")"
+            Add("( [Trans_Date] Between " & Asstring(DateToInt(StrToDate(Date_From_TO1.DateFrom))) & " And " & _
+                  Asstring(DateToInt(StrToDate(Date_From_TO1.DateTo))) & ")", Cri)
         End If
     End Sub
 

@@ -24,8 +24,8 @@ Public Class RepPermission_426
         If Not IsEmpty(Date_From_TO1.DateFrom) And Not IsEmpty(Date_From_TO1.DateTo) Then
             Cri = "( [Trans_Date] Between " + Asstring(DateToInt(StrToDate(Date_From_TO1.DateFrom))) + " And " + Asstring(DateToInt(StrToDate(Date_From_TO1.DateTo))) + ")"
         End If
-        Add(Cri, "(Check_in = Check_out) And (Permission <> 0) ")
-        Add(Cri, "(Employees.Admin=" + Asstring(FALSE_VALUE) + ")")
+        Add("(Check_in = Check_out) And (Permission <> 0) ", Cri)
+        Add("(Employees.Admin=" + Asstring(FALSE_VALUE) + ")", Cri)
 
         If Search_CRI1.Ch_Firm_ID Then
             Add("[Firms].[Firm_id] = @Firm_ID", Cri)

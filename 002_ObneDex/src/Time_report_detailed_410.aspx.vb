@@ -135,6 +135,9 @@ Public Class Time_report_detailed_410
 
 
         BuildCriteria(Cri, Varlist)
+        If CShowOverTime.Checked Then
+            T11.AddTo("Emp_days.Total_Over>0", Cri, True)
+        End If
 
         If EmployeeLogin Then
             SetEmpCRI(Cri, "Emp_Days")
@@ -180,11 +183,6 @@ Public Class Time_report_detailed_410
             Str = T11.StringReplace_(Str, "@6", "")
             Str = T11.StringReplace_(Str, "@7", "")
         End If
-
-        If CShowOverTime.Checked Then
-            T11.AddTo("Emp_days.Total_Over>0", Cri, True)
-        End If
-
 
         Dim rpfn2 As String
         If CExpandTrans.Checked Then

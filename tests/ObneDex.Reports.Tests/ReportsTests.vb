@@ -7,8 +7,8 @@ Imports Xunit
 ''' <summary>
 ''' The report pages (~/Main/Reports) over HTTP for the logged-in admin: each computes its rows with its own
 ''' code for the period and criteria entered and shows them through its report file. Every test works on its
-''' own employees and dates; the firm, the day shift (08:00-16:00, 10 minutes' grace, Friday off) and the
-''' official holiday (23 September) are shared.
+''' own employees and dates; the two departments, the day shift (08:00-16:00, 10 minutes' grace, Friday off), the
+''' split shift (08:00-12:00 and 16:00-20:00, Saturday and Friday off) and the official holiday (23 September) are shared.
 ''' </summary>
 Public Class ReportsTests
     Implements IClassFixture(Of Site)
@@ -20,9 +20,14 @@ Public Class ReportsTests
         Me.Site = site
         If Not Seeded Then
             site.Exec("INSERT INTO Firms (Firm_id, Parent_id, Name_a, Name_e, Firm_Code) VALUES (1, 0, N'الرئيسي', 'Main', '1')")
+            site.Exec("INSERT INTO Firms (Firm_id, Parent_id, Name_a, Name_e, Firm_Code) VALUES (2, 0, N'الفرع', 'Branch', '2')")
             site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Total_duty, Shift_Type) VALUES (1, N'دوام', 'Day shift', 480, 1)")
             For d As Integer = 1 To 7
                 site.Exec("INSERT INTO Times_b (Dur_id, Day_id, Is_Vac, Total_duty, nStart_1, nEnd_1, Late_1) VALUES (1, @p0, " & If(d = 7, "1, 0, 0, 0, 0)", "0, 480, 480, 960, 10)"), d)
+            Next
+            site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Total_duty, Shift_Type) VALUES (3, N'دوام مجزأ', 'Split shift', 480, 1)")
+            For d As Integer = 1 To 7
+                site.Exec("INSERT INTO Times_b (Dur_id, Day_id, Is_Vac, Total_duty, nStart_1, nEnd_1, nStart_2, nEnd_2) VALUES (3, @p0, " & If(d = 1 OrElse d = 7, "1, 0, 0, 0, 0, 0)", "0, 480, 480, 720, 960, 1200)"), d)
             Next
             site.Exec("INSERT INTO Table_01 (Vac_id, Month_id, Day_id, Description) VALUES (1, 9, 23, 'National day')")
             Seeded = True
@@ -58,21 +63,19 @@ Public Class ReportsTests
         Assert.Equal({"31.0000 | موظف 31 | Employee 31 | 31 | الرئيسي | Main"}, Rows(page))
     End Sub
 
-    <Fact>
-    Public Sub LateReportListsTheLateDaysWithTheMinutesLate()
-        Employee(40)
-        Employee(41)
-        Day(40, #3/2/2021#, 455, 25, 0)
-        Day(41, #3/2/2021#, 480, 0, 0)
-        Assert.Equal({"40.0000 | موظف 40 | Employee 40 | 20210302 | 25 | 455"}, Rows(Show("Rep405.aspx", "btnOk", #3/1/2021#, #3/3/2021#)))
-    End Sub
-
-    <Fact>
-    Public Sub OvertimeReportListsTheDaysWithOvertime()
-        Employee(42)
-        Day(42, #4/1/2021#, 480, 0, 0)
-        Day(42, #4/2/2021#, 480, 0, 60)
-        Assert.Equal({"42.0000 | موظف 42 | Employee 42 | 20210402 | 60 | 480"}, Rows(Show("Rep406.aspx", "btnOk", #4/1/2021#, #4/3/2021#)))
+    <Theory>
+    <InlineData("Rep405.aspx", 40, 41, 25, 0, "20210302 | 25 | 455")>
+    <InlineData("Rep406.aspx", 42, 44, 0, 60, "20210302 | 60 | 480")>
+    Public Sub LateAndOvertimeReportsListTheDaysOfTheChosenDepartment(url As String, id As Integer, branchId As Integer, late As Integer, over As Integer, row As String)
+        Employee(id)
+        Employee(branchId, firm:=2)
+        For Each e As Integer In {id, branchId}
+            Day(e, #3/1/2021#, 480, 0, 0)
+            Day(e, #3/2/2021#, 480 - late, late, over)
+        Next
+        Dim u As Browser = Site.Admin()
+        Dim page As Page = u.Submit(Department(u, url), "btnOk", Period(#3/1/2021#, #3/3/2021#).Concat({"Search_CRI1$cmbDepartment", "1"}).ToArray())
+        Assert.Equal({id & ".0000 | موظف " & id & " | Employee " & id & " | " & row}, Rows(page))
     End Sub
 
     <Fact>
@@ -95,10 +98,13 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
-    Public Sub PermissionsReportListsThePermissions()
+    Public Sub PermissionsReportListsThePermissionsButNotTheAccessControlEmployees()
         Employee(48)
+        Employee(70, admin:=1)
         Trans(48, #5/10/2021#, 1, 480, 960, 1, 1, 1)
-        Site.Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Time_in, Time_out, Check_in, Check_out, Posted, Dur_id, Permission, Remarks) VALUES (48, 20210510, 2, 600, 690, 1, 1, 1, 1, 1, 'Bank')")
+        For Each id As Integer In {48, 70}
+            Site.Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Time_in, Time_out, Check_in, Check_out, Posted, Dur_id, Permission, Remarks) VALUES (@p0, 20210510, 2, 600, 690, 1, 1, 1, 1, 1, 'Bank')", id)
+        Next
         Assert.Equal({"48.0000 | موظف 48 | Employee 48 | 20210510 | 600 | 690 | Bank"}, Rows(Show("RepPermission_426.aspx", "btnok", #5/10/2021#, #5/10/2021#)))
     End Sub
 
@@ -123,12 +129,14 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
-    Public Sub DetailedTimeReportShowsEachDaysPostedTransactionsAndTotals()
+    Public Sub DetailedTimeReportShowsTheOvertimeDaysPostedTransactionsAndTotals()
         Employee(52)
         Day(52, #6/13/2021#, 480, 0, 0)
+        Day(52, #6/14/2021#, 480, 0, 30)
         Trans(52, #6/13/2021#, 1, 480, 960, 1, 1, 1)
-        Assert.Equal({"52.0000 | موظف 52 | Employee 52 | 20210613 | 480 | 960 |  |  | 480 | 0 | 0 | "},
-                     Rows(Calculate("Time_report_detailed_410.aspx", "btnPrev", #6/13/2021#, #6/13/2021#)))
+        Trans(52, #6/14/2021#, 1, 480, 990, 1, 1, 1)
+        Assert.Equal({"52.0000 | موظف 52 | Employee 52 | 20210614 | 480 | 990 |  |  | 480 | 0 | 30 | "},
+                     Rows(Calculate("Time_report_detailed_410.aspx", "btnPrev", #6/13/2021#, #6/14/2021#, "CShowOverTime", "on")))
     End Sub
 
     <Fact>
@@ -167,21 +175,31 @@ Public Class ReportsTests
     <Fact>
     Public Sub DayStatusShowsEveryDayOfThePeriodWithItsTotals()
         Employee(59)
-        Day(59, #8/1/2021#, 470, 10, 0)
-        Dim shown As String() = Rows(Calculate("Day_Status_421.aspx", "btnPrevRep", #8/1/2021#, #8/2/2021#))
-        Assert.Equal({"59.0000 | موظف 59 | Employee 59 | 20210801 | 470 | 10 | 0 | ", "59.0000 | موظف 59 | Employee 59 | 20210802 | 0 | 0 | 0 | 0"},
+        Day(59, #2/28/2024#, 470, 10, 0)
+        Dim shown As String() = Rows(Calculate("Day_Status_421.aspx", "btnPrevRep", #2/28/2024#, #3/1/2024#))
+        Assert.Equal({"59.0000 | موظف 59 | Employee 59 | 20240228 | 470 | 10 | 0 | ", "59.0000 | موظف 59 | Employee 59 | 20240229 | 0 | 0 | 0 | 0", "59.0000 | موظف 59 | Employee 59 | 20240301 | 0 | 0 | 0 | 0"},
                      shown.Where(Function(r) r.Contains("Employee 59")))
     End Sub
 
     <Theory>
-    <InlineData("SalarySummary.aspx", 60)>
-    <InlineData("Performace_430.aspx", 61)>
-    Public Sub SalaryAndPerformanceSummariesCountTheDaysOfEachEmployee(url As String, id As Integer)
+    <InlineData("SalarySummary.aspx", 60, 66, "")>
+    <InlineData("Performace_430.aspx", 61, 67, ".0000")>
+    Public Sub SalaryAndPerformanceSummariesCountTheDaysAndHoursOfEachEmployee(url As String, id As Integer, splitId As Integer, decimals As String)
+        ' Saturday 4 to Friday 10 March 2023: the day shift's six days, worked Saturday (10 minutes late) to
+        ' Monday, on vacation Tuesday and Wednesday, absent Thursday; the split shift's five days, worked Sunday.
         Employee(id)
-        Day(id, #8/8/2021#, 480, 0, 60)
-        Trans(id, #8/8/2021#, 1, 480, 1020, 1, 1, 1)
-        Dim shown As String() = Rows(Calculate(url, "btnPrev", #8/8/2021#, #8/9/2021#))
-        Assert.Contains(shown, Function(r) Regex.IsMatch(r, "^" & id & "(\.0000)? \| موظف " & id & " \| Employee " & id & " \| 1 \| 1 \| 0 \| 480 \| 0 \| 60 \| "))
+        Employee(splitId, dur:=3)
+        Day(splitId, #3/5/2023#, 480, 0, 0)
+        Trans(splitId, #3/5/2023#, 1, 480, 720, 1, 1, 1, 3)
+        Trans(splitId, #3/5/2023#, 2, 960, 1200, 1, 1, 1, 3)
+        For Each d As Date In {#3/4/2023#, #3/5/2023#, #3/6/2023#}
+            Day(id, d, If(d.Day = 4, 470, 480), If(d.Day = 4, 10, 0), 0)
+            Trans(id, d, 1, If(d.Day = 4, 490, 480), 960, 1, 1, 1)
+        Next
+        Site.Exec("INSERT INTO Emp_Vac (Vac_ID, Emp_ID, Vac_Desc, nDate, EDate, Days, Vac_Type, Trans_Type) VALUES (@p0, @p0, 'Leave', 20230307, 20230308, 2, 1, 0)", id)
+        Dim shown As String() = Rows(Calculate(url, "btnPrev", #3/4/2023#, #3/10/2023#))
+        Assert.Contains(id & decimals & " | موظف " & id & " | Employee " & id & " | 3 | 1 | 2 | 1430 | 10 | 0 | 48:00 |   Annual vacation:2", shown)
+        Assert.Contains(splitId & decimals & " | موظف " & splitId & " | Employee " & splitId & " | 1 | 4 | 0 | 480 | 0 | 0 | 40:00 | ", shown)
     End Sub
 
     <Fact>
@@ -211,10 +229,20 @@ Public Class ReportsTests
     End Sub
 
     <Fact>
-    Public Sub AbsenceReportListsTheAbsentDay()
+    Public Sub AbsenceReportListsTheAbsentDaysOfTheChosenDepartment()
+        ' Sunday 6 to Friday 11 March 2022 (Friday off): one employee absent Tuesday, one on vacation Monday and
+        ' Tuesday, one of the other department absent throughout.
         Employee(65)
-        Dim shown As String() = Rows(Calculate("RepAbsence.aspx", "btnPrevRep", #11/7/2021#, #11/7/2021#))
-        Assert.Contains(shown, Function(r) r.StartsWith("Employees absent in Sunday 07 November 2021 | "))
+        Employee(68)
+        Employee(69, firm:=2)
+        For Each d As Date In {#3/6/2022#, #3/7/2022#, #3/9/2022#, #3/10/2022#}
+            Day(65, d, 480, 0, 0)
+            If d.Day <> 7 Then Day(68, d, 480, 0, 0)
+        Next
+        Site.Exec("INSERT INTO Emp_Vac (Vac_ID, Emp_ID, Vac_Desc, nDate, EDate, Days, Vac_Type, Trans_Type) VALUES (68, 68, 'Leave', 20220307, 20220308, 2, 1, 0)")
+        Dim u As Browser = Site.Admin()
+        Dim done As Page = u.PostBack(Department(u, "RepAbsence.aspx"), "ProgressBar2", "", Period(#3/6/2022#, #3/11/2022#).Concat({"Search_CRI1$cmbDepartment", "1"}).ToArray())
+        Assert.Equal({"Employees absent in Tuesday 08 March 2022 | 65 | Employee 65 | Main"}, Rows(u.Submit(done, "btnPrevRep")).Where(Function(r) Regex.IsMatch(r, "\| (65|68|69) \|")))
     End Sub
 
     <Fact>
@@ -231,11 +259,16 @@ Public Class ReportsTests
     End Function
 
     ''' <summary>The report page after its progress bar ran the calculation for the period and button showed the result.</summary>
-    Private Function Calculate(url As String, button As String, from As Date, [to] As Date) As Page
+    Private Function Calculate(url As String, button As String, from As Date, [to] As Date, ParamArray fields As String()) As Page
         Dim u As Browser = Site.Admin()
-        Dim done As Page = u.PostBack(u.Open("Main/Reports/" & url), "ProgressBar2", "", Period(from, [to]))
+        Dim done As Page = u.PostBack(u.Open("Main/Reports/" & url), "ProgressBar2", "", Period(from, [to]).Concat(fields).ToArray())
         Assert.Contains("The task is done!", done.Html)
         Return u.Submit(done, button)
+    End Function
+
+    ''' <summary>The report page with its department box ticked, so that its list of departments shows.</summary>
+    Private Shared Function Department(u As Browser, url As String) As Page
+        Return u.PostBack(u.Open("Main/Reports/" & url), "Search_CRI1$ChDepartment", "", "Search_CRI1$ChDepartment", "on")
     End Function
 
     Private Shared Function Period(from As Date, [to] As Date) As String()
@@ -249,8 +282,8 @@ Public Class ReportsTests
             Select(Function(td) WebUtility.HtmlDecode(td.Groups(1).Value)))).ToArray()
     End Function
 
-    Private Sub Employee(id As Integer)
-        Site.Exec("INSERT INTO Employees (Emp_id, Firm_id, Dur_id, Name_a, Name_e, Badge, Admin, Group_id, National_id) VALUES (@p0, 1, 1, @p1, @p2, @p3, 0, 0, 0)", id, "موظف " & id, "Employee " & id, CStr(id))
+    Private Sub Employee(id As Integer, Optional firm As Integer = 1, Optional dur As Integer = 1, Optional admin As Integer = 0)
+        Site.Exec("INSERT INTO Employees (Emp_id, Firm_id, Dur_id, Name_a, Name_e, Badge, Admin, Group_id, National_id) VALUES (@p0, @p4, @p5, @p1, @p2, @p3, @p6, 0, 0)", id, "موظف " & id, "Employee " & id, CStr(id), firm, dur, admin)
     End Sub
 
     Private Sub Day(id As Integer, d As Date, duty As Integer, late As Integer, over As Integer)

@@ -9,9 +9,8 @@
         <uc:Master ID="Master1" runat="server" />
         <h2><asp:Label ID="Label6" runat="server" Text="الحركات الغير صحيحة / Incorrect transactions" /></h2>
         <uc:Date_From_TO ID="Date_From_TO1" runat="server" />
-        <uc:Search_CRI ID="Search_CRI1" runat="server" />
         <asp:Button ID="btnok" runat="server" Text="عرض / Show" />
-        <asp:TextBox ID="txtSQL" runat="server" Visible="false" Text="SELECT Emp_Trans.Emp_id, Employees.Name_a, Employees.Name_e, Emp_Trans.Trans_date, Emp_Trans.Trans_id, Emp_Trans.Time_in, Emp_Trans.Time_out, Emp_Trans.Dur_id FROM (Emp_Trans INNER JOIN Employees ON Emp_Trans.Emp_id = Employees.Emp_id AND Emp_Trans.Posted = 0 AND Emp_Trans.Check_in != Emp_Trans.Check_out AND Employees.Admin = 0) LEFT JOIN Firms ON Employees.Firm_id = Firms.Firm_id" />
+        <asp:TextBox ID="txtSQL" runat="server" Visible="false" Text="SELECT Emp_Trans.Emp_id, Employees.Name_a, Employees.Name_e, Emp_Trans.Trans_date, Emp_Trans.Trans_id, Emp_Trans.Time_in, Emp_Trans.Time_out, Emp_Trans.Dur_id FROM (Emp_Trans INNER JOIN Employees ON Emp_Trans.Emp_id = Employees.Emp_id) LEFT JOIN Firms ON Employees.Firm_id = Firms.Firm_id" />
         <asp:SqlDataSource ID="db" runat="server" />
         <fr:WebReport ID="Rep" runat="server" />
     </form>
