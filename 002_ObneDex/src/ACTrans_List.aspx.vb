@@ -115,8 +115,6 @@ Public Class ACTrans_List
         End If
 
 
-        CurDate = Session("CurDate")
-        txtDate.Text = DateToString(IIf(Setupdata.UseHijri, ConvertDate(CurDate), CurDate))
         CurDate = Session("ChangeDate")
 
 
@@ -193,7 +191,7 @@ Public Class ACTrans_List
         Time_out = txtTime_out.Text
 
         SQL = "Update [Emp_ACTrans]" + _
-          "Set  [Time_in]=" + TimestrToMinIndexStr(Time_In) + "  ," + _
+          "Set  [TransTime]=" + TimestrToMinIndexStr(Time_In) + "  ," + _
           "[Time_out]=" + TimestrToMinIndexStr((Time_out)) + "  , " + _
          "[Check_in]=" + IIf(Trim(Time_In) <> "", "1", "0") + "  ," + _
           "[Check_out]=" + IIf(Trim(Time_out) <> "", "1", "0") + "  , " + _

@@ -154,10 +154,10 @@ Public Class Access_Control
         End Try
 
         If Trm_Ds.Tables(0).Rows.Count = 0 Then Exit Sub
-        Drow = Trm_Ds.Tables(0).Rows(0)
 
         CZKEM1 = New zkemkeeper.CZKEM
         If IsEmpty(CmbClocks.Text) Then Exit Sub
+        Drow = Trm_Ds.Tables(0).Select("Clock_ID=" & Val(CmbClocks.Text))(0)
 
         CopyClock(Drow.Item("Settings").ToString, Drow.Item("Terminal_ID").ToString, AsIntegerF(Drow.Item("Connection_Type")), AsIntegerF(Drow.Item("Clock_ID")))
         If Clock_Setting.Password <> "" Then Call CZKEM1.SetCommPassword(StrToInt(Clock_Setting.Password)) 'if you no poassword ,don't write this line
@@ -435,7 +435,7 @@ Public Class Access_Control
 
         If bRet Then
             j = 1
-            For i = 0 To UnlockComb.Length - 1
+            For i = 1 To UnlockComb.Length
 
                 oneValue = copy(UnlockComb, i, 1)
                 If oneValue <> ":" Then

@@ -117,10 +117,6 @@ Partial Public Class Emp_Durations
                 TreeView1 = tmp
                 BindGridView()
             End If
-            ' Load runs before the click handlers, so the buttons read the day from the session,
-            ' not from the box.
-            D = CInt(Session("CurDate"))
-            txtDate.Text = DateToString(CInt(IIf(Setupdata.UseHijri, ConvertDate(D), D)))
             D = CInt(Session("ChangeDate"))
 
         End If

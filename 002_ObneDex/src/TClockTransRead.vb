@@ -2017,21 +2017,21 @@ Public Class TClockTransRead
         ResetTimes_b()
     End Sub
     ''' <summary>
-    ''' Parses one line of the common trans file. Outside BioStar the fields follow AddToTransFile:
-    ''' date, badge or serial, time, type 0/1/2, clock id, photo. Changing either side means
-    ''' changing the other.
+    ''' Parses one line of the common trans file. The fields follow AddToTransFile: date, badge or
+    ''' serial, time, type 0/1/2, clock id, photo (BioStar reads the first three). Changing either
+    ''' side means changing the other.
     ''' </summary>
     Public Sub StrToTEmp_Trans_Rec(ByRef EmpRec As TEmp_Trans_Rec, ByVal strLine As String)
         Dim StrTime As String
         Dim Tmp As String
         Dim xxDate As Date
         If Machine_Type = TMachineType.BioStar Then
-            EmpRec.Badge = GetToken(strLine, " ")
+            EmpRec.Trans_Date = StrToInt(GetToken(strLine, ","))
+            EmpRec.Badge = GetToken(strLine, ",")
             ' Badge "0" stops parsing here, and ConvertTransactions then skips the line.
             If EmpRec.Badge = "0" Then Exit Sub
             EmpRec.Badge = Int2Str(StrToInt(EmpRec.Badge), SetupOptions.BadgeDigits)
-            EmpRec.Trans_Date = StrToInt(GetToken(strLine, " "))
-            Tmp = GetToken(strLine, " ")
+            Tmp = GetToken(strLine, ",")
             If SetupData.UseHijri Then
                 EmpRec.Trans_Date = ConvertDate(EmpRec.Trans_Date)
                 xxDate = IntToDate(EmpRec.Trans_Date)
@@ -2099,8 +2099,8 @@ Public Class TClockTransRead
     ''' placed by FindTransX or FindTrans.
     ''' </summary>
     Public Sub ConvertTransaction(ByVal EmpRec As TEmp_Trans_Rec)
-        Dim CurrentDate As Integer
-        Dim tmpdate As Date
+        Static CurrentDate As Integer
+        Static tmpdate As Date
         Dim AMsg As String = "هذه النسخة غير مرخصة"
         Dim EAMsg As String = "This is Unregistered Copy,for show only."
         Dim dr As DataRow
@@ -2153,6 +2153,7 @@ Public Class TClockTransRead
 
         dr = EmpDataRows(0)
         EmpRec.Emp_id = dr("Emp_id")
+        Emp_Id = AsstringF(dr("Emp_id"))
         tmptrans_time = EmpRec.Trans_Time
 
         ' The Dur_id in force on the date comes from a Times_c date range, or else from the

@@ -89,8 +89,7 @@ Public Class TransList
         Private Sub BindGridView()
 
 
-            ' txtDate must hold a parseable date here. Page_Load always fills it before any
-            ' handler binds.
+            ' txtDate must hold a parseable date here.
             Dim Curdate As Integer = DateToInt(StrToDate(txtDate.Text))
 
 
@@ -179,15 +178,6 @@ Public Class TransList
                 BindGridView()
 
             End If
-
-            ' This runs on every request, postbacks included, and before control event handlers,
-            ' so the handlers below read txtDate and txtDateChangeAll as restored from session.
-            Dim CurDate As Integer = CInt(Session("CurDate"))
-            txtDate.Text = DateToString(IIf(Setupdata.UseHijri, ConvertDate(CurDate), CurDate))
-            ' If no change date was chosen yet, CInt of the missing session value gives 0, and
-            ' that 0 is what gets formatted into txtDateChangeAll.
-            Dim ChangeDate As Integer = CInt(Session("ChangeDate"))
-            txtDateChangeAll.Text = DateToString(IIf(Setupdata.UseHijri, ConvertDate(ChangeDate), ChangeDate))
 
         End Sub
 
@@ -491,7 +481,7 @@ Public Class TransList
                 End If
 
             Else
-                If Not IsDate(NewDate) Then
+                If Not IsDate_(NewDate) Then
                     RaiseError(BiMsg("التاريخ غير صحيح", "Invalid Date"))
                     Exit Sub
                 End If
@@ -500,7 +490,7 @@ Public Class TransList
 
             ' This has no firm or employee filter. Every unposted row of the current date moves,
             ' for all employees, and posted rows stay where they are.
-            sql = "Update (Emp_Trans) set  ManualEdit=1 ,(Trans_date)=" & IIf(Setupdata.UseHijri, IntToStr(ConvertDate(NewDate)), IntToStr(NewDate)) + " where (Posted=0)and((Trans_date)=" + IntToStr(curDate) + ")"
+            sql = "Update Emp_Trans set  ManualEdit=1 ,Trans_date=" & IIf(Setupdata.UseHijri, IntToStr(ConvertDate(NewDate)), IntToStr(NewDate)) + " where (Posted=0)and((Trans_date)=" + IntToStr(curDate) + ")"
 
             Excute_SQL(conn, sql)
 
@@ -533,9 +523,6 @@ Public Class TransList
             BindGridView()
         End Sub
 
-        ''' <summary>
-        ''' The change date goes into session so Page_Load can restore it on later postbacks.
-        ''' </summary>
         Protected Sub Calendar2_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Calendar2.SelectionChanged
             txtDateChangeAll.Text = DateToString(DateToInt(Calendar2.SelectedDate))
             Calendar2.Visible = False
@@ -605,7 +592,7 @@ Public Class TransList
                 EmpTimes.FillTimes(curDate)
 
                 Dim SQl As String
-                SQl = "Select * from [Emp_Trans] wehere ( emp_Id=" & CurrToStr(AscurrencyF(empID)) & ")and (Trans_id=1) and (trans_date=" & IntToStr(curDate) & ")"
+                SQl = "Select * from [Emp_Trans] where ( emp_Id=" & CurrToStr(AscurrencyF(empID)) & ")and (Trans_id=1) and (trans_date=" & IntToStr(curDate) & ")"
                 Dim dt As DataTable = OpenRecordSet(SQl)
 
                 Dim Row As DataRow = dt.Rows(0)
@@ -674,7 +661,7 @@ Public Class TransList
                     Dim u As Integer
                     row = Nothing
 
-                    SQl = "Select * from [Emp_Trans] wehere ( emp_Id=" & CurrToStr(AscurrencyF(empID)) & ")and (trans_date=" & IntToStr(curDate) & ")"
+                    SQl = "Select * from [Emp_Trans] where ( emp_Id=" & CurrToStr(AscurrencyF(empID)) & ")and (trans_date=" & IntToStr(curDate) & ")"
                     DatatableNew = OpenRecordSet(SQl)
                     ' Lookups run from Trans_Id 4 down to 1, so the highest-numbered punch of the
                     ' day is the one used.
@@ -897,7 +884,7 @@ Public Class TransList
                                 Dim sql As String
                                 row = Nothing
 
-                                sql = "Select * from [Emp_Trans] wehere ( emp_Id=" & CurrToStr(AscurrencyF(empID)) & ")and (trans_date=" & IntToStr(curDate) & ")"
+                                sql = "Select * from [Emp_Trans] where ( emp_Id=" & CurrToStr(AscurrencyF(empID)) & ")and (trans_date=" & IntToStr(curDate) & ")"
                                 DatatableNew = OpenRecordSet(sql)
                                 If Not LocateDatatable(DatatableNew, "Trans_Id =4", row) Then
 
