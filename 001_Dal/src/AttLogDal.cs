@@ -10,12 +10,10 @@ namespace Dal
     /// <summary>Attendance punches pushed by the devices (table AttLog).</summary>
     public class AttLogDal
     {
-        /// <summary>Stores the punch under the next free ID; the rows written (1), or 0 on failure.</summary>
+        /// <summary>Stores the punch as RealTimeLogDal does (AttLog, the transfer log and ZKAttlog); its result.</summary>
         public static int Add(string dbname, AttLogModel attlog)
         {
-            attlog.ID = CommonClass.T11.AsIntegerF(SqliteHelper2.GetNextID(dbname, "AttLog", "ID"));
-            return ParamSql.Exec(dbname, "insert into AttLog ([ID],[PIN],[AttTime],[Status],[Verify],[WorkCode],[Reserved1],[Reserved2],[DeviceID],[Temprature],[MaskFlag]) values (@p0,@p1,@p2,@p3,@p4,@p5,@p6,@p7,@p8,@p9,@p10)",
-                attlog.ID, attlog.PIN, attlog.AttTime, attlog.Status, attlog.Verify, attlog.WorkCode, attlog.Reserved1, attlog.Reserved2, attlog.DeviceID, attlog.Temprature, attlog.MaskFlag);
+            return new RealTimeLogDal().Add(dbname, attlog);
         }
 
         public static List<AttLogModel> Get(string dbname)

@@ -1482,7 +1482,7 @@ namespace Dal
 
         public static void checkIfDBSQLExist(string dbname)
         {
-            string fullfilename = System.Environment.CurrentDirectory + "\\pushdb" + dbname.Trim() + ".db";
+            string fullfilename = ConnString(dbname).Substring("Data Source=".Length);
             if (!File.Exists(fullfilename))
             {
                 try
@@ -2653,6 +2653,7 @@ namespace Dal
                 if (createserverDBTables())
                 {
                     FixstanaloneDBINServerDB();
+                    createserverDBOnlyADMSTables("");
 
                 }
 

@@ -364,6 +364,8 @@ namespace Dal
                 fldValue.Add("00:00".QuotedStr());
                 fldValue.Add("00:00".QuotedStr());
                 fldValue.Add("00:00".QuotedStr());
+                fldValue.Add("00:00".QuotedStr());
+                fldValue.Add("00:00".QuotedStr());
                 sql = "insert into " + TableName + " " + CommonClass.FillSQLStatement(fldName, fldValue, false);
                 result = SqliteHelper2.Exec_S_Access(dbname, sql);
                 CommonClass.ConsoleWrite2("error:" + sql.ToString());

@@ -1,15 +1,22 @@
-// Stands in for ADOX.Catalog of the msadox COM library ("Microsoft ADO Ext. for DDL and Security"),
-// which has no managed package and no engine here: Create reports that the Jet engine is missing.
-using System;
+// Stands in for ADOX.Catalog of the msadox COM library ("Microsoft ADO Ext. for DDL and Security"):
+// Create makes the new, empty database that the Jet connection string names, for the Jet stand-in
+// (stubs/Jet, a SQLite file).
+using System.IO;
+using Jet;
 
 namespace ADOX
 {
     public class Catalog
     {
-        /// <summary>Would create the Jet database the connection string names; Jet is not available here.</summary>
+        /// <summary>Creates the empty database file the connection string's Data Source names; an existing one is an error, as in Jet.</summary>
         public object Create(string ConnectString)
         {
-            throw new NotSupportedException("The Microsoft Jet database engine is not available: cannot create the database (" + ConnectString + ").");
+            OleDbConnection conn = new OleDbConnection(ConnectString);
+            if (File.Exists(conn.DataSource))
+                throw new IOException("Database already exists: " + conn.DataSource);
+            File.WriteAllBytes(conn.DataSource, new byte[0]);
+            conn.Open();
+            return conn;
         }
     }
 }

@@ -380,10 +380,10 @@ namespace SelsaVio.Commu
             if (fileName == "")
                 throw new FormatException("photo without PIN=name");
 
-            string dir = Directory.GetCurrentDirectory() + "\\Capture\\";
+            string dir = Path.Combine(Directory.GetCurrentDirectory(), "Capture");
             if (!Directory.Exists(dir))
                 Directory.CreateDirectory(dir);
-            string file = dir + db + fileName;
+            string file = Path.Combine(dir, db + fileName);
             using (FileStream fs = new FileStream(file, FileMode.Create))
                 fs.Write(body, zero + 1, body.Length - zero - 1);
             return file;
