@@ -3,6 +3,10 @@ using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
 using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Text;
+using System.Threading.Tasks;
 using System.Reflection;
 using System.Windows.Forms;
 using Dal;
@@ -20,18 +24,40 @@ namespace SelsaVio.Tests
     // language files, as the program's own folder does.
     public class MainFormTests
     {
-        // The database catalogue (DBList) lives in Jet's PushDB\Server.mdb, which Mono cannot open:
-        // the screens get one SQL Server company database on the stand-in build.sh starts.
         public MainFormTests()
         {
-            SeedCatalogue();
+            StartBehindTheCheck();
         }
 
-        internal static void SeedCatalogue()
+        /// <summary>
+        /// As Program.Main goes on after a successful licence check, in a folder that holds no
+        /// database or photo yet: the settings, then the server catalogue PushDB\Server.mdb.
+        /// </summary>
+        internal static void StartBehindTheCheck()
         {
             SqliteHelper2.CashedDBList.Clear();
-            SqliteHelper2.CashedDBList.Add(new DBData { DBID = 1, DBName = "Demo", dbtype = DBConnType.SQLServer, ISSQLServerAuthentication = true,
-                SQL_ServerName = "127.0.0.1," + (Environment.GetEnvironmentVariable("SQLSERVER_PORT") ?? "14330"), SQL_DBNAme = "Demo", SQL_UserID = "sa", SQL_Password = "Standin.1" });
+            foreach (string dir in new[] { "PushDB", "Capture" })
+                if (Directory.Exists(dir))
+                    Directory.Delete(dir, true);
+            CommonClass.RefreshSystmIniData();
+            SqliteHelper2.checkServerDBExist();
+        }
+
+        /// <summary>Opens the tab's page, as a user does, and presses the button on it.</summary>
+        static void Press(Control tab, string button)
+        {
+            ((TabControl)tab.Parent.Parent).SelectedTab = (TabPage)tab.Parent;
+            Application.DoEvents();
+            Find<Button>(tab, button).PerformClick();
+        }
+
+        /// <summary>Sends a device's request on another thread, keeping the window's messages going.</summary>
+        static string Device(Func<WebClient, byte[]> request)
+        {
+            Task<byte[]> t = Task.Run(() => request(new WebClient()));
+            while (!t.IsCompleted)
+                Application.DoEvents();
+            return Encoding.UTF8.GetString(t.Result);
         }
 
         static T Find<T>(Control parent, string name) where T : Control
@@ -75,6 +101,10 @@ namespace SelsaVio.Tests
                 Assert.StartsWith("Version:", Find<Label>(f, "labVersion").Text);
                 Assert.EndsWith("5.0.26", Find<Label>(f, "labVersion").Text);
                 Assert.Empty(boxes.Texts);
+                Assert.True(File.Exists(Path.Combine("PushDB", "Server.mdb")));
+                Assert.Equal(new[] { "-3", "-2" }, SqliteHelper2.OpenRecordSet("", "select DBID from DBList order by DBID").Rows.Cast<System.Data.DataRow>().Select(r => r[0].ToString()));
+                Assert.NotNull(SqliteHelper2.OpenRecordSet("", "select DevSN, DBID from Device"));
+                Assert.NotNull(SqliteHelper2.OpenRecordSet("", "select DevSN from UnkownDevices"));
             }
         }
 
@@ -103,6 +133,64 @@ namespace SelsaVio.Tests
                 }
                 Assert.Equal("Device", tabs.TabPages["tabDevMng"].Text);
                 Assert.Equal("English", new Ini(Path.Combine(Directory.GetCurrentDirectory(), "option.ini")).Read("SupportLanguage", "curLanguage"));
+                Assert.Empty(boxes.Texts);
+            }
+        }
+
+        [Fact]
+        public void WhatADevicePushesIsStoredAndTheTabsShowIt()
+        {
+            using (MessageBoxes boxes = new MessageBoxes())
+            using (MainForm f = new MainForm())
+            {
+                f.Show();
+                Application.DoEvents();
+                TcpListener free = new TcpListener(IPAddress.Loopback, 0);
+                free.Start();
+                string url = "http://127.0.0.1:" + ((IPEndPoint)free.LocalEndpoint).Port + "/iclock/";
+                Find<TextBox>(f, "txtServerPort").Text = ((IPEndPoint)free.LocalEndpoint).Port.ToString();
+                free.Stop();
+                Find<ComboBox>(f, "cbbServerIP").Text = "127.0.0.1";
+                Find<Button>(f, "btnRunServer").PerformClick();
+                try
+                {
+                    Assert.Equal("OK: 2", Device(c => c.UploadData(url + "cdata?SN=DEV1&table=ATTLOG&Stamp=1", Encoding.ASCII.GetBytes("1001\t2024-03-05 08:01:02\t0\t1\n1002\t2024-03-05 08:05:00\t1\t1\n"))));
+                    Assert.Equal("OK: 2", Device(c => c.UploadData(url + "cdata?SN=DEV1&table=OPERLOG&Stamp=2", Encoding.ASCII.GetBytes("USER PIN=1001\tName=Ana\tPri=0\nOPLOG 6\t0\t2024-03-05 09:00:00\t1001\t2\t0\t0\n"))));
+                    byte[] jpeg;
+                    using (MemoryStream ms = new MemoryStream())
+                    using (Bitmap b = new Bitmap(8, 6))
+                    {
+                        b.Save(ms, ImageFormat.Jpeg);
+                        jpeg = ms.ToArray();
+                    }
+                    Assert.Equal("OK", Device(c => c.UploadData(url + "cdata?SN=DEV1&table=ATTPHOTO&Stamp=3", Encoding.ASCII.GetBytes("PIN=20240305080102-1001.jpg\nSN=DEV1\nCMD=uploadphoto\0").Concat(jpeg).ToArray())));
+                    DeviceCmdDal.Add("", new DeviceCmdModel { DevSN = "DEV1", Content = "DATA QUERY USERINFO PIN=1001", CommitTime = DateTime.Now });
+                    string command = Device(c => c.DownloadData(url + "getrequest?SN=DEV1"));
+                    Assert.EndsWith(":DATA QUERY USERINFO PIN=1001", command);
+                    Assert.Equal("OK", Device(c => c.UploadData(url + "devicecmd?SN=DEV1", Encoding.ASCII.GetBytes("ID=" + command.Split(':')[1] + "&Return=0&CMD=DATA"))));
+                }
+                finally
+                {
+                    Find<Button>(f, "btnRunServer").PerformClick();
+                }
+
+                Control tab = Find<Control>(f, "AttlogManageTab");
+                Press(tab, "btnGetAllAttlog");
+                Assert.Equal(new[] { "1001 05/03/2024 08:01:02", "1002 05/03/2024 08:05:00" }, Find<ListView>(tab, "lvAttlogs").Items.Cast<ListViewItem>().Select(i => i.SubItems[2].Text + " " + i.SubItems[4].Text).OrderBy(s => s));
+                tab = Find<Control>(f, "UserMngTab");
+                Press(tab, "btnGetAllUser");
+                Assert.Contains(Find<ListView>(tab, "lvUserInfo").Items.Cast<ListViewItem>(), i => i.SubItems[2].Text == "1001" && i.SubItems[3].Text == "Ana");
+                tab = Find<Control>(f, "OpLogMngTab");
+                Press(tab, "btnGetAllOplog");
+                Assert.Single(Find<ListView>(tab, "lvOplog").Items);
+                tab = Find<Control>(f, "AttphotoMngTab");
+                Press(tab, "btnRefresh");
+                Assert.Single(Find<ListView>(tab, "lvAttPhoto").Items);
+                tab = Find<Control>(f, "OpLogDevCMDTab");
+                Press(tab, "btnGetAllOplog");
+                ListViewItem cmd = Find<ListView>(tab, "lvOplog").Items.Cast<ListViewItem>().Single();
+                Assert.Equal("0", cmd.SubItems[7].Text);
+                Assert.NotEqual(DateTime.MinValue.ToString("dd/MM/yyyy HH:mm:ss"), cmd.SubItems[6].Text);
                 Assert.Empty(boxes.Texts);
             }
         }
@@ -193,7 +281,7 @@ namespace SelsaVio.Tests
     {
         public AttPhotoTests()
         {
-            MainFormTests.SeedCatalogue();
+            MainFormTests.StartBehindTheCheck();
         }
 
         [Fact]
