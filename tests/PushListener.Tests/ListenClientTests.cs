@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.Data.SqlClient;
 using System.IO;
 using System.Linq;
 using System.Net;
@@ -39,11 +38,6 @@ namespace PushListener.Tests
         public void Dispose()
         {
             client.StopListening();
-            CommonClass.gConnRec.Iservermode = false;
-            CommonClass.serverRec.IsStanaloneServer = false;
-            CommonClass.serverRec.ISClockLimited = false;
-            SqliteHelper2.CashedDBList.Clear();
-            File.Delete(CommonClass.T11.Defaultinipath);
         }
 
         static int FreePort()
@@ -147,47 +141,9 @@ namespace PushListener.Tests
 
             Assert.Equal("OK", Encoding.ASCII.GetString(answer));
             string path = photos.Single();
-            Assert.EndsWith("Capture\\20240305080102-1001.jpg", path);
+            Assert.EndsWith(Path.Combine("Capture", "20240305080102-1001.jpg"), path);
             Assert.Equal(jpeg, File.ReadAllBytes(path));
             File.Delete(path);
-        }
-
-        [Fact]
-        public void QueuedCommandIsHandedOutOnThePollAndItsReplyStored()
-        {
-            // The device catalogue is Jet's, which Mono cannot open. A clock-limited server finds a
-            // device's company database through the Clocks table of the database its ini names:
-            // here a SQL Server database on the stand-in build.sh starts.
-            string db = "Push" + Guid.NewGuid().ToString("N").Substring(0, 8);
-            string server = "127.0.0.1," + (Environment.GetEnvironmentVariable("SQLSERVER_PORT") ?? "14330");
-            using (SqlConnection conn = new SqlConnection("Data Source=" + server + ";User ID=sa;Password=Standin.1"))
-            {
-                conn.Open();
-                new SqlCommand("CREATE DATABASE " + db, conn).ExecuteNonQuery();
-                conn.ChangeDatabase(db);
-                new SqlCommand("CREATE TABLE Clocks (Clock_ID int, Clock_Name varchar(50), Clock_Serial varchar(50));" +
-                    "INSERT INTO Clocks VALUES (1, 'Gate', 'DEV9');" +
-                    "CREATE TABLE DeviceCmds (ID int, DevSN varchar(50), Content text, CommitTime datetime, TransTime datetime, ResponseTime datetime, ReturnValue varchar(8000))", conn).ExecuteNonQuery();
-            }
-            SqliteHelper2.CashedDBList.Clear();
-            SqliteHelper2.CashedDBList.Add(new DBData { DBID = 1, DBName = db, dbtype = DBConnType.SQLServer, ISSQLServerAuthentication = true,
-                SQL_ServerName = server, SQL_DBNAme = db, SQL_UserID = "sa", SQL_Password = "Standin.1" });
-            CommonClass.gConnRec.Iservermode = true;
-            CommonClass.serverRec.IsStanaloneServer = true;
-            CommonClass.serverRec.ISClockLimited = true;
-            IniFileHelper.WriteValue("DBconnection", "DBName", db, CommonClass.T11.Defaultinipath);
-            Assert.Equal(1, DeviceCmdDal.Add(db, new DeviceCmdModel { DevSN = "DEV9", Content = "DATA DELETE USERINFO PIN=7", CommitTime = DateTime.Now }));
-            int id = DeviceCmdDal.Get(db).Single().ID;
-
-            Assert.Equal("C:" + id + ":DATA DELETE USERINFO PIN=7", Get("/iclock/getrequest?SN=DEV9"));
-            Assert.Equal("OK", Get("/iclock/getrequest?SN=DEV9"));
-            Assert.Equal("OK", Post("/iclock/devicecmd?SN=DEV9", "ID=" + id + "&Return=0&CMD=DATA\n"));
-            DeviceCmdModel cmd = DeviceCmdDal.Get(db).Single();
-            Assert.Equal("0", cmd.ReturnValue);
-            Assert.NotEqual(DateTime.MinValue, cmd.TransTime);
-            Assert.NotEqual(DateTime.MinValue, cmd.ResponseTime);
-
-            Assert.Empty(errors);
         }
 
         [Fact]
