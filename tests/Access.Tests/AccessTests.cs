@@ -1,4 +1,5 @@
 using System;
+using System.Data;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -54,12 +55,7 @@ namespace Access.Tests
                 "<Form><Name>UCTimeZone</Name><Controls><Control name=\"label_Name\" text=\"Zeitzone:\"/><Control name=\"btn_Save\" text=\"Speichern\"/>" +
                 "<Control name=\"col_Date\" text=\"Datum\"/></Controls></Form></Resource>");
             new AppSite();
-            // The database catalogue (DBList) lives in Jet's PushDB\Server.mdb, which Mono cannot
-            // open: the test gives it one SQL Server company database on the stand-in build.sh starts, selected as the last one used.
-            SqliteHelper2.CashedDBList.Clear();
-            SqliteHelper2.CashedDBList.Add(new DBData { DBID = 1, DBName = "Demo", dbtype = DBConnType.SQLServer, ISSQLServerAuthentication = true,
-                SQL_ServerName = "127.0.0.1," + (Environment.GetEnvironmentVariable("SQLSERVER_PORT") ?? "14330"), SQL_DBNAme = "Demo", SQL_UserID = "sa", SQL_Password = "Standin.1" });
-            File.WriteAllText(Path.Combine(CommonClass.ExeFolder, "PushGrServerInfo.ini"), "[RunMode]\r\nLastSeletedDB=1:Demo:\r\n");
+            StartBehindTheCheck();
             // Program's language step after the licence check: the language named in AppSite.Xml.
             typeof(FormMain).Assembly.GetType("Access.Program").GetMethod("LoadLanguage").Invoke(null, null);
 
@@ -68,10 +64,60 @@ namespace Access.Tests
                 f.Show();
                 UCTimeZone uc = f.Controls.OfType<UCTimeZone>().Single();
                 Assert.True(uc.Visible);
-                Assert.Equal("Demo", uc.Controls.Find("cmb_DBID", true)[0].Text);
+                Assert.Equal("", uc.Controls.Find("cmb_DBID", true)[0].Text);
                 Assert.Equal("Zeitzone:", uc.Controls.Find("label_Name", true)[0].Text);
                 Assert.Equal("Speichern", uc.Controls.Find("btn_Save", true)[0].Text);
                 Assert.Equal("Datum", ((DataGridView)uc.Controls.Find("dgvTimeZone", true)[0]).Columns["col_Date"].HeaderText);
+            }
+        }
+
+        /// <summary>As Program goes on after a successful licence check, in a folder that holds no database yet.</summary>
+        static void StartBehindTheCheck()
+        {
+            SqliteHelper2.CashedDBList.Clear();
+            if (Directory.Exists("PushDB"))
+                Directory.Delete("PushDB", true);
+            CommonClass.RefreshSystmIniData();
+            SqliteHelper2.checkServerDBExist();
+        }
+
+        [Fact]
+        public void TimeZonesAreSavedEditedAndDeletedInTheStandaloneDatabase()
+        {
+            StartBehindTheCheck();
+            using (MessageBoxes boxes = new MessageBoxes(DialogResult.Yes))
+            using (FormMain f = new FormMain())
+            {
+                f.Show();
+                UCTimeZone uc = f.Controls.OfType<UCTimeZone>().Single();
+                ComboBox names = (ComboBox)uc.Controls.Find("cb_Name", true)[0];
+                DataTable times = (DataTable)typeof(UCTimeZone).GetField("dt_time", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(uc);
+                Func<string[]> listed = () => names.Items.Cast<DataRowView>().Select(r => r["name"].ToString()).ToArray();
+                Action<string> press = button => ((Button)uc.Controls.Find(button, true)[0]).PerformClick();
+                press("btnRefresh");
+                Assert.Equal("24-Hour Accessible", names.Text);
+                Assert.Equal("23:59", times.Rows[0][2]);
+
+                foreach (string name in new[] { "Day", "Night" })
+                {
+                    press("btn_New");
+                    times.Rows[0][1] = "08:00";
+                    times.Rows[0][2] = "17:00";
+                    names.Text = name;
+                    press("btn_Save");
+                }
+                Assert.Equal(new[] { "24-Hour Accessible", "Day", "Night" }, listed());
+                names.SelectedIndex = listed().ToList().IndexOf("Day");
+                Assert.Equal("17:00", times.Rows[0][2]);
+                times.Rows[0][2] = "18:00";
+                press("btn_Save");
+                names.SelectedIndex = listed().ToList().IndexOf("Night");
+                press("btn_Delete");
+
+                Assert.Equal(new[] { "24-Hour Accessible", "Day" }, listed());
+                names.SelectedIndex = listed().ToList().IndexOf("Day");
+                Assert.Equal("18:00", times.Rows[0][2]);
+                Assert.Equal(new[] { "Success!", "Success!", "Success!", "Do you want to delete this time slot?", "Operate success!" }, boxes.Texts);
             }
         }
 
