@@ -1685,6 +1685,7 @@ namespace Dal
                 + ",MaxMultiBioDataCount  varchar   (100)"
                 + ",MaxMultiBioPhotoCount  varchar   (100)"
                 + ",TransTables  varchar   (100)"
+                + ",TerminalID Integer "
                 + ");";
             Excute_SQL(dbname, sqlstr);
             sqlstr = " Create table DeviceCmds "

@@ -86,18 +86,15 @@ namespace Jet
         protected override DbConnection DbConnection { get { return Connection; } set { Connection = (OleDbConnection)value; } }
         protected override DbTransaction DbTransaction { get; set; }
 
-        /// <summary>Jet binds parameters by position: those named "?" fill the statement's ? marks in order.</summary>
-        public new SQLiteParameterCollection Parameters { get { return inner.Parameters; } }
+        public new OleDbParameterCollection Parameters { get { return new OleDbParameterCollection(inner.Parameters); } }
         protected override DbParameterCollection DbParameterCollection { get { return inner.Parameters; } }
         protected override DbParameter CreateDbParameter() { return inner.CreateParameter(); }
 
         private SQLiteCommand Ready()
         {
             inner.Connection = Connection.Inner;
-            inner.CommandText = JetSql.ToSQLite(CommandText);
-            foreach (SQLiteParameter p in inner.Parameters)
-                if (p.ParameterName == "?")
-                    p.ParameterName = null;
+            int mark = 0;
+            inner.CommandText = Regex.Replace(JetSql.ToSQLite(CommandText), @"'(?:[^']|'')*'|\?", m => m.Value == "?" ? "@jet" + mark++ : m.Value);
             return inner;
         }
 
@@ -112,6 +109,22 @@ namespace Jet
             if (disposing)
                 inner.Dispose();
             base.Dispose(disposing);
+        }
+    }
+
+    public class OleDbParameterCollection
+    {
+        private readonly SQLiteParameterCollection inner;
+
+        internal OleDbParameterCollection(SQLiteParameterCollection inner)
+        {
+            this.inner = inner;
+        }
+
+        /// <summary>Jet binds parameters by position: each one named "?" fills the statement's next ? mark.</summary>
+        public SQLiteParameter AddWithValue(string parameterName, object value)
+        {
+            return inner.AddWithValue(parameterName == "?" ? "@jet" + inner.Count : parameterName, value);
         }
     }
 

@@ -5,6 +5,7 @@ using System.IO;
 using System.Linq;
 using System.Net;
 using System.Net.Sockets;
+using System.Data.SqlClient;
 using System.Text;
 using System.Threading.Tasks;
 using System.Reflection;
@@ -44,15 +45,28 @@ namespace SelsaVio.Tests
         }
 
         /// <summary>Opens the tab's page, as a user does, and presses the button on it.</summary>
-        static void Press(Control tab, string button)
+        internal static void Press(Control tab, string button)
         {
-            ((TabControl)tab.Parent.Parent).SelectedTab = (TabPage)tab.Parent;
+            if (tab.Parent is TabPage)
+                ((TabControl)tab.Parent.Parent).SelectedTab = (TabPage)tab.Parent;
             Application.DoEvents();
             Find<Button>(tab, button).PerformClick();
         }
 
+        /// <summary>Starts the push server on 127.0.0.1 and a free port, as a user does; its base URL.</summary>
+        internal static string StartServer(MainForm f)
+        {
+            TcpListener free = new TcpListener(IPAddress.Loopback, 0);
+            free.Start();
+            Find<TextBox>(f, "txtServerPort").Text = ((IPEndPoint)free.LocalEndpoint).Port.ToString();
+            free.Stop();
+            Find<ComboBox>(f, "cbbServerIP").Text = "127.0.0.1";
+            Press(f, "btnRunServer");
+            return "http://127.0.0.1:" + Find<TextBox>(f, "txtServerPort").Text + "/iclock/";
+        }
+
         /// <summary>Sends a device's request on another thread, keeping the window's messages going.</summary>
-        static string Device(Func<WebClient, byte[]> request)
+        internal static string Device(Func<WebClient, byte[]> request)
         {
             Task<byte[]> t = Task.Run(() => request(new WebClient()));
             while (!t.IsCompleted)
@@ -60,7 +74,7 @@ namespace SelsaVio.Tests
             return Encoding.UTF8.GetString(t.Result);
         }
 
-        static T Find<T>(Control parent, string name) where T : Control
+        internal static T Find<T>(Control parent, string name) where T : Control
         {
             return (T)parent.Controls.Find(name, true)[0];
         }
@@ -145,13 +159,7 @@ namespace SelsaVio.Tests
             {
                 f.Show();
                 Application.DoEvents();
-                TcpListener free = new TcpListener(IPAddress.Loopback, 0);
-                free.Start();
-                string url = "http://127.0.0.1:" + ((IPEndPoint)free.LocalEndpoint).Port + "/iclock/";
-                Find<TextBox>(f, "txtServerPort").Text = ((IPEndPoint)free.LocalEndpoint).Port.ToString();
-                free.Stop();
-                Find<ComboBox>(f, "cbbServerIP").Text = "127.0.0.1";
-                Find<Button>(f, "btnRunServer").PerformClick();
+                string url = StartServer(f);
                 try
                 {
                     Assert.Equal("OK: 2", Device(c => c.UploadData(url + "cdata?SN=DEV1&table=ATTLOG&Stamp=1", Encoding.ASCII.GetBytes("1001\t2024-03-05 08:01:02\t0\t1\n1002\t2024-03-05 08:05:00\t1\t1\n"))));
@@ -171,7 +179,7 @@ namespace SelsaVio.Tests
                 }
                 finally
                 {
-                    Find<Button>(f, "btnRunServer").PerformClick();
+                    Press(f, "btnRunServer");
                 }
 
                 Control tab = Find<Control>(f, "AttlogManageTab");
@@ -232,6 +240,78 @@ namespace SelsaVio.Tests
                 Assert.Equal(new[] { "SN1", "SN2" }, list.Items.Cast<ListViewItem>().Select(i => i.SubItems[1].Text));
                 Assert.Equal("9", list.Items[0].SubItems[6].Text);
                 Assert.Equal("TransData AttLog OpLog", list.Items[0].SubItems[9].Text);
+            }
+        }
+    }
+
+    public class ServerModeTests
+    {
+        [Fact]
+        public void TheWizardAddsACompanyDatabaseWhereItsDevicePunchesAndGetsItsSms()
+        {
+            // A company database on the SQL Server stand-in build.sh starts, made as a DBA would.
+            string server = "127.0.0.1," + (Environment.GetEnvironmentVariable("SQLSERVER_PORT") ?? "14330");
+            string db = "Co" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            using (SqlConnection conn = new SqlConnection("Data Source=" + server + ";User ID=sa;Password=Standin.1"))
+            {
+                conn.Open();
+                new SqlCommand("CREATE DATABASE " + db, conn).ExecuteNonQuery();
+            }
+            // ObneDexWeb.ini beside the program switches it to server mode.
+            string marker = Path.Combine(CommonClass.ExeFolder, "ObneDexWeb.ini");
+            File.WriteAllText(marker, "");
+            MainFormTests.StartBehindTheCheck();
+            try
+            {
+                using (MessageBoxes boxes = new MessageBoxes())
+                using (MainForm f = new MainForm())
+                using (SQLServerConnection wizard = new SQLServerConnection())
+                {
+                    f.Show();
+                    wizard.Show();
+                    using (AccessControls.User_Edit add = new AccessControls.User_Edit("0", "0"))
+                    {
+                        add.Show();
+                        foreach (string[] field in new[] { new[] { "txtCompany", "Acme" }, new[] { "txtDBName", db }, new[] { "txtSQLServer", server },
+                            new[] { "txtSQLDBName", db }, new[] { "txtSQLUser", "sa" }, new[] { "txtSQLPassword", "Standin.1" } })
+                            MainFormTests.Find<TextBox>(add, field[0]).Text = field[1];
+                        MainFormTests.Find<Button>(add, "btnSave").PerformClick();
+                    }
+                    MainFormTests.Find<RadioButton>(wizard, "rbAllUsers").PerformClick();
+                    ListViewItem row = MainFormTests.Find<ListView>(wizard, "lv_UsersList").Items.Cast<ListViewItem>().Single(i => i.SubItems[2].Text == db);
+                    row.Selected = true;
+                    MainFormTests.Find<Button>(wizard, "btnCreateDBTables").PerformClick();
+                    using (AccessControls.Device_Edit device = new AccessControls.Device_Edit(new ListViewItem(new[] { "0", row.Text, "", "2000", "0" })))
+                    {
+                        device.Show();
+                        MainFormTests.Find<TextBox>(device, "txtDevSN").Text = "DEV7";
+                        MainFormTests.Find<Button>(device, "btnSave").PerformClick();
+                    }
+
+                    string url = MainFormTests.StartServer(f);
+                    MainFormTests.Device(c => c.DownloadData(url + "cdata?SN=DEV7&options=all"));
+                    Assert.Equal("OK: 2", MainFormTests.Device(c => c.UploadData(url + "cdata?SN=DEV7&table=ATTLOG&Stamp=1", Encoding.ASCII.GetBytes("1001\t2024-03-05 08:01:02\t0\t1\n1002\t2024-03-05 08:05:00\t1\t1\n"))));
+                    Assert.Equal(new[] { "1001", "1002" }, AttLogDal.Get(db).Select(a => a.PIN));
+
+                    Control sms = MainFormTests.Find<Control>(f, "SMSMngTab");
+                    typeof(SMSMngTab).GetMethod("label7_Click", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(sms, new object[] { null, null });
+                    MainFormTests.Find<ComboBox>(sms, "cmb_DBID").SelectedItem = db;
+                    MainFormTests.Press(sms, "btnSMSMngNew");
+                    MainFormTests.Find<TextBox>(sms, "txtSMSID").Text = "5";
+                    MainFormTests.Find<TextBox>(sms, "txtSMSContent").Text = "Welcome";
+                    MainFormTests.Press(sms, "btnSMSMngAdd");
+                    MainFormTests.Find<ListView>(sms, "lstSMSInfo").Items[0].Selected = true;
+                    MainFormTests.Find<ComboBox>(sms, "cbSMSDevSn").Text = "DEV7";
+                    MainFormTests.Press(sms, "btnSMSMngUpload");
+                    Assert.StartsWith("DATA UPDATE SMS MSG=Welcome\tTAG=253\tUID=5\tMIN=60", MainFormTests.Device(c => c.DownloadData(url + "getrequest?SN=DEV7")).Split(new[] { ':' }, 3)[2]);
+                    MainFormTests.Press(f, "btnRunServer");
+                    Assert.Empty(boxes.Texts);
+                }
+            }
+            finally
+            {
+                File.Delete(marker);
+                CommonClass.gConnRec.Iservermode = false;
             }
         }
     }
