@@ -93,8 +93,7 @@ namespace Jet
         private SQLiteCommand Ready()
         {
             inner.Connection = Connection.Inner;
-            int mark = 0;
-            inner.CommandText = Regex.Replace(JetSql.ToSQLite(CommandText), @"'(?:[^']|'')*'|\?", m => m.Value == "?" ? "@jet" + mark++ : m.Value);
+            inner.CommandText = JetSql.ToSQLite(CommandText);
             return inner;
         }
 
@@ -150,13 +149,17 @@ namespace Jet
         static readonly Regex Date = new Regex(@"[#'](\d{4})[-/](\d{1,2})[-/](\d{1,2})(?: (\d{1,2}):(\d{1,2})(?::(\d{1,2}))?)?[#']");
         static readonly Regex Top = new Regex(@"^(\s*select\s+)top\s+(\d+)\s+(.*?)\s*;?\s*$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
         static readonly Regex Conversion = new Regex(@"\b(CLng|CDbl|CCur)\s*\(([^()]*)\)", RegexOptions.IgnoreCase);
+        // A ? outside a text literal is a parameter mark, filled in order (OleDbParameterCollection).
+        static readonly Regex Mark = new Regex(@"'(?:[^']|'')*'|\?");
 
         public static string ToSQLite(string sql)
         {
             sql = Date.Replace(sql, m => m.Value[0] == m.Value[m.Value.Length - 1] ? "'" + new DateTime(Num(m, 1), Num(m, 2), Num(m, 3), Num(m, 4), Num(m, 5), Num(m, 6))
                 .ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture) + "'" : m.Value);
             sql = Top.Replace(sql, "$1$3 limit $2");
-            return Conversion.Replace(sql, m => "cast(" + m.Groups[2].Value + (m.Groups[1].Value.ToLower() == "clng" ? " as integer)" : " as real)"));
+            sql = Conversion.Replace(sql, m => "cast(" + m.Groups[2].Value + (m.Groups[1].Value.ToLower() == "clng" ? " as integer)" : " as real)"));
+            int mark = 0;
+            return Mark.Replace(sql, m => m.Value == "?" ? "@jet" + mark++ : m.Value);
         }
 
         static int Num(Match m, int group)
