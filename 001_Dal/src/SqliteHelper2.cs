@@ -1482,7 +1482,7 @@ namespace Dal
 
         public static void checkIfDBSQLExist(string dbname)
         {
-            string fullfilename = System.Environment.CurrentDirectory + "\\pushdb" + dbname.Trim() + ".db";
+            string fullfilename = ConnString(dbname).Substring("Data Source=".Length);
             if (!File.Exists(fullfilename))
             {
                 try
@@ -1685,6 +1685,7 @@ namespace Dal
                 + ",MaxMultiBioDataCount  varchar   (100)"
                 + ",MaxMultiBioPhotoCount  varchar   (100)"
                 + ",TransTables  varchar   (100)"
+                + ",TerminalID Integer "
                 + ");";
             Excute_SQL(dbname, sqlstr);
             sqlstr = " Create table DeviceCmds "
@@ -2653,6 +2654,7 @@ namespace Dal
                 if (createserverDBTables())
                 {
                     FixstanaloneDBINServerDB();
+                    createserverDBOnlyADMSTables("");
 
                 }
 

@@ -3,6 +3,11 @@ using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
 using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Data.SqlClient;
+using System.Text;
+using System.Threading.Tasks;
 using System.Reflection;
 using System.Windows.Forms;
 using Dal;
@@ -20,21 +25,56 @@ namespace SelsaVio.Tests
     // language files, as the program's own folder does.
     public class MainFormTests
     {
-        // The database catalogue (DBList) lives in Jet's PushDB\Server.mdb, which Mono cannot open:
-        // the screens get one SQL Server company database on the stand-in build.sh starts.
         public MainFormTests()
         {
-            SeedCatalogue();
+            StartBehindTheCheck();
         }
 
-        internal static void SeedCatalogue()
+        /// <summary>
+        /// As Program.Main goes on after a successful licence check, in a folder that holds no
+        /// database or photo yet: the settings, then the server catalogue PushDB\Server.mdb.
+        /// </summary>
+        internal static void StartBehindTheCheck()
         {
             SqliteHelper2.CashedDBList.Clear();
-            SqliteHelper2.CashedDBList.Add(new DBData { DBID = 1, DBName = "Demo", dbtype = DBConnType.SQLServer, ISSQLServerAuthentication = true,
-                SQL_ServerName = "127.0.0.1," + (Environment.GetEnvironmentVariable("SQLSERVER_PORT") ?? "14330"), SQL_DBNAme = "Demo", SQL_UserID = "sa", SQL_Password = "Standin.1" });
+            foreach (string dir in new[] { "PushDB", "Capture" })
+                if (Directory.Exists(dir))
+                    Directory.Delete(dir, true);
+            CommonClass.RefreshSystmIniData();
+            SqliteHelper2.checkServerDBExist();
         }
 
-        static T Find<T>(Control parent, string name) where T : Control
+        /// <summary>Opens the tab's page, as a user does, and presses the button on it.</summary>
+        internal static void Press(Control tab, string button)
+        {
+            if (tab.Parent is TabPage)
+                ((TabControl)tab.Parent.Parent).SelectedTab = (TabPage)tab.Parent;
+            Application.DoEvents();
+            Find<Button>(tab, button).PerformClick();
+        }
+
+        /// <summary>Starts the push server on 127.0.0.1 and a free port, as a user does; its base URL.</summary>
+        internal static string StartServer(MainForm f)
+        {
+            TcpListener free = new TcpListener(IPAddress.Loopback, 0);
+            free.Start();
+            Find<TextBox>(f, "txtServerPort").Text = ((IPEndPoint)free.LocalEndpoint).Port.ToString();
+            free.Stop();
+            Find<ComboBox>(f, "cbbServerIP").Text = "127.0.0.1";
+            Press(f, "btnRunServer");
+            return "http://127.0.0.1:" + Find<TextBox>(f, "txtServerPort").Text + "/iclock/";
+        }
+
+        /// <summary>Sends a device's request on another thread, keeping the window's messages going.</summary>
+        internal static string Device(Func<WebClient, byte[]> request)
+        {
+            Task<byte[]> t = Task.Run(() => request(new WebClient()));
+            while (!t.IsCompleted)
+                Application.DoEvents();
+            return Encoding.UTF8.GetString(t.Result);
+        }
+
+        internal static T Find<T>(Control parent, string name) where T : Control
         {
             return (T)parent.Controls.Find(name, true)[0];
         }
@@ -75,6 +115,10 @@ namespace SelsaVio.Tests
                 Assert.StartsWith("Version:", Find<Label>(f, "labVersion").Text);
                 Assert.EndsWith("5.0.26", Find<Label>(f, "labVersion").Text);
                 Assert.Empty(boxes.Texts);
+                Assert.True(File.Exists(Path.Combine("PushDB", "Server.mdb")));
+                Assert.Equal(new[] { "-3", "-2" }, SqliteHelper2.OpenRecordSet("", "select DBID from DBList order by DBID").Rows.Cast<System.Data.DataRow>().Select(r => r[0].ToString()));
+                Assert.NotNull(SqliteHelper2.OpenRecordSet("", "select DevSN, DBID from Device"));
+                Assert.NotNull(SqliteHelper2.OpenRecordSet("", "select DevSN from UnkownDevices"));
             }
         }
 
@@ -103,6 +147,58 @@ namespace SelsaVio.Tests
                 }
                 Assert.Equal("Device", tabs.TabPages["tabDevMng"].Text);
                 Assert.Equal("English", new Ini(Path.Combine(Directory.GetCurrentDirectory(), "option.ini")).Read("SupportLanguage", "curLanguage"));
+                Assert.Empty(boxes.Texts);
+            }
+        }
+
+        [Fact]
+        public void WhatADevicePushesIsStoredAndTheTabsShowIt()
+        {
+            using (MessageBoxes boxes = new MessageBoxes())
+            using (MainForm f = new MainForm())
+            {
+                f.Show();
+                Application.DoEvents();
+                string url = StartServer(f);
+                try
+                {
+                    Assert.Equal("OK: 2", Device(c => c.UploadData(url + "cdata?SN=DEV1&table=ATTLOG&Stamp=1", Encoding.ASCII.GetBytes("1001\t2024-03-05 08:01:02\t0\t1\n1002\t2024-03-05 08:05:00\t1\t1\n"))));
+                    Assert.Equal("OK: 2", Device(c => c.UploadData(url + "cdata?SN=DEV1&table=OPERLOG&Stamp=2", Encoding.ASCII.GetBytes("USER PIN=1001\tName=Ana\tPri=0\nOPLOG 6\t0\t2024-03-05 09:00:00\t1001\t2\t0\t0\n"))));
+                    byte[] jpeg;
+                    using (MemoryStream ms = new MemoryStream())
+                    using (Bitmap b = new Bitmap(8, 6))
+                    {
+                        b.Save(ms, ImageFormat.Jpeg);
+                        jpeg = ms.ToArray();
+                    }
+                    Assert.Equal("OK", Device(c => c.UploadData(url + "cdata?SN=DEV1&table=ATTPHOTO&Stamp=3", Encoding.ASCII.GetBytes("PIN=20240305080102-1001.jpg\nSN=DEV1\nCMD=uploadphoto\0").Concat(jpeg).ToArray())));
+                    DeviceCmdDal.Add("", new DeviceCmdModel { DevSN = "DEV1", Content = "DATA QUERY USERINFO PIN=1001", CommitTime = DateTime.Now });
+                    string command = Device(c => c.DownloadData(url + "getrequest?SN=DEV1"));
+                    Assert.EndsWith(":DATA QUERY USERINFO PIN=1001", command);
+                    Assert.Equal("OK", Device(c => c.UploadData(url + "devicecmd?SN=DEV1", Encoding.ASCII.GetBytes("ID=" + command.Split(':')[1] + "&Return=0&CMD=DATA"))));
+                }
+                finally
+                {
+                    Press(f, "btnRunServer");
+                }
+
+                Control tab = Find<Control>(f, "AttlogManageTab");
+                Press(tab, "btnGetAllAttlog");
+                Assert.Equal(new[] { "1001 05/03/2024 08:01:02", "1002 05/03/2024 08:05:00" }, Find<ListView>(tab, "lvAttlogs").Items.Cast<ListViewItem>().Select(i => i.SubItems[2].Text + " " + i.SubItems[4].Text).OrderBy(s => s));
+                tab = Find<Control>(f, "UserMngTab");
+                Press(tab, "btnGetAllUser");
+                Assert.Contains(Find<ListView>(tab, "lvUserInfo").Items.Cast<ListViewItem>(), i => i.SubItems[2].Text == "1001" && i.SubItems[3].Text == "Ana");
+                tab = Find<Control>(f, "OpLogMngTab");
+                Press(tab, "btnGetAllOplog");
+                Assert.Single(Find<ListView>(tab, "lvOplog").Items);
+                tab = Find<Control>(f, "AttphotoMngTab");
+                Press(tab, "btnRefresh");
+                Assert.Single(Find<ListView>(tab, "lvAttPhoto").Items);
+                tab = Find<Control>(f, "OpLogDevCMDTab");
+                Press(tab, "btnGetAllOplog");
+                ListViewItem cmd = Find<ListView>(tab, "lvOplog").Items.Cast<ListViewItem>().Single();
+                Assert.Equal("0", cmd.SubItems[7].Text);
+                Assert.NotEqual(DateTime.MinValue.ToString("dd/MM/yyyy HH:mm:ss"), cmd.SubItems[6].Text);
                 Assert.Empty(boxes.Texts);
             }
         }
@@ -144,6 +240,78 @@ namespace SelsaVio.Tests
                 Assert.Equal(new[] { "SN1", "SN2" }, list.Items.Cast<ListViewItem>().Select(i => i.SubItems[1].Text));
                 Assert.Equal("9", list.Items[0].SubItems[6].Text);
                 Assert.Equal("TransData AttLog OpLog", list.Items[0].SubItems[9].Text);
+            }
+        }
+    }
+
+    public class ServerModeTests
+    {
+        [Fact]
+        public void TheWizardAddsACompanyDatabaseWhereItsDevicePunchesAndGetsItsSms()
+        {
+            // A company database on the SQL Server stand-in build.sh starts, made as a DBA would.
+            string server = "127.0.0.1," + (Environment.GetEnvironmentVariable("SQLSERVER_PORT") ?? "14330");
+            string db = "Co" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            using (SqlConnection conn = new SqlConnection("Data Source=" + server + ";User ID=sa;Password=Standin.1"))
+            {
+                conn.Open();
+                new SqlCommand("CREATE DATABASE " + db, conn).ExecuteNonQuery();
+            }
+            // ObneDexWeb.ini beside the program switches it to server mode.
+            string marker = Path.Combine(CommonClass.ExeFolder, "ObneDexWeb.ini");
+            File.WriteAllText(marker, "");
+            MainFormTests.StartBehindTheCheck();
+            try
+            {
+                using (MessageBoxes boxes = new MessageBoxes())
+                using (MainForm f = new MainForm())
+                using (SQLServerConnection wizard = new SQLServerConnection())
+                {
+                    f.Show();
+                    wizard.Show();
+                    using (AccessControls.User_Edit add = new AccessControls.User_Edit("0", "0"))
+                    {
+                        add.Show();
+                        foreach (string[] field in new[] { new[] { "txtCompany", "Acme" }, new[] { "txtDBName", db }, new[] { "txtSQLServer", server },
+                            new[] { "txtSQLDBName", db }, new[] { "txtSQLUser", "sa" }, new[] { "txtSQLPassword", "Standin.1" } })
+                            MainFormTests.Find<TextBox>(add, field[0]).Text = field[1];
+                        MainFormTests.Find<Button>(add, "btnSave").PerformClick();
+                    }
+                    MainFormTests.Find<RadioButton>(wizard, "rbAllUsers").PerformClick();
+                    ListViewItem row = MainFormTests.Find<ListView>(wizard, "lv_UsersList").Items.Cast<ListViewItem>().Single(i => i.SubItems[2].Text == db);
+                    row.Selected = true;
+                    MainFormTests.Find<Button>(wizard, "btnCreateDBTables").PerformClick();
+                    using (AccessControls.Device_Edit device = new AccessControls.Device_Edit(new ListViewItem(new[] { "0", row.Text, "", "2000", "0" })))
+                    {
+                        device.Show();
+                        MainFormTests.Find<TextBox>(device, "txtDevSN").Text = "DEV7";
+                        MainFormTests.Find<Button>(device, "btnSave").PerformClick();
+                    }
+
+                    string url = MainFormTests.StartServer(f);
+                    MainFormTests.Device(c => c.DownloadData(url + "cdata?SN=DEV7&options=all"));
+                    Assert.Equal("OK: 2", MainFormTests.Device(c => c.UploadData(url + "cdata?SN=DEV7&table=ATTLOG&Stamp=1", Encoding.ASCII.GetBytes("1001\t2024-03-05 08:01:02\t0\t1\n1002\t2024-03-05 08:05:00\t1\t1\n"))));
+                    Assert.Equal(new[] { "1001", "1002" }, AttLogDal.Get(db).Select(a => a.PIN));
+
+                    Control sms = MainFormTests.Find<Control>(f, "SMSMngTab");
+                    typeof(SMSMngTab).GetMethod("label7_Click", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(sms, new object[] { null, null });
+                    MainFormTests.Find<ComboBox>(sms, "cmb_DBID").SelectedItem = db;
+                    MainFormTests.Press(sms, "btnSMSMngNew");
+                    MainFormTests.Find<TextBox>(sms, "txtSMSID").Text = "5";
+                    MainFormTests.Find<TextBox>(sms, "txtSMSContent").Text = "Welcome";
+                    MainFormTests.Press(sms, "btnSMSMngAdd");
+                    MainFormTests.Find<ListView>(sms, "lstSMSInfo").Items[0].Selected = true;
+                    MainFormTests.Find<ComboBox>(sms, "cbSMSDevSn").Text = "DEV7";
+                    MainFormTests.Press(sms, "btnSMSMngUpload");
+                    Assert.StartsWith("DATA UPDATE SMS MSG=Welcome\tTAG=253\tUID=5\tMIN=60", MainFormTests.Device(c => c.DownloadData(url + "getrequest?SN=DEV7")).Split(new[] { ':' }, 3)[2]);
+                    MainFormTests.Press(f, "btnRunServer");
+                    Assert.Empty(boxes.Texts);
+                }
+            }
+            finally
+            {
+                File.Delete(marker);
+                CommonClass.gConnRec.Iservermode = false;
             }
         }
     }
@@ -193,7 +361,7 @@ namespace SelsaVio.Tests
     {
         public AttPhotoTests()
         {
-            MainFormTests.SeedCatalogue();
+            MainFormTests.StartBehindTheCheck();
         }
 
         [Fact]
