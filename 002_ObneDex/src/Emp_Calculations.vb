@@ -267,7 +267,7 @@ Public Class Emp_Calculations
             End If
             id = TimeList.Length - 1
             TimeList(id).Dur_id = AsIntegerF(dr(19))
-            For DayWeek = AsIntegerF(dr(0)) To AsIntegerF(dr(0))
+            DayWeek = AsIntegerF(dr(0))
                 TimeList(id).Days(DayWeek).Is_Vac = dr(1)
                 TimeList(id).Days(DayWeek).Total_duty = AsIntegerF(dr(18))
                 For i = 1 To 4
@@ -283,7 +283,6 @@ Public Class Emp_Calculations
                     TimeList(id).Days(DayWeek).TEarly(i) = AsIntegerF(dr(i + 13))
                 Next
                 TimeList(id).Days(DayWeek).Dur_ID = AsIntegerF(dr(19))
-            Next
         Next
     End Sub
 
