@@ -118,7 +118,8 @@ namespace Dal
         }
 
         /// <summary>
-        /// Fills the combo with the configured company databases (the local one, "", first) and
+        /// Fills the combo with the configured databases (the local one, "", first; company databases,
+        /// DBID > 0, only in server mode, as client mode writes them all to the client database) and
         /// selects selectedDB, else the last selected one, else the first.
         /// </summary>
         public static void listDataFillDatabase(string dbname, ref ComboBox cmb, bool clear, string selectedDB = "")
@@ -127,7 +128,7 @@ namespace Dal
                 cmb.Items.Clear();
             cmb.Items.Add("");
             foreach (DBData db in SqliteHelper2.fillServerDBlistData())
-                if (!string.IsNullOrEmpty(db.DBName) && !cmb.Items.Contains(db.DBName))
+                if (!string.IsNullOrEmpty(db.DBName) && !cmb.Items.Contains(db.DBName) && (db.DBID <= 0 || gConnRec.Iservermode))
                     cmb.Items.Add(db.DBName);
             if (selectedDB == "")
                 selectedDB = SqliteHelper2.GetDefaultDBSelectedName();

@@ -2655,6 +2655,14 @@ namespace Dal
                 {
                     FixstanaloneDBINServerDB();
                     createserverDBOnlyADMSTables("");
+                    // Device is the catalogue's table here: the standalone Device columns it lacks.
+                    foreach (string column in new[] { "MaxPackageSize Integer", "PushVersion Text", "SessionID Text", "DeviceType Text", "AccSupportFunList Text",
+                        "MachineType Text", "RegistryCode Text", "Stamp Text", "FirmVer varchar(50)", "AccCount Integer", "DateFmtFunOn Integer",
+                        "IRTempDetectionFunOn varchar(1)", "MaskDetectionFunOn varchar(1)", "UserPicURLFunOn varchar(1) Default '0'", "MultiBioDataSupport varchar(50)",
+                        "MultiBioPhotoSupport varchar(50)", "MultiBioVersion varchar(100)", "MultiBioCount varchar(100)", "MaxMultiBioDataCount varchar(100)",
+                        "MaxMultiBioPhotoCount varchar(100)", "TransTables varchar(100)", "TerminalID Integer" })
+                        if (!CheckIfTableFieldsExist("", "Device", column.Split(' ')[0], ""))
+                            Excute_SQL("", "Alter table Device add " + column + ";");
 
                 }
 

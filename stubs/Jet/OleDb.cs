@@ -144,9 +144,9 @@ namespace Jet
     /// <summary>The Jet SQL the programs send, in SQLite's terms.</summary>
     static class JetSql
     {
-        // #2024/3/5 08:01:02# and '2024-3-5 08:01:02': Jet reads both as date/time values; SQLite
+        // #2024/3/5 08:01:02# and '2024-3-5 08:01:02' (also '1-1-1 00:00:00'): Jet reads both as date/time values; SQLite
         // compares stored dates as text, so they are written the way SQLite stores its own.
-        static readonly Regex Date = new Regex(@"[#'](\d{4})[-/](\d{1,2})[-/](\d{1,2})(?: (\d{1,2}):(\d{1,2})(?::(\d{1,2}))?)?[#']");
+        static readonly Regex Date = new Regex(@"[#'](\d{1,4})[-/](\d{1,2})[-/](\d{1,2})(?: (\d{1,2}):(\d{1,2})(?::(\d{1,2}))?)?[#']");
         static readonly Regex Top = new Regex(@"^(\s*select\s+)top\s+(\d+)\s+(.*?)\s*;?\s*$", RegexOptions.IgnoreCase | RegexOptions.Singleline);
         static readonly Regex Conversion = new Regex(@"\b(CLng|CDbl|CCur)\s*\(([^()]*)\)", RegexOptions.IgnoreCase);
         // A ? outside a text literal is a parameter mark, filled in order (OleDbParameterCollection).

@@ -32,7 +32,8 @@ namespace SelsaVio.Tests
 
         /// <summary>
         /// As Program.Main goes on after a successful licence check, in a folder that holds no
-        /// database or photo yet: the settings, then the server catalogue PushDB\Server.mdb.
+        /// database or photo yet (an empty Capture, as the build makes it): the settings, then
+        /// the server catalogue PushDB\Server.mdb.
         /// </summary>
         internal static void StartBehindTheCheck()
         {
@@ -40,6 +41,7 @@ namespace SelsaVio.Tests
             foreach (string dir in new[] { "PushDB", "Capture" })
                 if (Directory.Exists(dir))
                     Directory.Delete(dir, true);
+            Directory.CreateDirectory("Capture");
             CommonClass.RefreshSystmIniData();
             SqliteHelper2.checkServerDBExist();
         }
@@ -82,6 +84,13 @@ namespace SelsaVio.Tests
         static void Push(MainForm f, string handler, object data)
         {
             typeof(MainForm).GetMethod(handler, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(f, new[] { data });
+        }
+
+        /// <summary>Clicks the red asterisk beside the tab's database list, which reloads it, and picks db.</summary>
+        internal static void PickDatabase(Control tab, string db)
+        {
+            tab.GetType().GetMethod("label7_Click", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(tab, new object[] { null, null });
+            Find<ComboBox>(tab, "cmb_DBID").SelectedItem = db;
         }
 
         [Fact]
@@ -159,9 +168,15 @@ namespace SelsaVio.Tests
             {
                 f.Show();
                 Application.DoEvents();
+                Control photos = Find<Control>(f, "AttphotoMngTab");
+                Press(photos, "btnRefresh");
+                Assert.Equal("No capture.", Find<Label>(photos, "labPhotoName").Text);
                 string url = StartServer(f);
                 try
                 {
+                    Device(c => c.DownloadData(url + "cdata?SN=DEV1&options=all"));
+                    Device(c => c.DownloadData(url + "cdata?SN=DEV1&options=all"));
+                    Assert.Single(DeviceDal.GetAllList("Server"), d => d.DevSN == "DEV1");
                     Assert.Equal("OK: 2", Device(c => c.UploadData(url + "cdata?SN=DEV1&table=ATTLOG&Stamp=1", Encoding.ASCII.GetBytes("1001\t2024-03-05 08:01:02\t0\t1\n1002\t2024-03-05 08:05:00\t1\t1\n"))));
                     Assert.Equal("OK: 2", Device(c => c.UploadData(url + "cdata?SN=DEV1&table=OPERLOG&Stamp=2", Encoding.ASCII.GetBytes("USER PIN=1001\tName=Ana\tPri=0\nOPLOG 6\t0\t2024-03-05 09:00:00\t1001\t2\t0\t0\n"))));
                     byte[] jpeg;
@@ -172,9 +187,28 @@ namespace SelsaVio.Tests
                         jpeg = ms.ToArray();
                     }
                     Assert.Equal("OK", Device(c => c.UploadData(url + "cdata?SN=DEV1&table=ATTPHOTO&Stamp=3", Encoding.ASCII.GetBytes("PIN=20240305080102-1001.jpg\nSN=DEV1\nCMD=uploadphoto\0").Concat(jpeg).ToArray())));
-                    DeviceCmdDal.Add("", new DeviceCmdModel { DevSN = "DEV1", Content = "DATA QUERY USERINFO PIN=1001", CommitTime = DateTime.Now });
+
+                    // In standalone mode the device screens and the SMS upload use the database "Server".
+                    Control devices = Find<Control>(f, "DevManageTab");
+                    PickDatabase(devices, "Server");
+                    Press(devices, "btnGetAllDev");
+                    Assert.Equal("DEV1", Find<ListView>(devices, "lvDevice").Items.Cast<ListViewItem>().Single().SubItems[1].Text);
+                    Control sms = Find<Control>(f, "SMSMngTab");
+                    PickDatabase(sms, "Server");
+                    Press(sms, "btnSMSMngNew");
+                    Find<TextBox>(sms, "txtSMSContent").Text = "Hello all";
+                    Press(sms, "btnSMSMngAdd");
+                    Assert.Equal("Please enter the SMS ID", Find<Label>(sms, "labSMSMsg").Text);
+                    Find<TextBox>(sms, "txtSMSID").Text = "7";
+                    Press(sms, "btnSMSMngAdd");
+                    ListViewItem saved = Find<ListView>(sms, "lstSMSInfo").Items.Cast<ListViewItem>().Single();
+                    Assert.Equal("7", saved.Text);
+                    saved.Selected = true;
+                    Find<ComboBox>(sms, "cbSMSDevSn").Text = "DEV1";
+                    Press(sms, "btnSMSMngUpload");
+                    Assert.Equal("Upload done", Find<Label>(sms, "labSMSMsg").Text);
                     string command = Device(c => c.DownloadData(url + "getrequest?SN=DEV1"));
-                    Assert.EndsWith(":DATA QUERY USERINFO PIN=1001", command);
+                    Assert.StartsWith("DATA UPDATE SMS MSG=Hello all\tTAG=253\tUID=7\tMIN=60", command.Split(new[] { ':' }, 3)[2]);
                     Assert.Equal("OK", Device(c => c.UploadData(url + "devicecmd?SN=DEV1", Encoding.ASCII.GetBytes("ID=" + command.Split(':')[1] + "&Return=0&CMD=DATA"))));
                 }
                 finally
@@ -294,8 +328,7 @@ namespace SelsaVio.Tests
                     Assert.Equal(new[] { "1001", "1002" }, AttLogDal.Get(db).Select(a => a.PIN));
 
                     Control sms = MainFormTests.Find<Control>(f, "SMSMngTab");
-                    typeof(SMSMngTab).GetMethod("label7_Click", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(sms, new object[] { null, null });
-                    MainFormTests.Find<ComboBox>(sms, "cmb_DBID").SelectedItem = db;
+                    MainFormTests.PickDatabase(sms, db);
                     MainFormTests.Press(sms, "btnSMSMngNew");
                     MainFormTests.Find<TextBox>(sms, "txtSMSID").Text = "5";
                     MainFormTests.Find<TextBox>(sms, "txtSMSContent").Text = "Welcome";
@@ -313,6 +346,11 @@ namespace SelsaVio.Tests
                 File.Delete(marker);
                 CommonClass.gConnRec.Iservermode = false;
             }
+            // Started again in that folder without ObneDexWeb.ini: client mode writes no company
+            // database, so none is offered.
+            SqliteHelper2.CashedDBList.Clear();
+            using (SMSMngTab sms = new SMSMngTab())
+                Assert.Equal(new object[] { "", "Server" }, MainFormTests.Find<ComboBox>(sms, "cmb_DBID").Items.Cast<object>());
         }
     }
 

@@ -59,7 +59,8 @@ namespace AccessControls
             {
                 if (dbId == 0)
                 {
-                    dbId = CommonClass.T11.AsIntegerF(SqliteHelper2.GetNextID("", "DBList", "DBID", ""));
+                    // -3 to -1 are the catalogue's own rows (Server, the standalone database, the ini's default).
+                    dbId = CommonClass.T11.AsIntegerF(SqliteHelper2.GetNextID("", "DBList", "DBID", "DBID>0"));
                     values.Add(dbId);
                     values.Add(groupId);
                     ServerCatalog.Exec("Insert Into [DBList]([Company],[DBName],[ISAccess],[Access_DBPath],[SQL_ServerName],[SQL_DBNAme],[SQL_UserID],[SQL_Password],"
