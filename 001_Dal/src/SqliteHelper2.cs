@@ -954,7 +954,7 @@ namespace Dal
 
                 {
                     try
-                    { checkclockSerials(dbl[i].DBName, dbl[i].DBID.ToString()); }
+                    { if (dbl[i].DBName != "Server") checkclockSerials(dbl[i].DBName, dbl[i].DBID.ToString()); }
                     catch (Exception ex)
                     {
                             CommonClass.T11.AddToLog("fixallAccessControlDevices:" + dbl[i].DBName+":" + ex.Message.ToString(),0);

@@ -235,6 +235,11 @@ namespace SelsaVio.Tests
                 Assert.NotEqual(DateTime.MinValue.ToString("dd/MM/yyyy HH:mm:ss"), cmd.SubItems[6].Text);
                 Assert.Empty(boxes.Texts);
             }
+
+            // A restart in the same folder keeps the device once.
+            CommonClass.RefreshSystmIniData();
+            SqliteHelper2.checkServerDBExist();
+            Assert.Single(DeviceDal.GetAllList("Server"), d => d.DevSN == "DEV1");
         }
 
         [Fact]
