@@ -725,14 +725,6 @@ namespace SelsaVio
                 Application.DoEvents();
             }
             CommonClass.gConnRec.PullStarted = false;
-
-            try
-            {
-                t.Suspend();
-            }
-            catch
-            {
-            }
         }
         /// <summary>
         /// Repeats the guards of CovertTransactions, so a worker thread is started only when a

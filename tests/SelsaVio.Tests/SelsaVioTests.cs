@@ -7,6 +7,7 @@ using System.Net;
 using System.Net.Sockets;
 using System.Data.SqlClient;
 using System.Text;
+using System.Threading;
 using System.Threading.Tasks;
 using System.Reflection;
 using System.Windows.Forms;
@@ -331,6 +332,12 @@ namespace SelsaVio.Tests
                     MainFormTests.Device(c => c.DownloadData(url + "cdata?SN=DEV7&options=all"));
                     Assert.Equal("OK: 2", MainFormTests.Device(c => c.UploadData(url + "cdata?SN=DEV7&table=ATTLOG&Stamp=1", Encoding.ASCII.GetBytes("1001\t2024-03-05 08:01:02\t0\t1\n1002\t2024-03-05 08:05:00\t1\t1\n"))));
                     Assert.Equal(new[] { "1001", "1002" }, AttLogDal.Get(db).Select(a => a.PIN));
+                    // The minute's timer tick converts on a worker thread, which ends when it is done.
+                    typeof(MainForm).GetMethod("timer1_Tick", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(f, new object[] { null, EventArgs.Empty });
+                    Thread worker = (Thread)typeof(MainForm).GetField("t", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(f);
+                    for (DateTime end = DateTime.Now.AddSeconds(10); worker.IsAlive && DateTime.Now < end; )
+                        Application.DoEvents();
+                    Assert.False(worker.IsAlive);
 
                     Control sms = MainFormTests.Find<Control>(f, "SMSMngTab");
                     MainFormTests.PickDatabase(sms, db);

@@ -588,14 +588,6 @@ namespace SelsaVio
             }
             CommonClass.gConnRec.PullStarted = false;
 
-            // t is null until a timer tick has started a conversion thread; the try covers that
-            // case when this runs from the Stop button or on close.
-            try
-            {
-                t.Suspend();
-            }
-            catch { }
-
         }
         void RunCovertTransThread()
         {
