@@ -281,7 +281,7 @@ namespace SelsaVio
         /// <summary>
         /// Builds a new ListenClient for each start and runs its listening loop on its own thread.
         /// </summary>
-        private void StartListenling(string serverIP, string Port)
+        private void StartListening(string serverIP, string Port)
         {
             listenClient = new SelsaVio.Commu.ListenClient();
             listenClient.ServerIP = serverIP;
@@ -323,7 +323,7 @@ namespace SelsaVio
             listenClientThread.Start();
         }
 
-        private void StopListenling()
+        private void StopListening()
         {
             if (listenClient != null)
             {
@@ -377,7 +377,7 @@ namespace SelsaVio
                 CommonClass.DisableUserPhoto = chDisableUserPhoto.Checked;
                 CommonClass.DBEBUGMode = chDebug .Checked ;
                
-                StartListenling(cbbServerIP.Text, txtServerPort.Text);
+                StartListening(cbbServerIP.Text, txtServerPort.Text);
                 btnRunServer.Text = STOP_SERVER;
                 btnRunServer.ForeColor = Color.Red;
 
@@ -394,7 +394,7 @@ namespace SelsaVio
             }
             else if (String.Compare(btnRunServer.Text, STOP_SERVER) == 0)
             {
-                StopListenling();
+                StopListening();
                 btnRunServer.Text = START_SERVER;
                 btnRunServer.ForeColor = Color.Black;
                 timer1.Enabled = false;
@@ -406,7 +406,7 @@ namespace SelsaVio
 
         private void MainForm_FormClosing(object sender, FormClosingEventArgs e)
         {
-            StopListenling();
+            StopListening();
         }
 
         private void listenClient_OnNewMachine(string sn)
@@ -572,7 +572,7 @@ namespace SelsaVio
             }
             else if (String.Compare(btnRunServer.Text, STOP_SERVER) == 0)
             {
-                StopListenling();
+                StopListening();
 
                 btnRunServer.Text = START_SERVER;
                 btnRunServer.ForeColor = Color.Black;
@@ -608,7 +608,7 @@ namespace SelsaVio
             }
             else if (String.Compare(btnRunServer.Text, STOP_SERVER) == 0)
             {
-                StopListenling();
+                StopListening();
 
                 btnRunServer.Text = START_SERVER;
                 btnRunServer.ForeColor = Color.Black;
