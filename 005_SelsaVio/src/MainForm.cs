@@ -95,8 +95,8 @@ namespace SelsaVio
                tabUsrMng.Text = ini.Read("MainForm", "tabUsrMng");
                tabSMSMng.Text = ini.Read("MainForm", "tabSMSMng");      
 
-              // The version label is the localized prefix followed by the fixed "5.0.26".
-              VersionString = ini.Read("MainForm", "labVersion") + "5.0.26" ;       
+              // The version label is the localized prefix followed by the fixed ServerInfo.VERSION.
+              VersionString = ini.Read("MainForm", "labVersion") + ServerInfo.VERSION ;       
               START_SERVER = ini.Read("MainForm", "Start");
               STOP_SERVER = ini.Read("MainForm", "Stop");
 
