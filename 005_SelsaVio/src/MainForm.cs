@@ -399,7 +399,7 @@ namespace SelsaVio
                 btnRunServer.ForeColor = Color.Black;
                 timer1.Enabled = false;
                 // Stopping runs one final conversion on the UI thread.
-                CovertTransactions();
+                ConvertTransactions();
 
             }
         }
@@ -577,7 +577,7 @@ namespace SelsaVio
                 btnRunServer.Text = START_SERVER;
                 btnRunServer.ForeColor = Color.Black;
                 
-                CovertTransactions();
+                ConvertTransactions();
             }
 
 
@@ -613,7 +613,7 @@ namespace SelsaVio
                 btnRunServer.Text = START_SERVER;
                 btnRunServer.ForeColor = Color.Black;
 
-                CovertTransactions();
+                ConvertTransactions();
             }
 
 
@@ -637,7 +637,7 @@ namespace SelsaVio
         /// Hands each device's collected output file to the native converter. Runs from the timer
         /// thread, and on the UI thread when the server is stopped or the window closes.
         /// </summary>
-        private void CovertTransactions()
+        private void ConvertTransactions()
         {
            
 
@@ -727,10 +727,10 @@ namespace SelsaVio
             CommonClass.gConnRec.PullStarted = false;
         }
         /// <summary>
-        /// Repeats the guards of CovertTransactions, so a worker thread is started only when a
+        /// Repeats the guards of ConvertTransactions, so a worker thread is started only when a
         /// conversion would actually run.
         /// </summary>
-        private void RunCovertTransThread()
+        private void RunConvertTransThread()
         {
 
             if (CommonClass.EnableTimeAcOnlySync) return;
@@ -754,7 +754,7 @@ namespace SelsaVio
                 }
                 // Each tick that passes the guards starts a new thread. PullStarted is what keeps
                 // two of them from converting at the same time.
-                t = new Thread(CovertTransactions);
+                t = new Thread(ConvertTransactions);
                 t.Start();
                 t.IsBackground = true;
           
@@ -786,7 +786,7 @@ namespace SelsaVio
 
             if (CommonClass.gConnRec.PullStarted) return;
          
-            RunCovertTransThread();
+            RunConvertTransThread();
 
         }
 
