@@ -80,11 +80,11 @@ namespace SelsaVio
             InitializeComponent();
             this.ResizeRedraw = true;
         }
-        private void LoadLng(string curlngPath)
+        private void LoadLng(string langPath)
         {
             try
             {
-               Ini  ini = new Ini(Directory.GetCurrentDirectory() + "/" + curlngPath);
+               Ini  ini = new Ini(Directory.GetCurrentDirectory() + "/" + langPath);
 
                labServerIP.Text = ini.Read("MainForm", "labServerIP");
                labServerPort.Text = ini.Read("MainForm", "labServerPort");
@@ -118,7 +118,7 @@ namespace SelsaVio
         {
             try
             {
-                string curlngPath = "" ;
+                string curLanguage = "" ;
                 string str = "";
                 option = new Ini(Directory.GetCurrentDirectory() + "/option.ini");
 
@@ -130,10 +130,10 @@ namespace SelsaVio
                 {
                     cboLanguage.Items.Add(lng);                   
                 }
-                curlngPath = option.Read("SupportLanguage", "curLanguage" );
-                str = option.Read("SupportLanguage", curlngPath);
+                curLanguage = option.Read("SupportLanguage", "curLanguage" );
+                str = option.Read("SupportLanguage", curLanguage);
 
-                cboLanguage.Text = curlngPath;
+                cboLanguage.Text = curLanguage;
 
             }
 
@@ -149,26 +149,26 @@ namespace SelsaVio
         private void cboLanguage_SelectedIndexChanged(object sender, EventArgs e)
         {
 
-            string lagpath = "";
+            string langPath = "";
             try
             {
                 // The selected name maps to a language file in option.ini. If that lookup throws,
                 // including when option.ini was never loaded, language_en.ini is used.
-                lagpath = option.Read("SupportLanguage", cboLanguage.Text);
+                langPath = option.Read("SupportLanguage", cboLanguage.Text);
             }
             catch
             {
-                lagpath = "language_en.ini";
+                langPath = "language_en.ini";
             }
 
-            LoadLng(lagpath);
-            devTab.LoadLng(lagpath);
-            oplogTab.LoadLng(lagpath);
-            attTab.LoadLng(lagpath);
-            userTab.LoadLng(lagpath);
-            attPhotoTab.LoadLng(lagpath);
-            smsTab.LoadLng(lagpath);
-            commInfo.LoadLng(lagpath);
+            LoadLng(langPath);
+            devTab.LoadLng(langPath);
+            oplogTab.LoadLng(langPath);
+            attTab.LoadLng(langPath);
+            userTab.LoadLng(langPath);
+            attPhotoTab.LoadLng(langPath);
+            smsTab.LoadLng(langPath);
+            commInfo.LoadLng(langPath);
 
             commInfo.ShowVersion(VersionString);
 
@@ -256,23 +256,23 @@ namespace SelsaVio
 
             sPath = (Path.GetDirectoryName(Assembly.GetEntryAssembly().Location));
             sPath = sPath + "\\PushGrServerInfo.ini";
-            string port ;
+            string value ;
 
             // "0" is the missing-key default, so a stored value of "0" counts as not set.
-            port = IniFileHelper.ReadValue("RunMode", "serverport", sPath, "0");
-            if (port != "0") txtServerPort.Text = port;
+            value = IniFileHelper.ReadValue("RunMode", "serverport", sPath, "0");
+            if (value != "0") txtServerPort.Text = value;
 
-            port = IniFileHelper.ReadValue("RunMode", "serverIP", sPath, "0");
-            if (port != "0") cbbServerIP.Text = port;
+            value = IniFileHelper.ReadValue("RunMode", "serverIP", sPath, "0");
+            if (value != "0") cbbServerIP.Text = value;
 
 
             // Any stored value other than "0" ticks the box.
-            port= IniFileHelper.ReadValue("RunMode", "EnableTimeAcOnlySync", sPath, "0");
-            if (port != "0") chysncAcTransOnly.Checked = true;
+            value= IniFileHelper.ReadValue("RunMode", "EnableTimeAcOnlySync", sPath, "0");
+            if (value != "0") chysncAcTransOnly.Checked = true;
             else chysncAcTransOnly.Checked = false;
 
-            port = IniFileHelper.ReadValue("RunMode", "DisableUserPhoto", sPath, "0");
-            if (port != "0") chDisableUserPhoto.Checked = true;
+            value = IniFileHelper.ReadValue("RunMode", "DisableUserPhoto", sPath, "0");
+            if (value != "0") chDisableUserPhoto.Checked = true;
             else chDisableUserPhoto.Checked = false;
 
 
@@ -490,14 +490,14 @@ namespace SelsaVio
             userTab.UpdateUserFP9Info(fpver9);
         }
 
-        private void listenClient_OnNewBIODATA(BioData fpver9)
+        private void listenClient_OnNewBIODATA(BioData bioData)
         {
-            string db = SqliteHelper2.GetCurrentDBName(fpver9.DevSN, "");
+            string db = SqliteHelper2.GetCurrentDBName(bioData.DevSN, "");
 
             if (CommonClass.gConnRec.fullmode && (db.Trim() == ""))
                 return; // skip unfamiliar device
-            BioDataDal.Add(db, fpver9);
-            userTab.UpdateUserBIODATAInfo(fpver9);
+            BioDataDal.Add(db, bioData);
+            userTab.UpdateUserBIODATAInfo(bioData);
         }
 
         private void listenClient_OnNewFPVer10(FPVer10Model fpver10)
