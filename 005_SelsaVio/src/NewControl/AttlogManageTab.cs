@@ -10,8 +10,8 @@ namespace SelsaVio.NewControl
     public partial class AttlogManageTab : UserControl
     {
         /// <summary>
-        /// Getallstarted blocks a second load while one runs. This matters because DoEvents lets
-        /// button clicks through mid-loop. clearDataFinsih is set by the clear button and polled
+        /// loadRunning blocks a second load while one runs. This matters because DoEvents lets
+        /// button clicks through mid-loop. clearRequested is set by the clear button and polled
         /// once per row.
         /// </summary>
         private string dbName = "";
@@ -19,8 +19,8 @@ namespace SelsaVio.NewControl
         /// Running row counter shown in the progress label.
         /// </summary>
         private double stcount = 0;
-        private bool clearDataFinsih = false;
-        private bool Getallstarted = false;
+        private bool clearRequested = false;
+        private bool loadRunning = false;
         private string labMsgText = "";
 
         public AttlogManageTab()
@@ -133,9 +133,9 @@ namespace SelsaVio.NewControl
 
         private void btnGetPeriodAttLog_Click(object sender, EventArgs e)
         {
-            if (Getallstarted)
+            if (loadRunning)
                 return;
-            Getallstarted = true;
+            loadRunning = true;
             CommonClass.gConnRec.IsEnableGetLogCounts = chEnableCalsCount.Checked;
             FetchDataStart();
 
@@ -167,7 +167,7 @@ namespace SelsaVio.NewControl
                 labMsgAtt.Visible = true;
                 labMsgAtt.Text = labMsgText;
                 // Release the guard before returning, or both load buttons would stay locked.
-                Getallstarted = false;
+                loadRunning = false;
                 return;
             }
 
@@ -181,30 +181,30 @@ namespace SelsaVio.NewControl
                     // Here the counter rises before the stop check, so after a stop it reads one
                     // more than the rows added.
                     FetchDataUpdate();
-                    if (clearDataFinsih)
+                    if (clearRequested)
                         break;
                     AddNewAttlogInListview(attlogs[i], true);
                     Application.DoEvents();
                 }
                 FetchDataEnd();
                 // Reset both flags so the next load starts normally.
-                clearDataFinsih = false;
-                Getallstarted = false;
+                clearRequested = false;
+                loadRunning = false;
             }
             catch (Exception ex)
             {
                 // Errors release both flags as well, so the buttons work again.
                 MessageBox.Show("Load attlog info error:" + ex.ToString());
-                clearDataFinsih = false;
-                Getallstarted = false;
+                clearRequested = false;
+                loadRunning = false;
             }
         }
 
         private void btnGetAllAttlog_Click(object sender, EventArgs e)
         {
-            if (Getallstarted)
+            if (loadRunning)
                 return;
-            Getallstarted = true;
+            loadRunning = true;
             CommonClass.gConnRec.IsEnableGetLogCounts = chEnableCalsCount.Checked;
             FetchDataStart();
 
@@ -233,28 +233,28 @@ namespace SelsaVio.NewControl
                 lvAttlogs.Items.Clear();
                 for (int i = 0; i < attlogs.Count; i++)
                 {
-                    if (clearDataFinsih)
+                    if (clearRequested)
                         break;
                     AddNewAttlogInListview(attlogs[i], true);
                     Application.DoEvents();
                     FetchDataUpdate();
                 }
                 FetchDataEnd();
-                clearDataFinsih = false;
-                Getallstarted = false;
+                clearRequested = false;
+                loadRunning = false;
             }
             catch (Exception ex)
             {
                 MessageBox.Show("Load Oplog info error:" + ex.ToString());
-                clearDataFinsih = false;
-                Getallstarted = false;
+                clearRequested = false;
+                loadRunning = false;
             }
         }
 
         private void btnClearListLog_Click(object sender, EventArgs e)
         {
             // A running load stops at its next row, and the rows already shown are cleared now.
-            clearDataFinsih = true;
+            clearRequested = true;
             lvAttlogs.Items.Clear();
         }
 
