@@ -107,11 +107,11 @@ namespace SelsaVio.NewControl
             Control.CheckForIllegalCrossThreadCalls = false;
         }
 
-        public void AddNewAttlogInListview(AttLogModel attlog, bool userrequed = false)
+        public void AddNewAttlogInListview(AttLogModel attlog, bool userRequested = false)
         {
-            // While the online view is paused, rows are dropped unless userrequed is true. Both
+            // While the online view is paused, rows are dropped unless userRequested is true. Both
             // load buttons pass true.
-            if (CommonClass.gConnRec.IsPausedOnlineview && !userrequed)
+            if (CommonClass.gConnRec.IsPausedOnlineview && !userRequested)
                 return;
 
             // The index column numbers rows from 1 by current list size. For example, the third

@@ -147,10 +147,10 @@ namespace SelsaVio.NewControl
             this.LoadDefaultData(sender, e);
             Control.CheckForIllegalCrossThreadCalls = false;
         }
-        public void AddNewOpLogDevCmdToListview(Model.DeviceCmdModel oplog, bool userrequed = false)
+        public void AddNewOpLogDevCmdToListview(Model.DeviceCmdModel oplog, bool userRequested = false)
         {
             // 判断设备连接监视 可用是否暂停
-            if ((CommonClass.gConnRec.IsPausedOnlineview) && (userrequed == false)) {
+            if ((CommonClass.gConnRec.IsPausedOnlineview) && (userRequested == false)) {
                 return;
             }
            
