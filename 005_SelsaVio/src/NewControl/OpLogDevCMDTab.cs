@@ -117,20 +117,20 @@ namespace SelsaVio.NewControl
         /// </summary>
         private string GetNowDateStr(int flag)
         {
-            string rebstr = "";
+            string dateStr = "";
             int flag1 = 1; int flag2 = 2;
             int nowyear = System.DateTime.Now.Year;
             int nowmonth = System.DateTime.Now.Month; int nowdate = System.DateTime.Now.Day;
             if (flag == flag1)
             {
-                rebstr = nowyear.ToString() + "-" + nowmonth.ToString() + "-" + nowdate.ToString() + " " + "00:00:00";
+                dateStr = nowyear.ToString() + "-" + nowmonth.ToString() + "-" + nowdate.ToString() + " " + "00:00:00";
             }
             else if (flag == flag2)
             {
-                rebstr = nowyear.ToString() + "-" + nowmonth.ToString() + "-" + nowdate.ToString() + " " + "23:59:59";
+                dateStr = nowyear.ToString() + "-" + nowmonth.ToString() + "-" + nowdate.ToString() + " " + "23:59:59";
             }
-            else { rebstr = "2015-02-03 00:00:00"; }
-            return rebstr;
+            else { dateStr = "2015-02-03 00:00:00"; }
+            return dateStr;
         }
         private void LoadDefaultData(object sender, EventArgs e)
         {
@@ -147,7 +147,7 @@ namespace SelsaVio.NewControl
             this.LoadDefaultData(sender, e);
             Control.CheckForIllegalCrossThreadCalls = false;
         }
-        public void AddNewOpLogDevCmdToListview(Model.DeviceCmdModel oplog, bool userRequested = false)
+        public void AddNewOpLogDevCmdToListview(Model.DeviceCmdModel cmd, bool userRequested = false)
         {
             // 判断设备连接监视 可用是否暂停
             if ((CommonClass.gConnRec.IsPausedOnlineview) && (userRequested == false)) {
@@ -157,15 +157,15 @@ namespace SelsaVio.NewControl
             // The Index column is the 1-based row position. It restarts at 1 after a clear and
             // keeps counting when pushed rows arrive after a fetch.
             lvOplog.Items.Add((lvOplog.Items.Count + 1).ToString());
-            lvOplog.Items[(lvOplog.Items.Count - 1)].SubItems.Add(oplog.ID.ToString());
-            lvOplog.Items[(lvOplog.Items.Count - 1)].SubItems.Add(oplog.DevSN);
-            lvOplog.Items[(lvOplog.Items.Count - 1)].SubItems.Add(oplog.Content);
+            lvOplog.Items[(lvOplog.Items.Count - 1)].SubItems.Add(cmd.ID.ToString());
+            lvOplog.Items[(lvOplog.Items.Count - 1)].SubItems.Add(cmd.DevSN);
+            lvOplog.Items[(lvOplog.Items.Count - 1)].SubItems.Add(cmd.Content);
             // The display format is day first and differs from the year-first text used for the
             // period query.
-            lvOplog.Items[(lvOplog.Items.Count - 1)].SubItems.Add(oplog.CommitTime.ToString("dd/MM/yyyy HH:mm:ss"));
-            lvOplog.Items[(lvOplog.Items.Count - 1)].SubItems.Add(oplog.TransTime.ToString("dd/MM/yyyy HH:mm:ss"));
-            lvOplog.Items[(lvOplog.Items.Count - 1)].SubItems.Add(oplog.ResponseTime.ToString("dd/MM/yyyy HH:mm:ss"));
-            lvOplog.Items[(lvOplog.Items.Count - 1)].SubItems.Add(oplog.ReturnValue);
+            lvOplog.Items[(lvOplog.Items.Count - 1)].SubItems.Add(cmd.CommitTime.ToString("dd/MM/yyyy HH:mm:ss"));
+            lvOplog.Items[(lvOplog.Items.Count - 1)].SubItems.Add(cmd.TransTime.ToString("dd/MM/yyyy HH:mm:ss"));
+            lvOplog.Items[(lvOplog.Items.Count - 1)].SubItems.Add(cmd.ResponseTime.ToString("dd/MM/yyyy HH:mm:ss"));
+            lvOplog.Items[(lvOplog.Items.Count - 1)].SubItems.Add(cmd.ReturnValue);
         }
         private void btnGetAllOplog_Click(object sender, EventArgs e)
         {
