@@ -78,8 +78,7 @@ namespace SelsaVio.NewControl
                     }
                     strData = strData + "\r\n" + vArray[i].ToString();
                 }
-                string sRet = strData + "\r\n";
-                return sRet;
+                return strData + "\r\n";
             }
             catch
             {

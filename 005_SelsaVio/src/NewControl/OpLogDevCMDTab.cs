@@ -98,8 +98,7 @@ namespace SelsaVio.NewControl
             this.cboOpSN.Items.Add("");
             try
             {
-                List<string> li = new List<string>();
-                li = Dal.DeviceDal.GetAllDevSN(CommonClass.GetlistDatabaseName(cmb_DBID));
+                List<string> li = Dal.DeviceDal.GetAllDevSN(CommonClass.GetlistDatabaseName(cmb_DBID));
                 int i = 0;
                 for (i = 0; i < li.Count; i++)
                 {
@@ -172,8 +171,7 @@ namespace SelsaVio.NewControl
             this.FetchDataStart();
             try
             {
-                List<Model.DeviceCmdModel> li = new List<Model.DeviceCmdModel>();
-                li = Dal.DeviceCmdDal.Get(CommonClass.GetlistDatabaseName(cmb_DBID));
+                List<Model.DeviceCmdModel> li = Dal.DeviceCmdDal.Get(CommonClass.GetlistDatabaseName(cmb_DBID));
                 int i = 0;
                 // The list is cleared only after the query returns, so a failed query leaves the
                 // rows already shown.
@@ -214,8 +212,7 @@ namespace SelsaVio.NewControl
             }
             try
             {
-                List<Model.DeviceCmdModel> li = new List<Model.DeviceCmdModel>();
-                li = Dal.DeviceCmdDal.GetOplogByTime(CommonClass.GetlistDatabaseName(cmb_DBID), startday, endday, sn);
+                List<Model.DeviceCmdModel> li = Dal.DeviceCmdDal.GetOplogByTime(CommonClass.GetlistDatabaseName(cmb_DBID), startday, endday, sn);
                 int i = 0;
                 // As above, a failed query leaves the old rows in place.
                 this.lvOplog.Items.Clear();
