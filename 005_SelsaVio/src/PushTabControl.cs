@@ -46,7 +46,7 @@ namespace SelsaVio
                 //Get Tab rectangle
                 Rectangle tabRect = GetTabRect(count);
                 PointF pPoint = new PointF();
-                SizeF ss = TextRenderer.MeasureText(TabPages[count].Text, Font);
+                SizeF textSize = TextRenderer.MeasureText(TabPages[count].Text, Font);
 
                 //Check if the tab is selected
                 if (SelectedIndex == count)
@@ -60,9 +60,9 @@ namespace SelsaVio
                 }
                 // Centre the title horizontally. For example, a tab at X=0, 65 wide, with 45-wide
                 // text gives X = 10.
-                pPoint.X = tabRect.X + (tabRect.Width - ss.Width) / 2;
+                pPoint.X = tabRect.X + (tabRect.Width - textSize.Width) / 2;
                 // The title sits at the tab bottom, raised by the control's Padding.Y.
-                pPoint.Y = tabRect.Bottom - ss.Height - Padding.Y;
+                pPoint.Y = tabRect.Bottom - textSize.Height - Padding.Y;
                 //Draw the title with a diffrent color
                 e.Graphics.DrawString(TabPages[count].Text, Font,
                                     SystemBrushes.ControlLightLight,
