@@ -207,13 +207,13 @@ namespace SelsaVio
 
             if (lv_UsersList.SelectedItems.Count > 0)
             {
-                ListViewItem lvChut = lv_UsersList.SelectedItems[0];
-                if (lvChut != null)
+                ListViewItem item = lv_UsersList.SelectedItems[0];
+                if (item != null)
                 {
 
                     // Only the first selected row is deleted. The list is reloaded only when a
                     // tree group is selected, so without one the deleted row stays visible.
-                    Dal.SqliteHelper2.Excute_SQL("", "delete From  DBList where DBID=" + CommonClass.T11.AsIntegerF(lvChut.SubItems[0].Text).ToString());
+                    Dal.SqliteHelper2.Excute_SQL("", "delete From  DBList where DBID=" + CommonClass.T11.AsIntegerF(item.SubItems[0].Text).ToString());
                     string P0 = "0";
                     TreeNode tn = tr_UserGroups.SelectedNode;
                     if (tn != null)
@@ -295,8 +295,8 @@ namespace SelsaVio
                     row[6] = CommonClass.T11.AsstringF(dr["IsStandAloneMode"]);
                     row[7] = CommonClass.T11.AsstringF(dr["ISActive"]);
                     row[8] = CommonClass.T11.AsstringF(dr["group_Id"]);
-                    ListViewItem lvChut = new ListViewItem(row);
-                        lv_UsersList.Items.Add(lvChut);
+                    ListViewItem item = new ListViewItem(row);
+                        lv_UsersList.Items.Add(item);
 
                     // DoEvents keeps the window painting during a long load. Other handlers can
                     // run while the list is only partly filled.
@@ -425,12 +425,12 @@ namespace SelsaVio
 
             if (myDeviceList.SelectedItems.Count > 0)
             {
-                ListViewItem lvChut = myDeviceList.SelectedItems[0];
-                if (lvChut != null)
+                ListViewItem item = myDeviceList.SelectedItems[0];
+                if (item != null)
                 {
 
                     // Only the first selected clock is removed, by its ID in SubItems[0].
-                    Dal.SqliteHelper2.Excute_SQL("", "delete From  Device where [ID]=" + CommonClass.T11.AsIntegerF(lvChut.SubItems[0].Text).ToString());
+                    Dal.SqliteHelper2.Excute_SQL("", "delete From  Device where [ID]=" + CommonClass.T11.AsIntegerF(item.SubItems[0].Text).ToString());
 
                     RefreshmyDeviceList(" where(Parent_ID=" + CurrentGroupID.ToString()  +")");
 
@@ -465,9 +465,9 @@ namespace SelsaVio
                     row[3] = CommonClass.T11.AsstringF(dr["DevSN"]);
                     row[4] = CommonClass.T11.AsstringF(dr["Parent_ID"]);
 
-                    ListViewItem lvChut = new ListViewItem(row);
+                    ListViewItem item = new ListViewItem(row);
 
-                    myDeviceList.Items.Add(lvChut);
+                    myDeviceList.Items.Add(item);
 
                     Application.DoEvents();
                 }
