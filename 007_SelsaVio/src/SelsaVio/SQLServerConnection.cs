@@ -72,7 +72,7 @@ namespace SelsaVio
         /// <summary>
         /// Separates the id from the name in tree node text.
         /// </summary>
-        private char[] delim12 = new char[] { ':' };
+        private char[] idNameDelim = new char[] { ':' };
         private char[] delimcomma = new char[] { ',' };
         private char[] delim14 = new char[] { '|' };
 
@@ -161,7 +161,7 @@ namespace SelsaVio
                TreeNode tn = tr_UserGroups.SelectedNode;
                // With no node selected, the parent stays 0 and the new group becomes a top-level
                // group.
-               if (tn != null) P0 = CommonClass.T11.AsIntegerF(tn.Text.Split(delim12)[0]).ToString();
+               if (tn != null) P0 = CommonClass.T11.AsIntegerF(tn.Text.Split(idNameDelim)[0]).ToString();
 
                 string cd = "Insert Into [DBList]([DBID] , [group_Id] , [ISActive] , [IsStandAloneMode] , [ISWindowsAuthentication] , [Remark] , [SQL_DBNAme] , [SQL_Password] , [SQL_ServerName] , [SQL_UserID] ,  [Company] , [ISAccess],[DBName],[ISGroup]) "
                 + " Values ( " + N0 + ",  " + P0
@@ -183,13 +183,13 @@ namespace SelsaVio
             // Tree node text is read as "id:name". The part before the first ':' is the id and the
             // part after it is the name, so "12:Head Office" gives id 12. Only the text between
             // the first and second colon is offered as the old name.
-            if (tn != null) N0 = tn.Text.Split(delim12)[0];
+            if (tn != null) N0 = tn.Text.Split(idNameDelim)[0];
             // Ids of 0 or below, including text that does not parse, are treated as "nothing
             // selected", and no rename takes place.
             if (CommonClass.T11.AsIntegerF(N0) > 0)
             {
                 // The old name is shown as the default. An empty answer cancels.
-                string n = Prompt.ShowDialog("Enter New Group Name", tn.Text.Split(delim12)[1]);
+                string n = Prompt.ShowDialog("Enter New Group Name", tn.Text.Split(idNameDelim)[1]);
                 if (n != "")
                 {
                     string cd = "Update [DBList] set  [IsStandAloneMode] =" + Dal.CommonClass.T11.IIf(true, "-1", "0") + ", " + CommonClass.T11.BiStr("Company", "Company") + "=" + CommonClass.T11.QuotedStr(n) + " where  DBID=" + CommonClass.T11.AsIntegerF(N0).ToString();
@@ -218,7 +218,7 @@ namespace SelsaVio
                     TreeNode tn = tr_UserGroups.SelectedNode;
                     if (tn != null)
                     {
-                        P0 = CommonClass.T11.AsIntegerF(tn.Text.Split(delim12)[0]).ToString();
+                        P0 = CommonClass.T11.AsIntegerF(tn.Text.Split(idNameDelim)[0]).ToString();
                         Refreshtr_UserGroups(" where (group_Id=" + P0 + ")");
                     }
 
@@ -247,7 +247,7 @@ namespace SelsaVio
             {
                 // The raw text before ':' is passed as the parent without being parsed as an
                 // integer.
-                P0 = tn.Text.Split(delim12)[0];
+                P0 = tn.Text.Split(idNameDelim)[0];
 
                 string N0 = "0";
                 rows[0] = string.Format("{0, 3:##0} ", N0);
@@ -339,7 +339,7 @@ namespace SelsaVio
                 TreeNode tn = treeDeviceList.SelectedNode;
                 // The new group hangs under the selected device group, or at the top level when
                 // nothing is selected.
-                if (tn != null) P0 = CommonClass.T11.AsIntegerF(tn.Text.Split(delim12)[0]).ToString();
+                if (tn != null) P0 = CommonClass.T11.AsIntegerF(tn.Text.Split(idNameDelim)[0]).ToString();
 
                  string cd = "Insert Into [Device](  [ID] ,[DBID], [GroupName] , [Is_Active] , [Is_Group] , [Parent_ID]) " + 
                     " Values (" + N0 + " , 0, " + Dal.CommonClass.T11.QuotedStr(n) + " ,-1,-1," + P0 + ")";
@@ -355,12 +355,12 @@ namespace SelsaVio
 
             string N0 = "0";
             TreeNode tn = treeDeviceList.SelectedNode;
-            if (tn != null) N0 = tn.Text.Split(delim12)[0];
+            if (tn != null) N0 = tn.Text.Split(idNameDelim)[0];
             // Same rule as the database tree: an id must be above 0 before the group name can be
             // changed.
             if (CommonClass.T11.AsIntegerF(N0) > 0)
             {
-                string n = Prompt.ShowDialog("Enter New Group Name", tn.Text.Split(delim12)[1]);
+                string n = Prompt.ShowDialog("Enter New Group Name", tn.Text.Split(idNameDelim)[1]);
                 if (n != "")
                 {
                     string cd = "Update [Device] set  [GroupName]=" + CommonClass.T11.QuotedStr(n) + " where  [Id]=" + CommonClass.T11.AsIntegerF(N0).ToString();
@@ -380,7 +380,7 @@ namespace SelsaVio
             TreeNode tn = treeDeviceList.SelectedNode;
             if (tn != null)
             {
-                P0 = tn.Text.Split(delim12)[0];
+                P0 = tn.Text.Split(idNameDelim)[0];
 
                 string N0 = "0", N01 = "0";
                 // The DBID is taken only when exactly one database row is selected. Otherwise it
@@ -481,7 +481,7 @@ namespace SelsaVio
             TreeNode tn = treeDeviceList.SelectedNode;
             if (tn != null)
             {
-                P0 = tn.Text.Split(delim12)[0];
+                P0 = tn.Text.Split(idNameDelim)[0];
                 // Stored so a later delete reloads this same group.
                 CurrentGroupID = Dal.CommonClass.T11.AsIntegerF(P0);
                 RefreshmyDeviceList(" where (Parent_ID=" + CurrentGroupID.ToString() + ")");
@@ -525,7 +525,7 @@ namespace SelsaVio
                     TreeNode tn = treeDeviceList.SelectedNode;
                     if (tn != null)
                     {
-                        N0 = tn.Text.Split(delim12)[0];
+                        N0 = tn.Text.Split(idNameDelim)[0];
 
                         CurrentGroupID = Dal.CommonClass.T11.AsIntegerF(N0);
                         // The device list is filtered by both the device group selected in the
@@ -568,7 +568,7 @@ namespace SelsaVio
             TreeNode tn = tr_UserGroups.SelectedNode;
             if (tn != null)
             {
-                P0 = CommonClass.T11.AsIntegerF(tn.Text.Split(delim12)[0]).ToString();
+                P0 = CommonClass.T11.AsIntegerF(tn.Text.Split(idNameDelim)[0]).ToString();
 
                     Refreshtr_UserGroups(" where (group_Id=" + P0 + ")");
 
