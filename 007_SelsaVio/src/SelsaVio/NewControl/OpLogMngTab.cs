@@ -47,7 +47,7 @@ namespace SelsaVio.NewControl
             this.stcount = 0.0;
             this.dbName = "";
             this.labMsgText = "";
-            this.components = (IContainer) null;
+            this.components = null;
             this.InitializeComponent();
             // The database list is filled once here. Clicking the red asterisk fills it again.
             Dal.CommonClass.listDataFillDatabase("", ref this.cmb_DBID, true, "");
@@ -108,7 +108,7 @@ namespace SelsaVio.NewControl
             {
                 // If reading fails partway, the texts already assigned keep their new values and
                 // the rest keep their previous ones.
-                int num = (int) MessageBox.Show(ex.Message);
+                MessageBox.Show(ex.Message);
             }
         }
 
@@ -320,7 +320,7 @@ namespace SelsaVio.NewControl
             catch (Exception ex)
             {
                 // The full exception text, including the stack trace, is shown.
-                int num = (int) MessageBox.Show("Load Oplog info error:" + ex.ToString());
+                MessageBox.Show("Load Oplog info error:" + ex.ToString());
             }
         }
 
@@ -361,7 +361,7 @@ namespace SelsaVio.NewControl
             }
             catch (Exception ex)
             {
-                int num = (int) MessageBox.Show("Load Oplog info error:" + ex.ToString());
+                MessageBox.Show("Load Oplog info error:" + ex.ToString());
             }
         }
 
