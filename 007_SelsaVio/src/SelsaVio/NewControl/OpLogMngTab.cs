@@ -159,12 +159,12 @@ namespace SelsaVio.NewControl
             Control.CheckForIllegalCrossThreadCalls = false;
         }
 
-        public void AddNewOpLogToListview(Model.OpLogModel oplog, bool userrequed = false)
+        public void AddNewOpLogToListview(Model.OpLogModel oplog, bool userRequested = false)
         {
             // Rows pushed from the live feed are dropped while the online view is paused. Both
             // load buttons pass true, so rows the user asks for are always added, even when
             // paused.
-            if (Dal.CommonClass.gConnRec.IsPausedOnlineview && !userrequed)
+            if (Dal.CommonClass.gConnRec.IsPausedOnlineview && !userRequested)
                 return;
             // The index column is a 1-based count of the rows now shown, not a stored id. It
             // starts again at 1 after the list is cleared.
@@ -301,15 +301,15 @@ namespace SelsaVio.NewControl
             this.FetchDataStart();
             try
             {
-                List<Model.OpLogModel> all1 = Dal.OpLogDal.Get(Dal.CommonClass.GetlistDatabaseName(cmb_DBID));
-                int index1 = 0;
+                List<Model.OpLogModel> allLogs = Dal.OpLogDal.Get(Dal.CommonClass.GetlistDatabaseName(cmb_DBID));
+                int index = 0;
                 // The list is cleared only after the query returns. If the query throws, the rows
                 // already shown stay in place.
                 this.lvOplog.Items.Clear();
-                for (index1 = 0; index1 < all1.Count; ++index1)
+                for (index = 0; index < allLogs.Count; ++index)
                 {
                     this.FetchDataUpdate();
-                    this.AddNewOpLogToListview(all1[index1], true);
+                    this.AddNewOpLogToListview(allLogs[index], true);
                     // The loop runs on the UI thread. Pumping messages here lets the progress
                     // label repaint and the window respond while rows are added.
                     Application.DoEvents();
