@@ -199,24 +199,24 @@ namespace SelsaVio.NewControl
             if (this.lstSMSInfo.SelectedItems.Count > 0)
             {
                 this.txtSMSID.Text = this.lstSMSInfo.SelectedItems[0].SubItems[0].Text;
-                int num = Convert.ToInt32(this.lstSMSInfo.SelectedItems[0].SubItems[1].Text);
-                int num2 = 0;
+                int smsType = Convert.ToInt32(this.lstSMSInfo.SelectedItems[0].SubItems[1].Text);
+                int typeIndex = 0;
                 // This maps the stored type to a combo index: 0xfd goes to 0, 0xfe to 1, and any
                 // other value to 2. btnSMSMngAdd_Click maps back to 0xfd, 0xfe or 0xff, so an
                 // unknown type such as 0x10 is saved as 0xff.
-                if (num == 0xfd)
+                if (smsType == 0xfd)
                 {
-                    num2 = 0;
+                    typeIndex = 0;
                 }
-                else if (num == 0xfe)
+                else if (smsType == 0xfe)
                 {
-                    num2 = 1;
+                    typeIndex = 1;
                 }
                 else
                 {
-                    num2 = 2;
+                    typeIndex = 2;
                 }
-                this.cbSMSType.SelectedIndex = num2;
+                this.cbSMSType.SelectedIndex = typeIndex;
                 this.txtValidMin.Text = this.lstSMSInfo.SelectedItems[0].SubItems[2].Text;
                 this.txtStartTime.Text = this.lstSMSInfo.SelectedItems[0].SubItems[3].Text;
                 this.txtSMSContent.Text = this.lstSMSInfo.SelectedItems[0].SubItems[4].Text;
@@ -303,20 +303,20 @@ namespace SelsaVio.NewControl
                     model = new SMSModel();
                 }
                 int selectedIndex = this.cbSMSType.SelectedIndex;
-                int num2 = 0xfd;
+                int smsType = 0xfd;
                 if (selectedIndex == 0)
                 {
-                    num2 = 0xfd;
+                    smsType = 0xfd;
                 }
                 else if (selectedIndex == 1)
                 {
-                    num2 = 0xfe;
+                    smsType = 0xfe;
                 }
                 else
                 {
-                    num2 = 0xff;
+                    smsType = 0xff;
                 }
-                model.Type = num2;
+                model.Type = smsType;
                 model.SMSId = Convert.ToInt32(this.txtSMSID.Text);
                 model.BeginTime = Convert.ToDateTime(this.txtStartTime.Text.Trim());
                 model.Content = this.txtSMSContent.Text.Trim();
@@ -324,7 +324,7 @@ namespace SelsaVio.NewControl
                 model.UserID = this.txtUserID.Text.Trim();
                 // Only type 0xfe keeps a user ID, and it must not be empty. Every other type is
                 // stored with an empty UserID.
-                if (num2 == 0xfe)
+                if (smsType == 0xfe)
                 {
                     if (model.UserID == "")
                     {
@@ -381,15 +381,15 @@ namespace SelsaVio.NewControl
                 };
                 // A list row must be selected. The command is built from that row's columns, not
                 // from the edit fields, so unsaved edits are not sent.
-                string text = this.lstSMSInfo.SelectedItems[0].SubItems[0].Text;
-                string s = this.lstSMSInfo.SelectedItems[0].SubItems[1].Text;
-                string str2 = this.lstSMSInfo.SelectedItems[0].SubItems[2].Text;
-                string str3 = this.lstSMSInfo.SelectedItems[0].SubItems[3].Text;
-                string str4 = this.lstSMSInfo.SelectedItems[0].SubItems[4].Text;
-                string str5 = this.lstSMSInfo.SelectedItems[0].SubItems[5].Text;
+                string smsId = this.lstSMSInfo.SelectedItems[0].SubItems[0].Text;
+                string smsType = this.lstSMSInfo.SelectedItems[0].SubItems[1].Text;
+                string validMin = this.lstSMSInfo.SelectedItems[0].SubItems[2].Text;
+                string startTime = this.lstSMSInfo.SelectedItems[0].SubItems[3].Text;
+                string content = this.lstSMSInfo.SelectedItems[0].SubItems[4].Text;
+                string userId = this.lstSMSInfo.SelectedItems[0].SubItems[5].Text;
                 // The fields are separated by tabs and TAG is the type in decimal. Example: "DATA
                 // UPDATE SMS MSG=Welcome!\tTAG=253\tUID=1\tMIN=60\tStartTime=2015-02-28 11:48:00".
-                model.Content = string.Format("DATA UPDATE SMS MSG={0}\tTAG={1}\tUID={2}\tMIN={3}\tStartTime={4}", new object[] { str4, s, text, str2, str3 });
+                model.Content = string.Format("DATA UPDATE SMS MSG={0}\tTAG={1}\tUID={2}\tMIN={3}\tStartTime={4}", new object[] { content, smsType, smsId, validMin, startTime });
                 try
                 {
                     // A result of zero or more counts as queued.
@@ -400,9 +400,9 @@ namespace SelsaVio.NewControl
                         // to this message UID. It reuses the same model, so DevSN and CommitTime
                         // stay the same and only Content changes. The result of the second Add is
                         // not checked.
-                        if (Convert.ToInt32(s) == 0xfe)
+                        if (Convert.ToInt32(smsType) == 0xfe)
                         {
-                            model.Content = string.Format("DATA UPDATE USER_SMS PIN={0}\tUID={1}", str5, text);
+                            model.Content = string.Format("DATA UPDATE USER_SMS PIN={0}\tUID={1}", userId, smsId);
                             DeviceCmdDal.Add(CommonClass.GetlistDatabaseName(this.cmb_DBID), model);
                             this.SMSMessageShow(7);
                         }
