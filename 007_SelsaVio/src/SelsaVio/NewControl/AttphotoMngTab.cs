@@ -51,20 +51,20 @@ namespace SelsaVio.NewControl
         }
         private void ScanPhotoFile()
         {
-            DirectoryInfo theFolder = new DirectoryInfo(System.IO.Directory.GetCurrentDirectory() + "\\Capture");
+            DirectoryInfo captureFolder = new DirectoryInfo(System.IO.Directory.GetCurrentDirectory() + "\\Capture");
             // Matches files in the Capture folder under the current working directory whose names
             // start with the selected database name and end in .jpg.
-            FileInfo[] theFile = theFolder.GetFiles(Dal.CommonClass.GetlistDatabaseName(this.cmb_DBID) + "*.jpg");
+            FileInfo[] photoFiles = captureFolder.GetFiles(Dal.CommonClass.GetlistDatabaseName(this.cmb_DBID) + "*.jpg");
 
-            if (theFile.Length == 0)
+            if (photoFiles.Length == 0)
             {
                 this.labPhotoName.Text = "No capture.";
                 return;
             }
 
-            if (theFile.Length >= 1)
+            if (photoFiles.Length >= 1)
             {
-                this.labPhotoName.Text = theFile[0].Name;
+                this.labPhotoName.Text = photoFiles[0].Name;
                 // Cleared before loading so that a failed load leaves the box empty rather than
                 // showing the previous photo.
                 this.picAttpho.Image = null;
@@ -72,7 +72,7 @@ namespace SelsaVio.NewControl
                 {
                     // Image.FromFile hands the path to native code, so it is built with the
                     // platform's separator.
-                    string file = System.IO.Path.Combine(System.IO.Directory.GetCurrentDirectory(), "Capture", theFile[0].Name);
+                    string file = System.IO.Path.Combine(System.IO.Directory.GetCurrentDirectory(), "Capture", photoFiles[0].Name);
                     this.picAttpho.Image = Image.FromFile(file);
                     this.picAttpho.SizeMode = PictureBoxSizeMode.StretchImage;
                 }
@@ -84,21 +84,21 @@ namespace SelsaVio.NewControl
 
                 this.lvAttPhoto.Items.Clear();
 
-                string st = "";
+                string photoType = "";
 
-                foreach (FileInfo NextFile in theFile)  //遍历文件 
+                foreach (FileInfo photoFile in photoFiles)  //遍历文件 
                 {
                         this.lvAttPhoto.Items.Add((this.lvAttPhoto.Items.Count + 1).ToString());
-                        this.lvAttPhoto.Items[this.lvAttPhoto.Items.Count - 1].SubItems.Add(NextFile.Name);
+                        this.lvAttPhoto.Items[this.lvAttPhoto.Items.Count - 1].SubItems.Add(photoFile.Name);
                         // The type column comes only from name length: a 19-character name is
                         // "pass", an 18-character one is "bad".
-                        if (NextFile.Name.Length > 18)
-                            st = "pass";
+                        if (photoFile.Name.Length > 18)
+                            photoType = "pass";
                         else
-                            st = "bad";
-                        this.lvAttPhoto.Items[this.lvAttPhoto.Items.Count - 1].SubItems.Add(st);
+                            photoType = "bad";
+                        this.lvAttPhoto.Items[this.lvAttPhoto.Items.Count - 1].SubItems.Add(photoType);
    
-                        this.lvAttPhoto.Items[this.lvAttPhoto.Items.Count - 1].SubItems.Add(NextFile.Length.ToString());
+                        this.lvAttPhoto.Items[this.lvAttPhoto.Items.Count - 1].SubItems.Add(photoFile.Length.ToString());
 
                         // Lets pending window messages run between rows while the list fills.
                         Application.DoEvents();
