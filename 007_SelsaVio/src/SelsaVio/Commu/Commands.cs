@@ -429,8 +429,8 @@ namespace SelsaVio.Commu
             // The database is chosen from both the serial and the command text, so the same
             // terminal's commands can land in different databases depending on their content. Pick
             // the name right before the insert.
-            var currentDBNme = Dal.SqliteHelper2.GetCurrentDBName(devSN, commands);
-            return Dal.DeviceCmdDal.Add(currentDBNme, sendingCmdEntity);
+            var currentDBName = Dal.SqliteHelper2.GetCurrentDBName(devSN, commands);
+            return Dal.DeviceCmdDal.Add(currentDBName, sendingCmdEntity);
         }
     }
 }
