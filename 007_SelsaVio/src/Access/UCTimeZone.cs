@@ -344,7 +344,6 @@ namespace Access
             if (e.RowIndex < 0) return;
             string CellValues = dgvTimeZone.Rows[e.RowIndex].Cells[e.ColumnIndex].Value.ToString();
             string sValues = "";
-            bool isZero = false;
 
             // Accepts one or two hour digits, a colon, and up to two minute digits. Example:
             // "8:05" and "23:59" match, while "8" and "123:00" do not.
@@ -393,7 +392,7 @@ namespace Access
             {
                 sValues = dt_time.Rows[e.RowIndex][e.ColumnIndex - 1].ToString();
 
-                if (isZero = compareValues(sValues, CellValues))
+                if (compareValues(sValues, CellValues))
                 {
                     if (cols.Contains(e.RowIndex + "," + e.ColumnIndex))
                     {
