@@ -342,13 +342,13 @@ namespace Access
            
             // A negative RowIndex is the column header, which has no value to check.
             if (e.RowIndex < 0) return;
-            string CellValues = dgvTimeZone.Rows[e.RowIndex].Cells[e.ColumnIndex].Value.ToString();
-            string sValues = "";
+            string cellValue = dgvTimeZone.Rows[e.RowIndex].Cells[e.ColumnIndex].Value.ToString();
+            string partnerValue = "";
 
             // Accepts one or two hour digits, a colon, and up to two minute digits. Example:
             // "8:05" and "23:59" match, while "8" and "123:00" do not.
             Regex reg = new Regex(@"^[0-9]{1,2}:([0-9]{1,2})?$");
-            if (!reg.IsMatch(CellValues))
+            if (!reg.IsMatch(cellValue))
             {
                 MessageBox.Show(ShowMsgInfos.GetInfo("Inputtimeformaterror", "Input time format error, please re-enter"));
                 // A value with the wrong format is replaced by "00:00", the unused-window value.
@@ -361,8 +361,8 @@ namespace Access
             // start column sitting directly left of its end column.
             if (dgvTimeZone.Columns[e.ColumnIndex].DataPropertyName.Contains("times"))
             {
-                sValues = dt_time.Rows[e.RowIndex][e.ColumnIndex + 1].ToString();
-                if (compareValues(CellValues, sValues))
+                partnerValue = dt_time.Rows[e.RowIndex][e.ColumnIndex + 1].ToString();
+                if (compareValues(cellValue, partnerValue))
                 {
                     // Both cells of a pair are stored and removed together as "row,col" keys. This
                     // means a pair that becomes valid clears the mark left by editing either of
@@ -390,9 +390,9 @@ namespace Access
             }
             else
             {
-                sValues = dt_time.Rows[e.RowIndex][e.ColumnIndex - 1].ToString();
+                partnerValue = dt_time.Rows[e.RowIndex][e.ColumnIndex - 1].ToString();
 
-                if (compareValues(sValues, CellValues))
+                if (compareValues(partnerValue, cellValue))
                 {
                     if (cols.Contains(e.RowIndex + "," + e.ColumnIndex))
                     {
