@@ -27,7 +27,7 @@ namespace Access
         /// Keys of cells in invalid pairs, stored as "row,col". The list is replaced when another
         /// schedule is selected.
         /// </summary>
-        private List<string> cols = new List<string>();
+        private List<string> invalidCells = new List<string>();
 
         private bool _isLoadDefaultData = false;
        public UCTimeZone()
@@ -149,9 +149,9 @@ namespace Access
 
         private void btn_Apply_Click(object sender, EventArgs e)
         {
-            // Every entry in cols marks half of a start/end pair that failed compareValues. Saving
+            // Every entry in invalidCells marks half of a start/end pair that failed compareValues. Saving
             // is refused until every one of them has been corrected.
-            if (cols.Count > 0)
+            if (invalidCells.Count > 0)
             {
                 MessageBox.Show(ShowMsgInfos.GetInfo("timezonedataerror", "Data error,Please check Data !"));
                 return;
@@ -367,24 +367,24 @@ namespace Access
                     // Both cells of a pair are stored and removed together as "row,col" keys. This
                     // means a pair that becomes valid clears the mark left by editing either of
                     // its cells.
-                    if (cols.Contains(e.RowIndex + "," + e.ColumnIndex))
+                    if (invalidCells.Contains(e.RowIndex + "," + e.ColumnIndex))
                     {
-                        cols.Remove(e.RowIndex + "," + e.ColumnIndex);
-                        cols.Remove(e.RowIndex + "," + (e.ColumnIndex + 1));
+                        invalidCells.Remove(e.RowIndex + "," + e.ColumnIndex);
+                        invalidCells.Remove(e.RowIndex + "," + (e.ColumnIndex + 1));
 
                     }
                 }
                 else
                 {
-                    if (cols.Contains(e.RowIndex + "," + e.ColumnIndex))
+                    if (invalidCells.Contains(e.RowIndex + "," + e.ColumnIndex))
                     {
-                        cols.Remove(e.RowIndex + "," + e.ColumnIndex);
-                        cols.Remove(e.RowIndex + "," + (e.ColumnIndex + 1));
+                        invalidCells.Remove(e.RowIndex + "," + e.ColumnIndex);
+                        invalidCells.Remove(e.RowIndex + "," + (e.ColumnIndex + 1));
                     }
                     // The old keys are removed first so that re-editing a bad pair does not add
                     // duplicate keys.
-                    cols.Add(e.RowIndex + "," + e.ColumnIndex);
-                    cols.Add(e.RowIndex + "," + (e.ColumnIndex + 1));
+                    invalidCells.Add(e.RowIndex + "," + e.ColumnIndex);
+                    invalidCells.Add(e.RowIndex + "," + (e.ColumnIndex + 1));
                 }
 
             }
@@ -394,23 +394,23 @@ namespace Access
 
                 if (compareValues(partnerValue, cellValue))
                 {
-                    if (cols.Contains(e.RowIndex + "," + e.ColumnIndex))
+                    if (invalidCells.Contains(e.RowIndex + "," + e.ColumnIndex))
                     {
-                        cols.Remove(e.RowIndex + "," + e.ColumnIndex);
-                        cols.Remove(e.RowIndex + "," + (e.ColumnIndex - 1));
+                        invalidCells.Remove(e.RowIndex + "," + e.ColumnIndex);
+                        invalidCells.Remove(e.RowIndex + "," + (e.ColumnIndex - 1));
                     }
  
                 }
                 else
                 {
-                    if (cols.Contains(e.RowIndex + "," + e.ColumnIndex))
+                    if (invalidCells.Contains(e.RowIndex + "," + e.ColumnIndex))
                     {
-                        cols.Remove(e.RowIndex + "," + e.ColumnIndex);
-                        cols.Remove(e.RowIndex + "," + (e.ColumnIndex - 1));
+                        invalidCells.Remove(e.RowIndex + "," + e.ColumnIndex);
+                        invalidCells.Remove(e.RowIndex + "," + (e.ColumnIndex - 1));
                     }
 
-                    cols.Add(e.RowIndex + "," + e.ColumnIndex);
-                    cols.Add(e.RowIndex + "," + (e.ColumnIndex - 1));
+                    invalidCells.Add(e.RowIndex + "," + e.ColumnIndex);
+                    invalidCells.Add(e.RowIndex + "," + (e.ColumnIndex - 1));
                 }
             }
         }
@@ -522,7 +522,7 @@ namespace Access
             ModTime.ID = i;
             // A newly loaded schedule starts with no invalid pairs, so leftover marks from the
             // previous schedule cannot block Save.
-            cols  = new List<string>();
+            invalidCells  = new List<string>();
         }
 
         private void btn_Delete_Click(object sender, EventArgs e)
