@@ -596,13 +596,13 @@ Public Class TransList
                 Dim dt As DataTable = OpenRecordSet(SQl)
 
                 Dim Row As DataRow = dt.Rows(0)
-                Dim CindermT1aS As String
-                CindermT1aS = IntToTimeString(AsIntegerF(Row("Time_in")))
+                Dim FirstTimeIn As String
+                FirstTimeIn = IntToTimeString(AsIntegerF(Row("Time_in")))
                 If EmpTimes.T1a < StrToInt(TimestrToMinIndexStr(Ts1)) Then
 
                     ' Worked example with TimeGap 5: a scheduled start T1a of 08:00 gives 07:55.
                     Ts1 = TimeToMinIndex(TimeToInt(IncMinute(STrToTime(Time2Str(EmpTimes.T1a)), -Setupdata.TimeGap)))
-                    Dim e1 As Integer = TimeToMinIndex(TimeToInt(IncMinute(STrToTime(CindermT1aS), -Setupdata.TimeGap - 1)))
+                    Dim e1 As Integer = TimeToMinIndex(TimeToInt(IncMinute(STrToTime(FirstTimeIn), -Setupdata.TimeGap - 1)))
 
                 End If
 
@@ -656,8 +656,8 @@ Public Class TransList
                     Dim DatatableNew As DataTable
                     Dim R As DataRow
                     Dim row As DataRow()
-                    Dim CindermT4aS, SQl As String
-                    Dim CindermT3bG As Integer
+                    Dim SQl As String
+                    Dim LatestShiftEnd As Integer
                     Dim u As Integer
                     row = Nothing
 
@@ -682,16 +682,16 @@ Public Class TransList
                     ' example, with T4b and T3b at 0 and T2b set, T2b is used. If all are 0 the
                     ' value stays 0.
                     If EmpTimes.T4b > 0 Then
-                        CindermT3bG = EmpTimes.T4b
+                        LatestShiftEnd = EmpTimes.T4b
                     Else
                         If EmpTimes.T3b > 0 Then
-                            CindermT3bG = EmpTimes.T3b
+                            LatestShiftEnd = EmpTimes.T3b
                         Else
                             If EmpTimes.T2b > 0 Then
-                                CindermT3bG = EmpTimes.T2b
+                                LatestShiftEnd = EmpTimes.T2b
                             Else
                                 If EmpTimes.T1b > 0 Then
-                                    CindermT3bG = EmpTimes.T1b
+                                    LatestShiftEnd = EmpTimes.T1b
                                 End If
                             End If
                         End If
@@ -705,7 +705,7 @@ Public Class TransList
 
                         'From in Time
                         Ts3 = TimeToMinIndex(TimeToInt(IncMinute(STrToTime(MinOut), Setupdata.TimeGap + 1)))
-                        Tsr3 = TimeToMinIndex(TimeToInt(IncMinute(STrToTime(Time2Str(CindermT3bG)), Setupdata.TimeGap)))
+                        Tsr3 = TimeToMinIndex(TimeToInt(IncMinute(STrToTime(Time2Str(LatestShiftEnd)), Setupdata.TimeGap)))
                     End If
 
                     txtdatePrem.Text = curDate
