@@ -111,9 +111,9 @@ Public Class Time_report_detailed_410
             Exit Sub
         End If
 
-        Dim small_cRitEr As String
+        Dim small_cri As String
         Dim Str, Str1 As String
-        Dim Orr As String = "  Emp_Days.Emp_id ,nDate"
+        Dim SortFields As String = "  Emp_Days.Emp_id ,nDate"
         Dim OldCommand As String
         Dim Cri As String
         Dim Varlist As TVarRec
@@ -146,9 +146,9 @@ Public Class Time_report_detailed_410
         Str = OldCommand
 
         Cri = T11.IIf(Cri = "", "", " where " & Cri)
-        Orr = T11.IIf(Orr = "", "", " Order by  " & Orr)
+        SortFields = T11.IIf(SortFields = "", "", " Order by  " & SortFields)
 
-        Str = Str & Cri & Orr
+        Str = Str & Cri & SortFields
 
 
         Dim obj As Emp_Calculations
@@ -203,33 +203,33 @@ Public Class Time_report_detailed_410
         Cri = ""
         Str1 = ""
         If Search_CRI1.Ch_Firm_ID Then
-            small_cRitEr = "[Employees].[Firm_id] =" & Search_CRI1.Firm_ID
-            T11_AdoDB.Add(small_cRitEr, Cri)
+            small_cri = "[Employees].[Firm_id] =" & Search_CRI1.Firm_ID
+            T11_AdoDB.Add(small_cri, Cri)
         End If
         If Search_CRI1.Ch_Group_ID Then
-            small_cRitEr = "[Employees].[Group_id] =" & Search_CRI1.Group_ID
-            T11_AdoDB.Add(small_cRitEr, Cri)
+            small_cri = "[Employees].[Group_id] =" & Search_CRI1.Group_ID
+            T11_AdoDB.Add(small_cri, Cri)
         End If
         If Search_CRI1.Ch_dur_ID Then
-            small_cRitEr = "[Employees].[Dur_id] =" & Search_CRI1.Duration_Id
-            T11_AdoDB.Add(small_cRitEr, Cri)
+            small_cri = "[Employees].[Dur_id] =" & Search_CRI1.Duration_Id
+            T11_AdoDB.Add(small_cri, Cri)
         End If
 
         If Search_CRI1.Ch_nationalID Then
-            small_cRitEr = "[Employees].[National_id] =" & Search_CRI1.national_ID
-            T11_AdoDB.Add(small_cRitEr, Cri)
+            small_cri = "[Employees].[National_id] =" & Search_CRI1.national_ID
+            T11_AdoDB.Add(small_cri, Cri)
         End If
         If Search_CRI1.Ch_EmpId Then
-            small_cRitEr = "Employees.Emp_id Between " & Search_CRI1.EmpId_From & " And " & Search_CRI1.EmpId_To
-            T11_AdoDB.Add(small_cRitEr, Cri)
+            small_cri = "Employees.Emp_id Between " & Search_CRI1.EmpId_From & " And " & Search_CRI1.EmpId_To
+            T11_AdoDB.Add(small_cri, Cri)
         End If
         If Search_CRI1.Ch_Religion Then
-            small_cRitEr = "Employees.Religion= " & Search_CRI1.Religion_ID
-            T11_AdoDB.Add(small_cRitEr, Cri)
+            small_cri = "Employees.Religion= " & Search_CRI1.Religion_ID
+            T11_AdoDB.Add(small_cri, Cri)
         End If
         If Search_CRI1.Ch_Job Then
-            small_cRitEr = "Employees.Job_id = " & Search_CRI1.Job_ID
-            T11_AdoDB.Add(small_cRitEr, Cri)
+            small_cri = "Employees.Job_id = " & Search_CRI1.Job_ID
+            T11_AdoDB.Add(small_cri, Cri)
         End If
         obj.initializedsEmp(UserDetailedDS)
         If chkReptoals.Checked Then
