@@ -255,7 +255,7 @@ Public Class Time_summary_Detailed_428
 
 
         Dim SortFields As String
-        Dim SQL, OrderBy, Cri, ReportFile As String
+        Dim SQL, ReportQuery, Cri, ReportFile As String
 
         SortFields = " Emp_Days.Dur_id,Emp_Days.Emp_id,nDate"
         SQL = txtSQL.Text
@@ -274,32 +274,32 @@ Public Class Time_summary_Detailed_428
         BuildCriteria(Cri, VarLisT)
         If EmployeeLogin Then SetEmpCRI(Cri, "Emp_Days")
 
-        OrderBy = SQL
+        ReportQuery = SQL
         Cri = IIf(Cri = "", "", " where " + Cri)
         SortFields = IIf(SortFields = "", "", " Order by  " + SortFields)
-        OrderBy = OrderBy + Cri + SortFields
+        ReportQuery = ReportQuery + Cri + SortFields
 
         Dim CalEmpLeavAndTr As Emp_Calculations
         CalEmpLeavAndTr = New Emp_Calculations()
         lblStatus.Text = ""
         lblStatus.Text = BiMsg("تحميل التقرير", "Loading Report")
         lblStatus.Visible = True
-        OrderBy = StringReplace_(OrderBy, "@3", "Left ")
+        ReportQuery = StringReplace_(ReportQuery, "@3", "Left ")
         CalEmpLeavAndTr.SetEmptyDays(UserSec.UserData.User_id, DateToInt(StrToDate(Date_From_TO1.DateFrom)),
                                DateToInt(StrToDate(Date_From_TO1.DateTo)), IIf(Search_CRI1.Ch_EmpId, Search_CRI1.EmpId_From, ""), IIf(Search_CRI1.Ch_EmpId, Search_CRI1.EmpId_To, ""), IIf(Search_CRI1.Ch_Firm_ID, Search_CRI1.Firm_ID, ""), IIf(Search_CRI1.Ch_dur_ID, Search_CRI1.Duration_Id, ""), IIf(Search_CRI1.Ch_Group_ID, Search_CRI1.Group_ID, ""), CType(sender, EO.Web.ProgressBar), e)
 
         lblStatus.Visible = False
-        OrderBy = StringReplace_(OrderBy, "@4", " and (TrMaster.Posted =1)")
-        OrderBy = StringReplace_(OrderBy, "@5", " and (Trb.Posted =1)")
-        OrderBy = StringReplace_(OrderBy, "@6", " and (TrC.Posted =1)")
-        OrderBy = StringReplace_(OrderBy, "@7", " and (TrD.Posted =1)")
+        ReportQuery = StringReplace_(ReportQuery, "@4", " and (TrMaster.Posted =1)")
+        ReportQuery = StringReplace_(ReportQuery, "@5", " and (Trb.Posted =1)")
+        ReportQuery = StringReplace_(ReportQuery, "@6", " and (TrC.Posted =1)")
+        ReportQuery = StringReplace_(ReportQuery, "@7", " and (TrD.Posted =1)")
 
         ReportFile = "Rep428".ToUpper()
 
         If EmployeeLogin Then SetEmpCRI(Cri, "Emp_Days")
         Dim DsEmpList As DataTable
 
-        DsEmpList = FillDatasetOneTable(Nothing, OrderBy, "db0").Tables(0)
+        DsEmpList = FillDatasetOneTable(Nothing, ReportQuery, "db0").Tables(0)
         DsEmpList = GenerateDataset(DsEmpList, DateToInt(StrToDate(Date_From_TO1.DateFrom)), DateToInt(StrToDate(Date_From_TO1.DateTo)), CType(sender, EO.Web.ProgressBar), e)
 
         HttpContext.Current.Session("TimeSummaryDetails_db0") = DsEmpList
