@@ -161,18 +161,18 @@ Public Class Access_Control
 
         CopyClock(Drow.Item("Settings").ToString, Drow.Item("Terminal_ID").ToString, AsIntegerF(Drow.Item("Connection_Type")), AsIntegerF(Drow.Item("Clock_ID")))
         If Clock_Setting.Password <> "" Then Call CZKEM1.SetCommPassword(StrToInt(Clock_Setting.Password)) 'if you no poassword ,don't write this line
-        If Clock_Setting.LinkType = 1 Then
+        If Clock_Setting.LinkType = Conn_LinkType.Modem Then
             Clock_Setting.CommPort = Clock_Setting.CommPort
             Dim fg As Integer = Clock_Setting.CommPort
             Connected = CZKEM1.Connect_Modem(Clock_Setting.CommPort, fg, Clock_Setting.BaudRate, Clock_Setting.Phone)
         End If
-        If Clock_Setting.LinkType = 0 Then
+        If Clock_Setting.LinkType = Conn_LinkType.Direct Then
             CZKEM1.CommPort = Clock_Setting.CommPort
             Dim fg As Integer = Clock_Setting.CommPort
             Connected = CZKEM1.Connect_Com(Clock_Setting.CommPort, fg, Clock_Setting.BaudRate)
         End If
 
-        If Clock_Setting.LinkType = 2 Then
+        If Clock_Setting.LinkType = Conn_LinkType.TCPIP Then
             Dim fg As Integer = Clock_Setting.TcpPort
             Connected = CZKEM1.Connect_Net(Clock_Setting.TcpAddress, fg)
             fg = fg + 1

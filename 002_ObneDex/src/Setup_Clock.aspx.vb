@@ -79,11 +79,11 @@ Public Class ClockSetup
     ''' </summary>
     Sub getConnection(ByRef ConnType As Integer, ByRef ClockSetting As String)
         If ddlConnType.SelectedValue = "Serial" Then
-            ConnType = 0
+            ConnType = Conn_LinkType.Direct
             ClockSetting = "COM=" & txtSerialCOM.Text & vbCrLf
             ClockSetting = ClockSetting & " Baude=" & txtSerialBaud.Text & vbCrLf
         ElseIf ddlConnType.SelectedValue = "Modem" Then
-            ConnType = 1
+            ConnType = Conn_LinkType.Modem
             ClockSetting = "COM=" & txtModemCOM.Text & vbCrLf
             ClockSetting = ClockSetting & " Baude=" & txtModemBaud.Text & vbCrLf
             ClockSetting = ClockSetting & " WAIT=" & txtModemWAIT.Text & vbCrLf
@@ -91,7 +91,7 @@ Public Class ClockSetup
             ClockSetting = ClockSetting & " Dial Mode=" & txtModemDialMode.Text & vbCrLf
             ClockSetting = ClockSetting & " Phone No=" & txtModemPhone.Text & vbCrLf
         ElseIf ddlConnType.SelectedValue = "TCP/IP" Then
-            ConnType = 2
+            ConnType = Conn_LinkType.TCPIP
             ClockSetting = "IP Address =" & txtTCPIPAddress.Text & vbCrLf
             ClockSetting = ClockSetting & " TCP Port =" & txtTCPPort.Text & vbCrLf
             ClockSetting = ClockSetting & " User name=" & txtTCPUserName.Text & vbCrLf
@@ -108,14 +108,14 @@ Public Class ClockSetup
         Dim line As String
         line = GetToken(sClockSetting, vbCrLf)
         If sClockSetting = "" Then Exit Sub
-        If ConnType = 0 Then
+        If ConnType = Conn_LinkType.Direct Then
             ddlConnType.SelectedValue = "Serial"
             GetToken(line, "=")
             txtSerialCOM.Text = line
             line = GetToken(sClockSetting, vbCrLf)
             GetToken(line, "=")
             txtSerialBaud.Text = line
-        ElseIf ConnType = 1 Then
+        ElseIf ConnType = Conn_LinkType.Modem Then
             ddlConnType.SelectedValue = "Modem"
             GetToken(line, "=")
             txtModemCOM.Text = line
@@ -134,7 +134,7 @@ Public Class ClockSetup
             line = GetToken(sClockSetting, vbCrLf)
             GetToken(line, "=")
             txtModemPhone.Text = line
-        ElseIf ConnType = 2 Then
+        ElseIf ConnType = Conn_LinkType.TCPIP Then
             ddlConnType.SelectedValue = "TCP/IP"
             GetToken(line, "=")
             txtTCPIPAddress.Text = line
