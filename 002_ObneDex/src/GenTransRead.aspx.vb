@@ -156,7 +156,7 @@ Public Class GenTransRead
         Dim ClockTrans As New TClockTransRead
         Dim ClockSetup As Security_
         Dim SetupData As GenTypes.TSetupDataRec
-        Dim ProgPath As String
+        Dim PollFile As String
 
 
 
@@ -207,7 +207,7 @@ Public Class GenTransRead
             End If
 
             ' Each read writes to a newly generated .Tmp name under Files/Trans.
-            ProgPath = Server.MapPath("~/Files/Trans/") + GenFilename(".Tmp")
+            PollFile = Server.MapPath("~/Files/Trans/") + GenFilename(".Tmp")
             MasterFile = MFilename
             ' Only the file path zeroes TimeGap; clock reads keep the configured value.
             SetupData.TimeGap = 0
@@ -215,9 +215,9 @@ Public Class GenTransRead
             Call ClockTrans.IntializeGenralVar(SetupData, IsRegistered(), ClockType, False, False)
             Call ClockTrans.ProcessAll()
 
-            result = ClockTrans.PollData(ProgPath, False, cbIsmultimediafile.Checked, MasterFile, "", "", "")
+            result = ClockTrans.PollData(PollFile, False, cbIsmultimediafile.Checked, MasterFile, "", "", "")
             If result Then
-                Call ConvertTransactions(ClockTrans, ProgPath)
+                Call ConvertTransactions(ClockTrans, PollFile)
                 Call Show_msg(BiMsg("تمت العملية بنجاح", "Process complete "), "")
             End If
         Else
@@ -231,29 +231,29 @@ Public Class GenTransRead
                 ' Precondition: the selected Clock_ID exists under the selected type, so RowsArray
                 ' has a first row.
                 CUsrRow = RowsArray(0)
-                ProgPath = Server.MapPath("~/Files/Trans/") + GenFilename(".Tmp")
+                PollFile = Server.MapPath("~/Files/Trans/") + GenFilename(".Tmp")
 
                 Call ClockTrans.IntializeGenralVar(SetupData, IsRegistered(), ClockType, False, False)
 
                 Call ClockTrans.CopyClock(AsstringF(CUsrRow("Settings")), AsIntegerF(CUsrRow("Terminal_ID")), AsIntegerF(CUsrRow("Connection_Type")), AsIntegerF(CUsrRow("Clock_ID")))
-                ' The first pass pulls the clock's raw records into ProgPath. For types 2, 6 and 7
+                ' The first pass pulls the clock's raw records into PollFile. For types 2, 6 and 7
                 ' that file is the master for the second pass, type 9 uses the fixed
                 ' TransFile.Txt, and other types pass an empty master.
-                result = ClockTrans.PollData(ProgPath, False, False, "", "", "", "")
+                result = ClockTrans.PollData(PollFile, False, False, "", "", "", "")
                 If result Then
 
                     If ddlClockType.SelectedValue = "2" Or ddlClockType.SelectedValue = "6" Or ddlClockType.SelectedValue = "7" Then
-                        MasterFile = ProgPath
+                        MasterFile = PollFile
                     ElseIf ddlClockType.SelectedValue = "9" Then
                         MasterFile = Server.MapPath("~/Files/Trans/") & "TransFile.Txt"
                     End If
 
                     ' The second pass writes under OrgFiles, and only that output is converted.
-                    ProgPath = Server.MapPath("~/Files/OrgFiles/") + GenFilename(".Tmp")
-                    result = ClockTrans.PollData(ProgPath, False, cbIsmultimediafile.Checked, MasterFile, "", "", "")
+                    PollFile = Server.MapPath("~/Files/OrgFiles/") + GenFilename(".Tmp")
+                    result = ClockTrans.PollData(PollFile, False, cbIsmultimediafile.Checked, MasterFile, "", "", "")
 
                     If result Then
-                        Call ConvertTransactions(ClockTrans, ProgPath)
+                        Call ConvertTransactions(ClockTrans, PollFile)
                         Call Show_msg(BiMsg("تمت العملية بنجاح", "Process complete "), "")
                     End If
                 End If
@@ -262,10 +262,10 @@ Public Class GenTransRead
                 Call ClockTrans.IntializeGenralVar(SetupData, IsRegistered(), ClockType, False, False)
 
                 For Each ClockRow As DataRow In DT.Rows
-                    ProgPath = Server.MapPath("~/Files/Trans/") + GenFilename(".Tmp")
+                    PollFile = Server.MapPath("~/Files/Trans/") + GenFilename(".Tmp")
 
                     Call ClockTrans.CopyClock(AsstringF(ClockRow("Settings")), AsIntegerF(ClockRow("Terminal_ID")), AsIntegerF(ClockRow("Connection_Type")), AsIntegerF(ClockRow("Clock_ID")))
-                    result = ClockTrans.PollData(ProgPath, False, cbIsmultimediafile.Checked, "", "", "", "")
+                    result = ClockTrans.PollData(PollFile, False, cbIsmultimediafile.Checked, "", "", "", "")
                     ' A failed clock is skipped and the loop moves on, so one unreachable clock
                     ' does not stop the rest.
                     If Not result Then
@@ -276,7 +276,7 @@ Public Class GenTransRead
 
                     ' Here the first-pass file is always the master of the second pass, whatever
                     ' the clock type.
-                    result = ClockTrans.PollData(FilePth2, False, cbIsmultimediafile.Checked, ProgPath, "", "", "")
+                    result = ClockTrans.PollData(FilePth2, False, cbIsmultimediafile.Checked, PollFile, "", "", "")
                     If Not result Then
                         Continue For
                     End If
