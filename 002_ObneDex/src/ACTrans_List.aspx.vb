@@ -14,14 +14,14 @@ Public Class ACTrans_List
         Dim i As Integer
         Dim j As Integer
         Dim row As GridViewRow
-        Dim IDS As Object
+        Dim RowEmpId As Object
         i = 0
         For j = 0 To gvTransList.Columns.Count
             For Each row In gvTransList.Rows()
 
-                IDS = CurrToStr(CType(row.Cells(cellindex).FindControl("lbEmp_id_"), Label).Text)
+                RowEmpId = CurrToStr(CType(row.Cells(cellindex).FindControl("lbEmp_id_"), Label).Text)
 
-                If IDS = AsstringF(Fvalue) Then
+                If RowEmpId = AsstringF(Fvalue) Then
 
                     row.BackColor = Drawing.Color.Green
                 End If

@@ -13,13 +13,13 @@ Public Class Dur_Emp_List
     ''' </summary>
     Sub LocateRowDataview(ByVal cellindex As String, ByVal Fvalue As Object)
         Dim i As Integer = 0
-        Dim Valu As Object
+        Dim RowEmpId As Object
 
         For r As Integer = 0 To Me.gvTransList.Columns.Count
             For Each myrow As GridViewRow In Me.gvTransList.Rows
-                Valu = CurrToStr(CType(myrow.Cells(cellindex).FindControl("lbEmp_id_"), Label).Text)
+                RowEmpId = CurrToStr(CType(myrow.Cells(cellindex).FindControl("lbEmp_id_"), Label).Text)
 
-                If Valu = AsstringF(Fvalue) Then
+                If RowEmpId = AsstringF(Fvalue) Then
                     myrow.BackColor = Color.Green
                 End If
 

@@ -18,7 +18,7 @@ Partial Public Class Emp_Durations
 
         Dim i As Integer
         Dim colIndex As Integer
-        Dim vv As Object
+        Dim RowEmpId As Object
         Dim numbercolums As Integer
         Dim gridrow As GridViewRow
         i = 0
@@ -29,8 +29,8 @@ Partial Public Class Emp_Durations
             For Each gridrow In Me.gvTransList.Rows
                 ' Each row's cell at cellindex must hold a Label named lbEmp_id_; without it,
                 ' reading Text fails.
-                vv = CurrToStr(CType(gridrow.Cells(CInt(cellindex)).FindControl("lbEmp_id_"), Label).Text)
-                If vv = AsstringF(Fvalue) Then
+                RowEmpId = CurrToStr(CType(gridrow.Cells(CInt(cellindex)).FindControl("lbEmp_id_"), Label).Text)
+                If RowEmpId = AsstringF(Fvalue) Then
                     gridrow.BackColor = Color.Green
                 End If
             Next
