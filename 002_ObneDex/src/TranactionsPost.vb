@@ -857,7 +857,7 @@ Partial Public Class TranactionsPost
     Public Sub DoPost()
 
         Dim CurDay As Integer
-        Dim PrevEmp_ID As Integer
+        Dim PrevTransDate As Integer
         Dim Temp As Integer
         Dim ThisDay As Integer
         Dim SrcYear As Integer
@@ -905,18 +905,18 @@ Partial Public Class TranactionsPost
                 Me.db3 = T11_AdoDB.OpenRecordSet_(Me.msg3, Me.db3Adapter, Me.DBConn, "db3Adapter").Tables(0)
 
 
-                PrevEmp_ID = -1
+                PrevTransDate = -1
 
                 For Each dRdb2 In Me.db2.Rows
                     Temp += 1
-                    ' PrevEmp_ID holds the previous record's Trans_date. A change of date saves
+                    ' PrevTransDate holds the previous record's Trans_date. A change of date saves
                     ' the finished day and lays out the new one. It is reset to -1 for each db1
                     ' row, so the first record always starts a day.
-                    If PrevEmp_ID <> AsIntegerF(dRdb2("Trans_date")) Then
+                    If PrevTransDate <> AsIntegerF(dRdb2("Trans_date")) Then
 
                         'Try to save last one
                         If Me.DataReady Then Me.AddNewTrans(dRdb1, "New day", ThisDay, Shift, CurDay)
-                        PrevEmp_ID = AsIntegerF(dRdb2("Trans_date"))
+                        PrevTransDate = AsIntegerF(dRdb2("Trans_date"))
 
                         ' Trans_date is read as yyyymmdd. Assigning a Double quotient to an
                         ' Integer rounds, but the remainders are at most 0.1231 and 0.31, so the
