@@ -292,7 +292,7 @@ Partial Public Class TranactionsPost
         Dim Count_ As Integer
         Dim Local_Counters(5) As Integer
         Dim Loop_ As Integer
-        Dim BNutils5 As Boolean
+        Dim InDutyRun As Boolean
         Dim HourOverTimeScale As Double
         Dim d As Integer
 
@@ -314,14 +314,14 @@ Partial Public Class TranactionsPost
         ' Count Number of Time (late time & a duty time & HourOver Time)
         For Count_ = 0 To 1439
 
-            If BNutils5 = False Then
-                ' BNutils5 turns on at the first duty minute (6). It stays on across 6, 1 and 3
+            If InDutyRun = False Then
+                ' InDutyRun turns on at the first duty minute (6). It stays on across 6, 1 and 3
                 ' and turns off at any other code. So absent scheduled minutes (1 or 3) that
                 ' directly follow duty are counted as leaving early.
-                BNutils5 = (A(Count_) = 6)
+                InDutyRun = (A(Count_) = 6)
             End If
 
-            If BNutils5 Then
+            If InDutyRun Then
                 'Count Only Positive Values  Duty time & early time
                 If A(Count_) = 1 Or A(Count_) = 3 Then
                     ' Example: duty 6 runs from 480 to 899 and the minutes from 900 to 959 are
@@ -332,10 +332,10 @@ Partial Public Class TranactionsPost
 
             End If
 
-            If BNutils5 = True Then
+            If InDutyRun = True Then
                 'Check if Early Time is Ended
                 If A(Count_) <> 6 And A(Count_) <> 1 And A(Count_) <> 3 Then
-                    BNutils5 = False
+                    InDutyRun = False
                 End If
             End If
 
@@ -444,7 +444,7 @@ Partial Public Class TranactionsPost
         ' ******************************************************************************************************************************
         Dim Count_ As Integer
         Dim Count1 As Integer
-        Dim BNutils8 As Boolean         'backup of original value
+        Dim ScheduleReached As Boolean
 
         ' Both branches mark minutes the same way. Only the non-Shift_Type 2 branch applies the
         ' LeaveEarly marking.
@@ -453,18 +453,18 @@ Partial Public Class TranactionsPost
             'Count Number of Time (late time & a duty time & HourOver Time)
             For Count_ = TimeStart To TimeEnd - 1
 
-                ' BNutils8 turns on at the first non-zero minute in the period and stays on. Zero
+                ' ScheduleReached turns on at the first non-zero minute in the period and stays on. Zero
                 ' minutes before it are early arrival and become overtime only when
                 ' IgnoreEarlyTime is off. Later zero minutes always become overtime.
-                If BNutils8 = False Then
-                    BNutils8 = (A(Count_) <> 0)
+                If ScheduleReached = False Then
+                    ScheduleReached = (A(Count_) <> 0)
                 End If
 
                 Select Case A(Count_)
                     Case 0
 
                         'Check to see if it is Over Time
-                        If BNutils8 Then
+                        If ScheduleReached Then
                             A(Count_) = 9
                         Else
                             If SetupData.IgnoreEarlyTime = False Then
@@ -505,15 +505,15 @@ Partial Public Class TranactionsPost
             'Count Number of Time (late time & a duty time & HourOver Time)
             For Count_ = TimeStart To TimeEnd - 1
 
-                If BNutils8 = False Then
-                    BNutils8 = (A(Count_) <> 0)
+                If ScheduleReached = False Then
+                    ScheduleReached = (A(Count_) <> 0)
                 End If
 
                 Select Case A(Count_)
                     Case 0
 
                         'Check to see if it is Over Time
-                        If BNutils8 Then
+                        If ScheduleReached Then
                             A(Count_) = 9
                         Else
                             If SetupData.IgnoreEarlyTime = False Then
