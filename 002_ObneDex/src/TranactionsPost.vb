@@ -75,34 +75,34 @@ Partial Public Class TranactionsPost
     ''' One row per employee and duration group with unposted records that have both check flags
     ''' set. Admin employees are left out.
     ''' </summary>
-    Private msg1 As String = "SELECT  " & vbTab & " distinct Employees.Emp_id, " & vbTab & "  Emp_Trans.Dur_id,   Times_a.Shift_Type, Employees.UseOverTime, Employees.UseHourOverTime,  " & _
+    Private Sql1 As String = "SELECT  " & vbTab & " distinct Employees.Emp_id, " & vbTab & "  Emp_Trans.Dur_id,   Times_a.Shift_Type, Employees.UseOverTime, Employees.UseHourOverTime,  " & _
     "     Employees.UseHoliday, Employees.FixLate, Employees.AutoCheckOut  FROM  " & _
     " ( Emp_Trans inner join Employees on     (Emp_Trans.Emp_id = Employees.Emp_id))      inner join Times_a  on  ((Emp_Trans.Dur_id = Times_a.Dur_id ) )  WHERE (Employees.Admin=0) " & _
     " and  (Emp_Trans.Check_in <> 0) And    (Emp_Trans.Check_out <> 0) And  (Emp_Trans.Posted = 0) and " & vbTab & "(Emp_Trans.Dur_id >0 ) ORDER BY      " & _
     "Employees.Emp_id,     Emp_Trans.Dur_id  "
 
 
-    Private msg2 As String = "Select *  From  Emp_Trans  Where     (Check_in <> 0) And (Check_out <> 0) And(Posted = 0) and (Emp_Trans.Dur_id >0 ) "
+    Private Sql2 As String = "Select *  From  Emp_Trans  Where     (Check_in <> 0) And (Check_out <> 0) And(Posted = 0) and (Emp_Trans.Dur_id >0 ) "
 
-    Private msg3 As String = "Select * From Emp_Days Where Emp_id=0"
+    Private Sql3 As String = "Select * From Emp_Days Where Emp_id=0"
 
 
-    Private msg4 As String = "SELECT Employees.Emp_id,Emp_days.nDate, " & _
+    Private Sql4 As String = "SELECT Employees.Emp_id,Emp_days.nDate, " & _
          "Emp_days.Total_Late, Emp_days.Total_Over  FROM       " & _
          "Employees INNER JOIN Emp_days ON  Employees.Emp_id = Emp_days.Emp_id   " & _
          "Where  (Emp_days.Posted=0)  ORDER BY  Employees.Emp_id,    Emp_days.nDate "
 
-    Private msg5 As String = "Select Emp_id, nDate, Total_Over, Total_Late, Posted  " & _
+    Private Sql5 As String = "Select Emp_id, nDate, Total_Over, Total_Late, Posted  " & _
                 " From Emp_days " & _
                 " Where    (Emp_id = :Emp_id) and (Posted= 0) and    ((Total_over<>0) or (Total_Late<>0))" & _
                 "   order by      Emp_id,     nDate "
 
 
-    Private msg6 As String = "Select Trans_id , Emp_id, Amount, Method_id,Item_id, Run_Month, Run_Year,Use_Basic,Run_Count ," & _
+    Private Sql6 As String = "Select Trans_id , Emp_id, Amount, Method_id,Item_id, Run_Month, Run_Year,Use_Basic,Run_Count ," & _
         " Posted, Trans_Date From trans_10  " & _
         " Where (Emp_id=0) and (Posted= 0)  "
 
-    Private msg7 As String = "Select Trans_id, Emp_id, Trans_Date, Amount, Method_id, Item_id, Run_Month,Run_Count, Run_Year, Posted,Use_Basic " & _
+    Private Sql7 As String = "Select Trans_id, Emp_id, Trans_Date, Amount, Method_id, Item_id, Run_Month,Run_Count, Run_Year, Posted,Use_Basic " & _
         "  From trans_11 " & _
         "Where (Emp_id=0) and (Posted= 0)  "
 
@@ -149,7 +149,7 @@ Partial Public Class TranactionsPost
             End Try
 
             T11_AdoDB.Excute_SQL(DBConn, "Update Employees set Dur_id=0 where Dur_Id = Null ")
-            ' A record with no Time_in has its Check_in flag cleared, and msg2 then skips it until
+            ' A record with no Time_in has its Check_in flag cleared, and Sql2 then skips it until
             ' the time is set.
             T11_AdoDB.Excute_SQL(DBConn, "Update [Emp_Trans]   Set  [Emp_Trans].[Check_in]= 0 ,[Emp_Trans].[Posted]=0  where  [Emp_Trans].[Time_in]=0 ")
             T11_AdoDB.Excute_SQL(DBConn, " Update [Emp_Trans]   Set  [Emp_Trans].[Check_out]= 0 ,[Emp_Trans].[Posted]=0   where  [Emp_Trans].[Time_out]=0")
@@ -214,28 +214,28 @@ Partial Public Class TranactionsPost
             ' Setting -1 makes the first ReadTimes call always load.
             Me.CurGroupID = -1
 
-            Me.db1 = T11_AdoDB.OpenRecordSet_(Me.msg1, Me.db1Adapter, Me.DBConn, "db1Adapter").Tables(0)
+            Me.db1 = T11_AdoDB.OpenRecordSet_(Me.Sql1, Me.db1Adapter, Me.DBConn, "db1Adapter").Tables(0)
             ' Rows(0) throws when nothing is pending. The catch logs it and OpenTables returns
             ' False, which stops DoPost.
             LastRecord = Me.db1.Rows(0)
 
-            ssql = Me.msg2 & " And (Emp_Trans.Emp_id =" & currAsStrF(LastRecord("Emp_id")) & " ) and (  Emp_Trans.Dur_id =" & _
+            ssql = Me.Sql2 & " And (Emp_Trans.Emp_id =" & currAsStrF(LastRecord("Emp_id")) & " ) and (  Emp_Trans.Dur_id =" & _
                         IntAsStrF(LastRecord("Dur_id")) & " ) Order By Emp_id, Trans_date,   Trans_id"
 
             Me.db2 = T11_AdoDB.OpenRecordSet_(ssql, Me.db2Adapter, Me.DBConn, "db2Adapter").Tables(0)
 
             ' db3 is used only as a target for new Emp_days rows.
-            Me.db3 = T11_AdoDB.OpenRecordSet_(Me.msg3, Me.db3Adapter, Me.DBConn, "db3Adapter").Tables(0)
+            Me.db3 = T11_AdoDB.OpenRecordSet_(Me.Sql3, Me.db3Adapter, Me.DBConn, "db3Adapter").Tables(0)
 
             If SetupData.LinkToPayroll Then
 
-                Me.db4 = T11_AdoDB.OpenRecordSet_(Me.msg4, Me.db4Adapter, Me.DBConn, "db4Adapter").Tables(0)
+                Me.db4 = T11_AdoDB.OpenRecordSet_(Me.Sql4, Me.db4Adapter, Me.DBConn, "db4Adapter").Tables(0)
 
-                Me.db5 = T11_AdoDB.OpenRecordSet_(Me.msg5, Me.db5Adapter, Me.DBConn, "db5Adapter").Tables(0)
+                Me.db5 = T11_AdoDB.OpenRecordSet_(Me.Sql5, Me.db5Adapter, Me.DBConn, "db5Adapter").Tables(0)
 
-                Me.db6 = T11_AdoDB.OpenRecordSet_(Me.msg6, Me.db6Adapter, Me.DBConn, "db6Adapter").Tables(0)
+                Me.db6 = T11_AdoDB.OpenRecordSet_(Me.Sql6, Me.db6Adapter, Me.DBConn, "db6Adapter").Tables(0)
 
-                Me.db7 = T11_AdoDB.OpenRecordSet_(Me.msg7, Me.db7Adapter, Me.DBConn, "db7Adapter").Tables(0)
+                Me.db7 = T11_AdoDB.OpenRecordSet_(Me.Sql7, Me.db7Adapter, Me.DBConn, "db7Adapter").Tables(0)
 
             End If
             OpenTables = True
@@ -897,12 +897,12 @@ Partial Public Class TranactionsPost
 
                 ' db2 is reloaded for each employee and duration-group pair, ordered by date then
                 ' Trans_id, so each day's records are consecutive.
-                Me.db2 = T11_AdoDB.OpenRecordSet_(Me.msg2 & " And (Emp_Trans.Emp_id =" & currAsStrF(dRdb1("Emp_id")) & " )" & _
+                Me.db2 = T11_AdoDB.OpenRecordSet_(Me.Sql2 & " And (Emp_Trans.Emp_id =" & currAsStrF(dRdb1("Emp_id")) & " )" & _
                                              " and (  Emp_Trans.Dur_id =" & _
                                               IntAsStrF(dRdb1("Dur_id")) & " ) Order By   Emp_id, Trans_date,   Trans_id", Me.db2Adapter, Me.DBConn, "db2Adapter").Tables(0)
 
 
-                Me.db3 = T11_AdoDB.OpenRecordSet_(Me.msg3, Me.db3Adapter, Me.DBConn, "db3Adapter").Tables(0)
+                Me.db3 = T11_AdoDB.OpenRecordSet_(Me.Sql3, Me.db3Adapter, Me.DBConn, "db3Adapter").Tables(0)
 
 
                 PrevTransDate = -1
