@@ -186,8 +186,8 @@ Public Class TClockTransRead
         EmpRec = New TEmp_Trans_Rec
         Dim strEmpId As String = ""
         Dim IsOpen As Boolean = False
-        Dim sdnmber = New Guid("00853A19-BD51-419B-9269-2DABE57EB61F")
-        objCZKEM = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(sdnmber)), zkemkeeper.CZKEM)
+        Dim ComClassId = New Guid("00853A19-BD51-419B-9269-2DABE57EB61F")
+        objCZKEM = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(ComClassId)), zkemkeeper.CZKEM)
         If Not Clock_Setting.Password = "" Then objCZKEM.SetCommPassword(StrToInt(Clock_Setting.Password))
         If Clock_Setting.LinkType = 1 Then
             Clock_Setting.CommPort = Clock_Setting.CommPort
@@ -395,8 +395,8 @@ Public Class TClockTransRead
             Dim ZDFile As String
             Dim StrCmd As String
             Poll_AMano = False
-            Dim sdnmber = New Guid("BA934F54-6C2A-4550-8983-F1B317B3EA95")
-            Dim CS As WEDS4_CommSV.W4commsv = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(sdnmber)), WEDS4_CommSV.W4commsv)
+            Dim ComClassId = New Guid("BA934F54-6C2A-4550-8983-F1B317B3EA95")
+            Dim CS As WEDS4_CommSV.W4commsv = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(ComClassId)), WEDS4_CommSV.W4commsv)
             CS.NetPort = Clock_Setting.TcpPort
             CS.OverTime = 0
             CS.LPath = ProgPath
@@ -465,8 +465,8 @@ Public Class TClockTransRead
         Dim LogFile, TransFile, LocalPC As String
         Dim mDevNo, mPort As Integer
         Dim res As Boolean
-        Dim sdnmber = New Guid("AD717DFF-1D41-475E-961C-A0F6EFA541B5")
-        duoPassObj = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(sdnmber)), DUOPASSLib.DuoPass)
+        Dim ComClassId = New Guid("AD717DFF-1D41-475E-961C-A0F6EFA541B5")
+        duoPassObj = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(ComClassId)), DUOPASSLib.DuoPass)
         mPort = Clock_Setting.TcpPort
         ' CInt runs before the Try, so a non-numeric Terminal throws to the caller instead of
         ' returning False.
@@ -778,8 +778,8 @@ Public Class TClockTransRead
             ToFile = StringReplace_(SourceFile, ".dat", ".Tmp")
             If Not File.Exists(SourceFile) Then Return False
             Dim objWriter As New StreamWriter(ToFile)
-            Dim sdnmber = New Guid("BA934F54-6C2A-4550-8983-F1B317B3EA95")
-            Dim CS As WEDS4_CommSV.W4commsv = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(sdnmber)), WEDS4_CommSV.W4commsv)
+            Dim ComClassId = New Guid("BA934F54-6C2A-4550-8983-F1B317B3EA95")
+            Dim CS As WEDS4_CommSV.W4commsv = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(ComClassId)), WEDS4_CommSV.W4commsv)
             Dim objReader As New StreamReader(SourceFile)
             Dim S As String
             While objReader.Peek() <> -1
