@@ -527,9 +527,9 @@ Public Class TClockTransRead
         Dim S, S1, Tok As String
         Dim c As Char
         If File.Exists(SourceFile) Then
-            Dim objWriter As New StreamReader(SourceFile)
-            While objWriter.Peek() <> -1
-                S = objWriter.ReadLine
+            Dim objReader As New StreamReader(SourceFile)
+            While objReader.Peek() <> -1
+                S = objReader.ReadLine
                 For idx = 1 To 5
                     Components(idx) = ""
                 Next
@@ -600,7 +600,7 @@ Public Class TClockTransRead
                 End If
 1000:
             End While
-            objWriter.Dispose()
+            objReader.Dispose()
             Return True
         Else
             Return False
@@ -1999,12 +1999,12 @@ Public Class TClockTransRead
     ''' A missing or "0" setting turns the check off.
     ''' </summary>
     Public Function IgnoreTrans(ByVal The_Time As Integer) As Boolean
-        Dim Tmme As Boolean
+        Dim BeforeCutoff As Boolean
 
         If SetupOptions.IgnoreTransbefTime Is Nothing Then Return False
         If SetupOptions.IgnoreTransbefTime = "0" Then Return False
-        Tmme = TimeToMinIndex(TimeToInt(STrToTime(SetupOptions.IgnoreTransbefTime))) > The_Time
-        Return SetupOptions.IgnoreTransbef And Tmme
+        BeforeCutoff = TimeToMinIndex(TimeToInt(STrToTime(SetupOptions.IgnoreTransbefTime))) > The_Time
+        Return SetupOptions.IgnoreTransbef And BeforeCutoff
     End Function
     ''' <summary>
     ''' FixPrevAutocheckoutErrors runs first because it overwrites DSEmp_Trans, which the next call
@@ -2022,7 +2022,7 @@ Public Class TClockTransRead
     ''' side means changing the other.
     ''' </summary>
     Public Sub StrToTEmp_Trans_Rec(ByRef EmpRec As TEmp_Trans_Rec, ByVal strLine As String)
-        Dim StrTime As String
+        Dim TypeCode As String
         Dim Tmp As String
         Dim xxDate As Date
         If Machine_Type = TMachineType.BioStar Then
@@ -2052,8 +2052,8 @@ Public Class TClockTransRead
             End If
             EmpRec.Badge = Int2Str(StrToInt(EmpRec.Badge), SetupOptions.BadgeDigits - EmpRec.Badge.Length)
             EmpRec.Trans_Time = StrToInt(GetToken(strLine, ","))
-            StrTime = GetToken(strLine, ",")
-            If StrTime = "0" Then EmpRec.Trans_type = TTrans_Type.CheckIn Else If StrTime = "1" Then EmpRec.Trans_type = TTrans_Type.CheckOut Else EmpRec.Trans_type = TTrans_Type.UnknownType
+            TypeCode = GetToken(strLine, ",")
+            If TypeCode = "0" Then EmpRec.Trans_type = TTrans_Type.CheckIn Else If TypeCode = "1" Then EmpRec.Trans_type = TTrans_Type.CheckOut Else EmpRec.Trans_type = TTrans_Type.UnknownType
             EmpRec.Clock_id = StrToInt(GetToken(strLine, ","))
             EmpRec.EmpPhoto = GetToken(strLine, ",")
 
