@@ -1751,7 +1751,7 @@ Public Class TClockTransRead
         Dim TimeArrNew() As TEmp_Trans_Rec = Nothing
         Dim exist As Boolean
         Dim Times_b As TTimes_B
-        Dim ErEr, Tmp2 As Integer
+        Dim EmptySlots, Tmp2 As Integer
         Dim i, j, e As Integer
         Dim tmpEMP As New TEmp_Trans_Rec
         Dim SaveEmp As Boolean
@@ -1767,7 +1767,7 @@ Public Class TClockTransRead
         ReDim TimeArr(DSEmp_Trans.Rows.Count * 2)
 
         i = -1
-        ErEr = -1
+        EmptySlots = -1
         dr = Nothing
         For Each dr In DSEmp_Trans.Rows
             chin = If(dr("check_in") Is Nothing, False, dr("check_in"))
@@ -1828,14 +1828,14 @@ Public Class TClockTransRead
             End If
 
         Next
-        ErEr = -1
+        EmptySlots = -1
         For j = 0 To (TimeArr.Length - 1)
             If TimeArr(j).Trans_Time = 0 Then
-                ErEr = ErEr + 1
+                EmptySlots = EmptySlots + 1
             End If
         Next j
-        RedimEmpTransRec(TimeArr, TimeArr.Length - ErEr - 2)
-        ErEr = -1
+        RedimEmpTransRec(TimeArr, TimeArr.Length - EmptySlots - 2)
+        EmptySlots = -1
         SaveEmp = False
         If TimeArr.Length > 1 Then
             ' Bubble sort into ascending time. A record flagged OverLap is never moved later by a
@@ -2107,7 +2107,7 @@ Public Class TClockTransRead
         Dim EmpDataRows() As DataRow = Nothing
         Dim drn As DataRow = Nothing
         Dim Emp_Id As String = ""
-        Dim Stmp, Ststr, Str3 As String
+        Dim Stmp, Ststr, PaddedBadge As String
         Dim Dur_ID, tmptrans_time As Integer
         Dim xxDate As Date
         Dim Times() As DataRow = Nothing
@@ -2145,11 +2145,11 @@ Public Class TClockTransRead
         ResetEmpACTransDataset(CurrentDate)
         ResetEmpDB()
 
-        Str3 = Int2Str(CInt(EmpRec.Badge), SetupOptions.BadgeDigits - EmpRec.Badge.Length)
+        PaddedBadge = Int2Str(CInt(EmpRec.Badge), SetupOptions.BadgeDigits - EmpRec.Badge.Length)
         ' FindEmployee may insert the employee, so the lookup just after finds a row unless that
         ' insert failed.
-        FindEmployee(Str3)
-        LocateDatatable(DsEmp, "(Badge=" & Str3 & ")", EmpDataRows)
+        FindEmployee(PaddedBadge)
+        LocateDatatable(DsEmp, "(Badge=" & PaddedBadge & ")", EmpDataRows)
 
         dr = EmpDataRows(0)
         EmpRec.Emp_id = dr("Emp_id")
