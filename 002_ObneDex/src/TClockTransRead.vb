@@ -189,18 +189,18 @@ Public Class TClockTransRead
         Dim ComClassId = New Guid("00853A19-BD51-419B-9269-2DABE57EB61F")
         objCZKEM = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(ComClassId)), zkemkeeper.CZKEM)
         If Not Clock_Setting.Password = "" Then objCZKEM.SetCommPassword(StrToInt(Clock_Setting.Password))
-        If Clock_Setting.LinkType = 1 Then
+        If Clock_Setting.LinkType = Conn_LinkType.Modem Then
             Clock_Setting.CommPort = Clock_Setting.CommPort
             Chnl = Clock_Setting.CommPort
             vRetn = objCZKEM.Connect_Modem(Clock_Setting.CommPort, Chnl, Clock_Setting.BaudRate, Clock_Setting.Phone)
         End If
-        If Clock_Setting.LinkType = 0 Then
+        If Clock_Setting.LinkType = Conn_LinkType.Direct Then
             objCZKEM.CommPort = Clock_Setting.CommPort
             Chnl = Clock_Setting.CommPort
             vRetn = objCZKEM.Connect_Com(Clock_Setting.CommPort, Chnl, Clock_Setting.BaudRate)
         End If
 
-        If Clock_Setting.LinkType = 2 Then
+        If Clock_Setting.LinkType = Conn_LinkType.TCPIP Then
             Chnl = Clock_Setting.TcpPort
             vRetn = objCZKEM.Connect_Net(Clock_Setting.TcpAddress, Chnl)
             Chnl = Chnl + 1
@@ -262,12 +262,12 @@ Public Class TClockTransRead
     Public Function Poll_Acroprint(ByRef ToFile As String, ByVal AutoMode As Boolean, ByVal Eoffset As String) As Boolean
         Dim DevName As String = "$CLOCK$.CFG"
         Dim IniFileName As String = ProgPath & "Acrocomm.ini"
-        If Clock_Setting.LinkType = 1 Then AddLineToFile(IniFileName, "MODEM")
-        If Clock_Setting.LinkType = 0 Or Clock_Setting.LinkType = 1 Then
+        If Clock_Setting.LinkType = Conn_LinkType.Modem Then AddLineToFile(IniFileName, "MODEM")
+        If Clock_Setting.LinkType = Conn_LinkType.Direct Or Clock_Setting.LinkType = Conn_LinkType.Modem Then
             AddLineToFile(IniFileName, "BAUDS " & IntToStr(Clock_Setting.BaudRate))
             AddLineToFile(IniFileName, "PORT " & IntToStr(Clock_Setting.CommPort))
         End If
-        If Clock_Setting.LinkType = 2 Then
+        If Clock_Setting.LinkType = Conn_LinkType.TCPIP Then
             AddLineToFile(IniFileName, "CONNECTION TCP")
             AddLineToFile(IniFileName, "TCPADDRESS " & Clock_Setting.TcpAddress)
             AddLineToFile(IniFileName, "TCPPORT " & IntToStr(Clock_Setting.TcpPort))
@@ -290,7 +290,7 @@ Public Class TClockTransRead
             AddLineToFile(IniFileName, "#" & GetToken_(S, New Char() {" "c, ","c, ChrW(0), "-"c, "/"c}))
         Next
         CommandStr = "-P- "
-        If Clock_Setting.LinkType = 1 Then
+        If Clock_Setting.LinkType = Conn_LinkType.Modem Then
             CommandStr = CommandStr & "-M"
             ' DialMode 1 adds "T" and 2 adds "P". CopyClock keeps DialMode within 1..2.
             Select Case Clock_Setting.DialMode
@@ -2473,7 +2473,7 @@ Public Class TClockTransRead
         Clock_Setting.LinkType = Conn_Type
         Clock_Setting.Clock_id = Clock_id
         ' Serial: port (default 1), then baud rate (default 115200).
-        If Conn_Type = 0 Then
+        If Conn_Type = Conn_LinkType.Direct Then
             GetToken(StrTmp, "=")
             If StrTmp = "" Then Clock_Setting.CommPort = 1 Else Clock_Setting.CommPort = StrTmp
             StrTmp = GetToken(S, vbCrLf)
@@ -2482,7 +2482,7 @@ Public Class TClockTransRead
         Else
             ' Modem: port, timeout (default 2), init string, dial mode (default 1, kept within
             ' 1..2), then phone. Terminal is stored only for this link type.
-            If Conn_Type = 1 Then
+            If Conn_Type = Conn_LinkType.Modem Then
                 Clock_Setting.Terminal = Terminal
                 GetToken(StrTmp, "=")
                 Clock_Setting.CommPort = StrTmp
@@ -2501,7 +2501,7 @@ Public Class TClockTransRead
                 Clock_Setting.Phone = StrTmp
             Else
                 ' TCP: address, port (default 4370), user name (default "Admin"), then password.
-                If Conn_Type = 2 Then
+                If Conn_Type = Conn_LinkType.TCPIP Then
                     GetToken(StrTmp, "=")
                     Clock_Setting.TcpAddress = StrTmp
                     StrTmp = GetToken(S, vbCrLf)
