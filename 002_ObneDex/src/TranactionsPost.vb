@@ -1003,7 +1003,7 @@ Exit_L1:
                         ' A record with Time_out before Time_in is studied as two periods on the
                         ' same day's mask: Time_in to midnight, then 0 to Time_out. Each call
                         ' starts its own early-time tracking.
-                        Me.StudyPeriod(dRdb1, Shift, AsIntegerF(dRdb2("Time_in")), 1440)
+                        Me.StudyPeriod(dRdb1, Shift, AsIntegerF(dRdb2("Time_in")), OneDayMIns)
                         Me.StudyPeriod(dRdb1, Shift, 0, AsIntegerF(dRdb2("Time_out")))
                     End If
                     ' Without UseHoliday, on a weekly off day the mask is cleared after each
