@@ -667,7 +667,7 @@ Public Class Emp_Calculations
         Dim dayWeek As Integer
         Dim DurID As Integer
         Dim emp_ID As Double
-        Dim dayM, DayY, mY As Integer
+        Dim DateYear, DateMonth, DateDay As Integer
         Dim HDays() As THDays_
         Dim WDays() As TWDays_
         Dim Vdays() As TVdays_
@@ -783,7 +783,7 @@ Public Class Emp_Calculations
                 If LocateDtTable(dt_, "Emp_ID;Trans_date;Permission", New Object() {EmpData(d).Emp_id, nDate1, True}, drtime) Then
                     EmpData(d).TotalPermisionsCount = EmpData(d).TotalPermisionsCount + 1
                 End If
-                DecodeDate(dStart, dayM, DayY, mY)
+                DecodeDate(dStart, DateYear, DateMonth, DateDay)
                 If IsWeeklyHoliday(EmpData(d).Dur_id, GetDayNo(dStart), WDays) Then
                     nDate1 = DateToInt(dStart)
                     If LocateDtTable(dtVac, "Emp_ID;nDate", New Object() {EmpData(d).Emp_id, nDate1}, drtime) Then
@@ -793,7 +793,7 @@ Public Class Emp_Calculations
                     dStart = IncDay(dStart, 1)
                     nDate1 = DateToInt(dStart)
                 Else
-                    If IsHoliday(DayY, mY, HDays) Then
+                    If IsHoliday(DateMonth, DateDay, HDays) Then
                         nDate1 = DateToInt(dStart)
                         EmpData(d).Total_DayHoliday = EmpData(d).Total_DayHoliday + 1
                         idx = FindEmpDurInTimeList(EmpData(d).Dur_id)
