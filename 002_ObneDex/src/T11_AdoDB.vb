@@ -17,8 +17,8 @@ Module T11_AdoDB
     End Function
     Public Function GetLang() As Integer
         Dim ini As New ObneDex.Ini.IniFile(Defaultinipath)
-        Dim connectionstring As String = ini.IniReadValue("Language", "Lang" & AsstringF(UserSec.UserData.User_id))
-        Return AsIntegerF(connectionstring)
+        Dim LangValue As String = ini.IniReadValue("Language", "Lang" & AsstringF(UserSec.UserData.User_id))
+        Return AsIntegerF(LangValue)
 
     End Function
     Public Function IsArabic() As Boolean
