@@ -952,7 +952,7 @@ Public Class Emp_Calculations
          ByVal Dept_ID As String, ByVal Dur_ID As String, ByVal Group_ID As String, ByRef sender As EO.Web.ProgressBar, ByRef e As EO.Web.ProgressTaskEventArgs)
         Dim i, j, i1, i3, i4 As Integer
         Dim dayM, mY, DayY, idx As Integer
-        Dim Str_, Str_1, sqlstr, StrSql, str2, str3, sqlstr2 As String
+        Dim Str_, Str_1, sqlstr, StrSql, str2, str3 As String
 
         str2 = ""
         StrSql = ""
@@ -1051,8 +1051,7 @@ Public Class Emp_Calculations
                                 idx = AsIntegerF(DLookup("Employees", "Dur_id", "(Emp_id=" & q("Emp_id").ToString() & ")"))
                             End If
                             sqlstr = "Insert Into Emp_Days ([Emp_id] , [nDate] , [Total_duty] ,  [Total_Late] , [Total_Over] , [Left_early], [Posted],Dur_ID ) Values ( " & CurrToStr(AscurrencyF(q("Emp_id"))) & " , " & IntToStr(i) & " , 0, 0 , 0 , 0 , 0 ," & IntToStr(idx) & " )"
-                            sqlstr2 = sqlstr
-                            Call T11_AdoDB.Excute_SQL(cn1, sqlstr2)
+                            Call T11_AdoDB.Excute_SQL(cn1, sqlstr)
                         Catch
                         End Try
                     End If

@@ -107,8 +107,7 @@ Module GlobalModule
     End Function
 
     Function convert_Date_(ByVal pDate As Date) As Integer
-        Dim Result As Integer = T11.DateToInt(pDate)
-        Return Result
+        Return T11.DateToInt(pDate)
 
     End Function
     ''' <summary>

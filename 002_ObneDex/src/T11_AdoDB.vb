@@ -11,8 +11,7 @@ Module T11_AdoDB
     Public ErrorException As String = ""
     Public Function GetConnectionString() As String
         Dim ini As New ObneDex.Ini.IniFile(Defaultinipath)
-        Dim connectionstring As String = ini.IniReadValue("DBconnection", "strConn")
-        Return connectionstring
+        Return ini.IniReadValue("DBconnection", "strConn")
 
     End Function
     Public Function GetLang() As Integer
@@ -421,8 +420,7 @@ Module T11_AdoDB
             Dim ds As DataSet = FillDatasetOneTable(conn, sql, "tab0")
             Dim dt As DataTable = ds.Tables(0)
             If (dt.Rows.Count > 0) Then
-                Dim l As Object = dt.Rows(0)(0)
-                Return l
+                Return dt.Rows(0)(0)
 
             Else
                 Return 0
@@ -545,8 +543,7 @@ Module T11_AdoDB
         Try
             Dim str As String = "Delete From " & DecryptStr(TableName) & " where " & Criteria, conn As SqlConnection = Nothing
             InitConnection_2(conn, GetConnectionString())
-            Dim l As Boolean = Excute_SQL(conn, str)
-            Return l
+            Return Excute_SQL(conn, str)
         Catch ex As Exception
             AddToLog(ex.Message, errlog.InfoLog)
             Return False
