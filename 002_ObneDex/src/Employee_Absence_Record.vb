@@ -344,10 +344,10 @@ Public Class Employee_Absence_Record
                 End If
                 If TAbs(j).Totaldays < 1 Then GoTo NXT
                 CurrentRow = DsEmpList.NewRow
-                CurrentRow("Emp_id") = CDbl(TAbs(j).TheEmp)
-                CurrentRow("EmpName") = CStr(TAbs(j).TheName)
-                CurrentRow("FirmName") = CStr(TAbs(j).TheFirm)
-                CurrentRow("Totaldays") = CInt(TAbs(j).Totaldays)
+                CurrentRow("Emp_id") = TAbs(j).TheEmp
+                CurrentRow("EmpName") = TAbs(j).TheName
+                CurrentRow("FirmName") = TAbs(j).TheFirm
+                CurrentRow("Totaldays") = TAbs(j).Totaldays
                 DsEmpList.Rows.Add(CurrentRow)
 NXT:
             Next
@@ -365,11 +365,11 @@ NXT:
                     e.UpdateProgress(Cnt, "operating ....")
                 End If
                 CurrentRow = DsEmpList.NewRow
-                CurrentRow("Emp_id") = CDbl(EData(j).TheEmp)
-                CurrentRow("EmpName") = CStr(EData(j).TheName)
-                CurrentRow("FirmName") = CStr(EData(j).TheFirm)
+                CurrentRow("Emp_id") = EData(j).TheEmp
+                CurrentRow("EmpName") = EData(j).TheName
+                CurrentRow("FirmName") = EData(j).TheFirm
                 CurrentRow("DateName") = BiMsg("الموظفين المتغيبين في", "Employees absent in") + " " + IIf(SetupData.UseHijri, DateToString(EData(j).TheDate), DateToWords(EData(j).TheDate))
-                CurrentRow("Totaldays") = CInt(0)
+                CurrentRow("Totaldays") = 0
                 DsEmpList.Rows.Add(CurrentRow)
             Next
             If Not sender Is Nothing Then e.UpdateProgress(sender.Maximum, "The task is done!")

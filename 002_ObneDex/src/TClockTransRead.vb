@@ -2230,7 +2230,7 @@ Public Class TClockTransRead
             Emp_Id = AsstringF(dr("Emp_id"))
             ' Ends here when the check-out closes the previous day's open row or matches its
             ' overlap check-out.
-            If IsNextDay(AscurrencyF(dr("Emp_id")), tmptrans_time, CurrentDate, AsIntegerF(Dur_ID)) Then Exit Sub
+            If IsNextDay(AscurrencyF(dr("Emp_id")), tmptrans_time, CurrentDate, Dur_ID) Then Exit Sub
             If Not CheckOutExists(AsFloat(Emp_Id), tmptrans_time) Then
                 ' Closes the first row still missing a check-out. When there is none, an out-only
                 ' row is inserted.
@@ -2282,7 +2282,7 @@ Public Class TClockTransRead
             ' skipped for it.
             NextDay = (DLookup("Times_a", "Shift_Type", "Dur_id=" & AsstringF(Dur_ID)) = 2)
             If Not AsBooleanF(dr("Admin")) And Not NextDay Then ' NOT FOR ADMIN EMPLOYEES
-                If IsNextDay(AscurrencyF(dr("Emp_id")), tmptrans_time, CurrentDate, AsIntegerF(Dur_ID)) Then SaveEmpAcTrans(AsFloat(Emp_Id), CurrentDate, tmptrans_time, False, False, PhotoImg, EmpRec.Clock_id, Dur_ID) : Exit Sub
+                If IsNextDay(AscurrencyF(dr("Emp_id")), tmptrans_time, CurrentDate, Dur_ID) Then SaveEmpAcTrans(AsFloat(Emp_Id), CurrentDate, tmptrans_time, False, False, PhotoImg, EmpRec.Clock_id, Dur_ID) : Exit Sub
             Else
                 EmpRec.Trans_type = TTrans_Type.UnknownType
             End If
@@ -2292,18 +2292,18 @@ Public Class TClockTransRead
                 ' With UseBeginEndShifts the punch is booked by window. Inside an in window it
                 ' sets Time_in, and inside an out window it sets Time_out. Otherwise only the raw
                 ' log is written.
-                If FindTransX(AsFloat(Emp_Id), CurrentDate, tmptrans_time, AsIntegerF(Dur_ID), drn) Then
+                If FindTransX(AsFloat(Emp_Id), CurrentDate, tmptrans_time, Dur_ID, drn) Then
                     If LocateDatatable(DSEmp_Trans, "(Emp_id=" & CurrToStr(EmpRec.Emp_id) & ")and (Trans_Date=" & IntToStr(CurrentDate) & ")", Times) Then
                         drn = Times(0)
                     End If
-                    If ISCheckIN(AsFloat(Emp_Id), CurrentDate, tmptrans_time, AsIntegerF(Dur_ID)) Then
+                    If ISCheckIN(AsFloat(Emp_Id), CurrentDate, tmptrans_time, Dur_ID) Then
                         SaveEmpAcTrans(AsFloat(Emp_Id), CurrentDate, tmptrans_time, True, False, PhotoImg, EmpRec.Clock_id, Dur_ID)
                         Ststr = " update emp_trans set Time_in= " & AsstringF(tmptrans_time)
                         Ststr = Ststr & ",Check_in=1"
                         Ststr = Ststr & ",Photo_in='" & AsstringF(PhotoImg).Replace("'", "''") & "'"
                         If Not EmpRec.Trans_type = TTrans_Type.UnknownType Then EmpRec.Trans_type = TTrans_Type.CheckIn
                         If -(AsBooleanF(dr("AutoCheckOut"))) = 1 Then
-                            Ststr = Ststr & ",Time_out= " & AsstringF(DoCheckOut(tmpdate, AsIntegerF(Dur_ID), AsIntegerF(drn("Time_in"))))
+                            Ststr = Ststr & ",Time_out= " & AsstringF(DoCheckOut(tmpdate, Dur_ID, AsIntegerF(drn("Time_in"))))
                             Ststr = Ststr & ",Check_out=1"
                         End If
                         Ststr = Ststr & " where (Emp_id=" & CurrToStr(drn("Emp_Id")) & ")and (Trans_ID=" & Asstring(drn("Trans_ID")) & ") "
@@ -2311,7 +2311,7 @@ Public Class TClockTransRead
                         AdapterOperation(DBConn, Ststr, "Update")
                     Else
 
-                        If ISCheckOUT(AsFloat(Emp_Id), CurrentDate, tmptrans_time, CInt(AsstringF(Dur_ID))) Then
+                        If ISCheckOUT(AsFloat(Emp_Id), CurrentDate, tmptrans_time, Dur_ID) Then
 
                             SaveEmpAcTrans(AsFloat(Emp_Id), CurrentDate, tmptrans_time, False, True, PhotoImg, EmpRec.Clock_id, Dur_ID)
                             Ststr = " update emp_trans set Time_out= " & AsstringF(tmptrans_time)
@@ -2330,7 +2330,7 @@ Public Class TClockTransRead
             Else
                 ' Otherwise the row from FindTrans takes Time_in when it has none, else Time_out.
                 ' False from FindTrans means the punch was absorbed there and is only logged raw.
-                If FindTrans(AsFloat(Emp_Id), CurrentDate, tmptrans_time, AsIntegerF(Dur_ID), drn) Then
+                If FindTrans(AsFloat(Emp_Id), CurrentDate, tmptrans_time, Dur_ID, drn) Then
                     If Not (AsIntegerF(drn("Check_in")) = 1) Or AsIntegerF(drn("Time_in")) = 0 Then
                         SaveEmpAcTrans(AsFloat(Emp_Id), CurrentDate, tmptrans_time, True, False, PhotoImg, EmpRec.Clock_id, Dur_ID)
                         Ststr = " update emp_trans set Time_in= " & AsstringF(tmptrans_time)
@@ -2339,7 +2339,7 @@ Public Class TClockTransRead
 
                         If Not EmpRec.Trans_type = TTrans_Type.UnknownType Then EmpRec.Trans_type = TTrans_Type.CheckIn
                         If AsIntegerF(dr("AutoCheckOut")) = 1 Then
-                            Ststr = Ststr & " ,Time_out= " & AsstringF(DoCheckOut(tmpdate, AsIntegerF(Dur_ID), AsIntegerF(drn("Time_in"))))
+                            Ststr = Ststr & " ,Time_out= " & AsstringF(DoCheckOut(tmpdate, Dur_ID, AsIntegerF(drn("Time_in"))))
                             Ststr = Ststr & ",Check_out=1"
                         End If
 
@@ -2381,9 +2381,9 @@ Public Class TClockTransRead
         ' Without begin/end windows, the whole day is re-sorted and re-paired after every punch.
         If Not SetupData.UseBeginEndShifts Then
             If dr("AutoCheckOut") Is Nothing Then
-                CorrectTransTimeOrder(AsFloat_(dr("Emp_id")), CurrentDate, False, AsIntegerF(Dur_ID))
+                CorrectTransTimeOrder(AsFloat_(dr("Emp_id")), CurrentDate, False, Dur_ID)
             Else
-                CorrectTransTimeOrder(AsIntegerF(dr("Emp_id")), CurrentDate, AsIntegerF(dr("AutoCheckOut")) <> 0, AsIntegerF(Dur_ID))
+                CorrectTransTimeOrder(AsIntegerF(dr("Emp_id")), CurrentDate, AsIntegerF(dr("AutoCheckOut")) <> 0, Dur_ID)
             End If
         End If
     End Sub
