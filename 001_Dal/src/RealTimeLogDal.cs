@@ -313,36 +313,36 @@ namespace Dal
                 CommonClass.ConsoleWrite2(strSql1);
                 CommonClass.ConsoleWrite2("error:" + ex.Message.ToString());
             }
-            TPush_record oS1;
-            oS1 = new TPush_record();
-            int S, manager_flag, machineType;
-            string B,C;
+            TPush_record transRec;
+            transRec = new TPush_record();
+            int deviceRowId, punchDate, punchTime;
+            string punchDateStr,punchTimeStr;
             // The transfer record carries the device's numeric Device.ID, looked up from its
             // serial, not the serial itself. The serial is used only to pick the output file name.
-            S = CommonClass.T11.AsIntegerF(SqliteHelper2.DLookup(dbname, "Device", "ID", "DevSN=" + CommonClass.T11.QuotedStr(attlog.DeviceID)));
-            oS1.DeviceID = S.ToString();
-            oS1.EnrollNumber = attlog.PIN;
-            oS1.Status = attlog.Status;
-            oS1.VerifyMode = attlog.Verify;
-            oS1.WorkCode = attlog.WorkCode;
+            deviceRowId = CommonClass.T11.AsIntegerF(SqliteHelper2.DLookup(dbname, "Device", "ID", "DevSN=" + CommonClass.T11.QuotedStr(attlog.DeviceID)));
+            transRec.DeviceID = deviceRowId.ToString();
+            transRec.EnrollNumber = attlog.PIN;
+            transRec.Status = attlog.Status;
+            transRec.VerifyMode = attlog.Verify;
+            transRec.WorkCode = attlog.WorkCode;
             // These locals must be assigned before being passed by ref. The decode step overwrites
             // them, and their decoded values are stored in ZKAttlog as Log_Date, Log_time,
             // Log_Datestr and logt_imestr.
-            manager_flag = 0;
-            machineType = 0;
-            B = "";
-            C = "";
-            oS1.AttTime = CommonClass.DecodeDateTimetostri(attlog.AttTime, ref manager_flag, ref machineType, ref B, ref C);
+            punchDate = 0;
+            punchTime = 0;
+            punchDateStr = "";
+            punchTimeStr = "";
+            transRec.AttTime = CommonClass.DecodeDateTimetostri(attlog.AttTime, ref punchDate, ref punchTime, ref punchDateStr, ref punchTimeStr);
             // The transfer log is appended before the ZKAttlog insert. If that insert fails, the
             // punch has already been written to the log file.
-            CommonClass.AddToTransLog(CommonClass.GetoutputFileName(attlog.DeviceID), oS1);
+            CommonClass.AddToTransLog(CommonClass.GetoutputFileName(attlog.DeviceID), transRec);
             try
             {
                 string SQLstr = "Insert Into   [ZKAttlog]([AttTime] , [DeviceID] , [EnrollNumber] , [LogDate] , [logtime] , [Status] , [VerifyMode] , [WorkCode],[Temprature],Log_Date,Log_time,Log_Datestr,logt_imestr,EnrollNumberi,Tempratured,MaskFlag)";
                 // LogDate and logtime record when the row was stored, taken from DateTime.Now, not
                 // when the punch happened; AttTime holds the punch time. EnrollNumberi and
                 // Tempratured hold numeric copies of PIN and temperature beside their text forms.
-                SQLstr += "Values (" + CommonClass.T11.QuotedStr(CommonClass.DateTimeTostr(attlog.AttTime)) + " , " + CommonClass.T11.QuotedStr(attlog.DeviceID) + " ," + CommonClass.T11.QuotedStr(attlog.PIN) + " , " + CommonClass.T11.DateToInt(DateTime.Now).ToString() + " , " + CommonClass.T11.TimeToInts(DateTime.Now).ToString() + ", " + CommonClass.T11.QuotedStr(attlog.Status) + " , " + CommonClass.T11.QuotedStr(attlog.Verify) + " , " + CommonClass.T11.QuotedStr(attlog.WorkCode)  + "," + CommonClass.T11.QuotedStr(attlog.Temprature) + "," + manager_flag.ToString() + "," + machineType.ToString() + " ," + CommonClass.T11.QuotedStr(B) + "," + CommonClass.T11.QuotedStr(C) + "," + CommonClass.T11.AsstringF(CommonClass.T11.AsIntegerF(attlog.PIN)) + "," + CommonClass.T11.AsstringF(CommonClass.T11.AscurrencyF(attlog.Temprature)) + "," + CommonClass.T11.AsstringF(CommonClass.T11.IntAsStrF(attlog.MaskFlag)) + ")";
+                SQLstr += "Values (" + CommonClass.T11.QuotedStr(CommonClass.DateTimeTostr(attlog.AttTime)) + " , " + CommonClass.T11.QuotedStr(attlog.DeviceID) + " ," + CommonClass.T11.QuotedStr(attlog.PIN) + " , " + CommonClass.T11.DateToInt(DateTime.Now).ToString() + " , " + CommonClass.T11.TimeToInts(DateTime.Now).ToString() + ", " + CommonClass.T11.QuotedStr(attlog.Status) + " , " + CommonClass.T11.QuotedStr(attlog.Verify) + " , " + CommonClass.T11.QuotedStr(attlog.WorkCode)  + "," + CommonClass.T11.QuotedStr(attlog.Temprature) + "," + punchDate.ToString() + "," + punchTime.ToString() + " ," + CommonClass.T11.QuotedStr(punchDateStr) + "," + CommonClass.T11.QuotedStr(punchTimeStr) + "," + CommonClass.T11.AsstringF(CommonClass.T11.AsIntegerF(attlog.PIN)) + "," + CommonClass.T11.AsstringF(CommonClass.T11.AscurrencyF(attlog.Temprature)) + "," + CommonClass.T11.AsstringF(CommonClass.T11.IntAsStrF(attlog.MaskFlag)) + ")";
                 int result = SqliteHelper2.Exec_S_Access(dbname,SQLstr);
                 // The return value reflects only the ZKAttlog insert, whatever happened to AttLog.
                 return result;
