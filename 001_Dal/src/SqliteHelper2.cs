@@ -2717,16 +2717,16 @@ namespace Dal
         {
             try
             {
-                OdbcDataAdapter dsRecordVtYear;
+                OdbcDataAdapter adapter;
 
-                dsRecordVtYear = new OdbcDataAdapter(SQL, conn);
+                adapter = new OdbcDataAdapter(SQL, conn);
                 DataSet oDset = new DataSet();
-                dsRecordVtYear.Fill(oDset, strTable);
+                adapter.Fill(oDset, strTable);
                 return oDset;
             }
-            catch (Exception errPenalty)
+            catch (Exception ex)
             {
-                CommonClass.T11.AddToLog("FillDatasetOneTable:" + errPenalty.Message + ":" + SQL, 0);
+                CommonClass.T11.AddToLog("FillDatasetOneTable:" + ex.Message + ":" + SQL, 0);
                 return null;
             }
 
@@ -2749,16 +2749,16 @@ namespace Dal
         {
             try
             {
-                SqlDataAdapter dsRecordVtYear;
+                SqlDataAdapter adapter;
 
-                dsRecordVtYear = new SqlDataAdapter(SQL, conn);
+                adapter = new SqlDataAdapter(SQL, conn);
                 DataSet oDset = new DataSet();
-                dsRecordVtYear.Fill(oDset, strTable);
+                adapter.Fill(oDset, strTable);
                 return oDset;
             }
-            catch (Exception errPenalty)
+            catch (Exception ex)
             {
-                CommonClass.T11.AddToLog("FillDatasetOneTable:" + errPenalty.Message + ":" + SQL, 0);
+                CommonClass.T11.AddToLog("FillDatasetOneTable:" + ex.Message + ":" + SQL, 0);
                 return null;
             }
 
@@ -2781,16 +2781,16 @@ namespace Dal
         {
             try
             {
-                OleDbDataAdapter dsRecordVtYear;
+                OleDbDataAdapter adapter;
 
-                dsRecordVtYear = new OleDbDataAdapter(SQL, conn);
+                adapter = new OleDbDataAdapter(SQL, conn);
                 DataSet oDset = new DataSet();
-                dsRecordVtYear.Fill(oDset, strTable);
+                adapter.Fill(oDset, strTable);
                 return oDset;
             }
-            catch (Exception errPenalty)
+            catch (Exception ex)
             {
-                CommonClass.T11.AddToLog("FillDatasetOneTable:" + errPenalty.Message, 0);
+                CommonClass.T11.AddToLog("FillDatasetOneTable:" + ex.Message, 0);
                 return null;
             }
 
@@ -2805,9 +2805,9 @@ namespace Dal
 
                 return rsRead;
             }
-            catch (Exception ErrPenalty)
+            catch (Exception ex)
             {
-                CommonClass.T11.AddToLog(ErrPenalty.Message, 0);
+                CommonClass.T11.AddToLog(ex.Message, 0);
                 return null; //false
             }
 
