@@ -660,41 +660,41 @@ namespace Dal
     {
         if (CommonClass.gConnRec.Iservermode)
         {
-            int ruconn2 = 0;
+            int result = 0;
             if (Excute_SQL(dbName, SQLstr))
-                ruconn2 = 1;
-            return ruconn2;
+                result = 1;
+            return result;
         }
         else
         {
             if (dbName == "Server")
             {
-                int ruconn = 0;
+                int result = 0;
                 if (Excute_SQL(dbName, SQLstr))
-                    ruconn = 1;
-                return ruconn;
+                    result = 1;
+                return result;
             }
             else
             {
                 string connstr = T11.GetConnectionString();
-                OleDbConnection oConnstring11 = new OleDbConnection(connstr);
-                oConnstring11.Open();
-                if (oConnstring11.State == ConnectionState.Closed) return 0;
+                OleDbConnection conn = new OleDbConnection(connstr);
+                conn.Open();
+                if (conn.State == ConnectionState.Closed) return 0;
                 if (SQLstr.Trim() == "") return 0;
-                int ruconn = 0;
-                string[] varry = SQLstr.Split(delimsemi);
+                int result = 0;
+                string[] statements = SQLstr.Split(delimsemi);
 
-                foreach (string vtoken in varry)
+                foreach (string vtoken in statements)
                 {
                     if (vtoken.Length > 0)
                     {
-                        if (T11.Excute_SQLOLE(oConnstring11, vtoken)) ruconn = 1;
+                        if (T11.Excute_SQLOLE(conn, vtoken)) result = 1;
                     }
                 }
-                if (oConnstring11.State != ConnectionState.Closed)
-                    oConnstring11.Close();
+                if (conn.State != ConnectionState.Closed)
+                    conn.Close();
 
-                return ruconn;
+                return result;
             }
         }
     }
@@ -1498,10 +1498,10 @@ namespace Dal
         public static OleDbConnection getServerDBConnection()
         {
             string ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;data source=" + ServerDBPath + serverDBname + ";Jet OLEDB:Database Password=" + CommonClass.AccessPassword + ";";
-            OleDbConnection sqlctiveConn = new OleDbConnection(ConnectionString);
-            try { sqlctiveConn.Open(); }
+            OleDbConnection conn = new OleDbConnection(ConnectionString);
+            try { conn.Open(); }
             catch (Exception ex) { CommonClass.T11.AddToLog(ex.Message.ToString(), 0); }
-            return sqlctiveConn;
+            return conn;
         }
         public static bool createserverDBOnlyADMSTables(string dbname)
         {
