@@ -202,9 +202,7 @@ namespace Dal
                 // Valid is written as a quoted string here, while the SQLite path binds it as an
                 // integer.
                 sql = sql.Replace("@Valid ", CommonClass.T11.QuotedStr(fp.Valid.ToString()));
-                int ret = 0;
-                ret = SqliteHelper2.Exec_S_Access(dbname, sql);
-                return ret;
+                return SqliteHelper2.Exec_S_Access(dbname, sql);
             }
             catch (Exception er)
             {

@@ -96,9 +96,7 @@ namespace Dal
 
                 sSQL = sSQL.Replace("@Reserved", face.Reserved.IntAsStrF());
 
-                int res = 0;
-                res = SqliteHelper2.Exec_S_Access(dbname, sSQL);
-                return res;
+                return SqliteHelper2.Exec_S_Access(dbname, sSQL);
             }
             catch (Exception ex)
             {

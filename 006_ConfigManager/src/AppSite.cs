@@ -174,8 +174,7 @@ namespace ConfigManager
             get
             {
                 // A missing entry reads as an empty string.
-                var language = GetNodeValueByName("Language").Trim().ToLower();
-                return language;
+                return GetNodeValueByName("Language").Trim().ToLower();
             }
             set //语言,<g>为全局语言
             {
