@@ -272,7 +272,7 @@ namespace SelsaVio
 #endregion
 
         /* Stared work. */
-        private void StartListenling( string serverIP, string Port)
+        private void StartListening( string serverIP, string Port)
         {
             listenClient = new ListenClientOld();
             listenClient.ServerIP = serverIP;
@@ -306,7 +306,7 @@ namespace SelsaVio
             listenClientThread.Start();
         }
 
-        private void StopListenling()
+        private void StopListening()
         {
             if (listenClient != null)
             {
@@ -322,7 +322,7 @@ namespace SelsaVio
             // The button text is the only record of whether the server runs.
             if (string.Compare(btnRunServer.Text, START_SERVER) == 0)
             {
-                StartListenling(cbbServerIP.Text, txtServerPort.Text);
+                StartListening(cbbServerIP.Text, txtServerPort.Text);
 
                 btnRunServer.Text = STOP_SERVER;
                 btnRunServer.ForeColor = Color.Red;
@@ -339,20 +339,20 @@ namespace SelsaVio
             }
             else if (string.Compare(btnRunServer.Text, STOP_SERVER) == 0)
             {
-                StopListenling();
+                StopListening();
 
                 btnRunServer.Text = START_SERVER;
                 btnRunServer.ForeColor = Color.Black;
                 timer1.Enabled = false;
                 // Stopping runs one last conversion so records received since the last timer run
                 // are included.
-                CovertTransactions();
+                ConvertTransactions();
             }
         }
 
         private void MainForm_FormClosing(object sender, FormClosingEventArgs e)
         {
-            StopListenling();
+            StopListening();
 
         }
 
@@ -498,11 +498,11 @@ namespace SelsaVio
             }
             else if (string.Compare(btnRunServer.Text, STOP_SERVER) == 0)
             {
-                StopListenling();
+                StopListening();
 
                 btnRunServer.Text = START_SERVER;
                 btnRunServer.ForeColor = Color.Black;
-                CovertTransactions();
+                ConvertTransactions();
             }
             try
             {
@@ -529,11 +529,11 @@ namespace SelsaVio
             }
             else if (string.Compare(btnRunServer.Text, STOP_SERVER) == 0)
             {
-                StopListenling();
+                StopListening();
 
                 btnRunServer.Text = START_SERVER;
                 btnRunServer.ForeColor = Color.Black;
-                CovertTransactions();
+                ConvertTransactions();
             }
             try
             {
@@ -544,7 +544,7 @@ namespace SelsaVio
 
             System.Environment.Exit(0);
         }
-        void CovertTransactions()
+        void ConvertTransactions()
         {
             // Only server mode converts; in client mode the timer is switched off so the ticks
             // stop.
@@ -589,7 +589,7 @@ namespace SelsaVio
             CommonClass.gConnRec.PullStarted = false;
 
         }
-        void RunCovertTransThread()
+        void RunConvertTransThread()
         {
             if (CommonClass.gConnRec.Iservermode == false)
             {
@@ -601,7 +601,7 @@ namespace SelsaVio
 
            // Conversion runs on its own thread so a timer tick does not block the form while files
            // are written.
-           t = new Thread(new ThreadStart(CovertTransactions));
+           t = new Thread(new ThreadStart(ConvertTransactions));
 
            t.Start();
 
@@ -619,7 +619,7 @@ namespace SelsaVio
             if (CommonClass.gConnRec.PullStarted == true) return;
             // timer1 fires every 60000 ms, which gives at most one conversion attempt per minute
             // while the server runs.
-            RunCovertTransThread();
+            RunConvertTransThread();
             
         }
 

@@ -145,11 +145,11 @@ namespace SelsaVio.NewControl
             Control.CheckForIllegalCrossThreadCalls = false;
         }
         /// <summary>
-        /// Incoming punches are dropped while the online view is paused, unless userrequed is true.
+        /// Incoming punches are dropped while the online view is paused, unless userRequested is true.
         /// </summary>
-        public void AddNewAttlogInListview(Model.AttLogModel attlog,bool userrequed = false)
+        public void AddNewAttlogInListview(Model.AttLogModel attlog,bool userRequested = false)
         {
-            if (Dal.CommonClass.gConnRec.IsPausedOnlineview && userrequed==false)
+            if (Dal.CommonClass.gConnRec.IsPausedOnlineview && userRequested==false)
                 return;
             // The index column counts from 1 and continues from the rows already listed.
             lvAttlogs.Items.Add((this.lvAttlogs.Items.Count + 1).ToString());

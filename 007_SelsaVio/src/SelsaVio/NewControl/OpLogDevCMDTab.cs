@@ -123,11 +123,11 @@ namespace SelsaVio.NewControl
         #endregion
 
         #region DispDevLogInfo And OplogMange Style
-        public void AddNewOpLogDevCmdToListview(DeviceCmdModel oplog, bool userrequed = false)
+        public void AddNewOpLogDevCmdToListview(DeviceCmdModel oplog, bool userRequested = false)
         {
             // While the online view is paused, rows pushed here are dropped. The load buttons pass
-            // userrequed=true so their results always appear.
-            if (CommonClass.gConnRec.IsPausedOnlineview && !userrequed)
+            // userRequested=true so their results always appear.
+            if (CommonClass.gConnRec.IsPausedOnlineview && !userRequested)
                 return;
             // The first column is a 1-based running row number, not the record ID.
             this.lvOplog.Items.Add((this.lvOplog.Items.Count + 1).ToString());
