@@ -29,16 +29,16 @@ namespace Dal
         public static char[] delimrbr = new char[] { '[' };
         public static char[] delimlBr = new char[] { ']' };
         public static char[] delimlneline = new char[] { '\n' };
-        public static List<DBData> CashedDBList = new List<DBData>();
+        public static List<DBData> CachedDBList = new List<DBData>();
         public static string ServerDBPath = Directory.GetCurrentDirectory() + "\\PushDB\\";
         public static string serverDBname = "Server.mdb";
         public static string connString = "Data Source=" + System.Environment.CurrentDirectory + "\\pushdb.db";
 
         public static List<DBData> fillServerDBlistData()
         {
-            if (CashedDBList.Count>0)
+            if (CachedDBList.Count>0)
             {
-                return CashedDBList;
+                return CachedDBList;
             }
             List<DBData> srvList = new List<DBData>();
             DataTable dt = OpenRecordSetOLE(getServerDBConnection(), "Select * from DBList where ISGroup=0");
@@ -102,7 +102,7 @@ namespace Dal
                         dbx.dbtype = DBConnType.Access;
                     srvList.Add(dbx);
 
-                    CashedDBList.Add(dbx);
+                    CachedDBList.Add(dbx);
                     System.Windows.Forms.Application.DoEvents();
                 }
             }
@@ -3596,7 +3596,7 @@ namespace Dal
             return connection;
 
         }
-        public static void TansferDataBase(string dbname)
+        public static void TransferDataBase(string dbname)
         {
             string databasepath =  connString; 
             SqliteHelper2.Exec_S_Access(dbname, "Delete from [DeviceCmds];Delete from [OpLog] ;" +

@@ -584,7 +584,7 @@ namespace SelsaVio
             try
             { 
 
-                if (!CommonClass.gConnRec.Iservermode ) SqliteHelper2.TansferDataBase("ObneDexClientDB");
+                if (!CommonClass.gConnRec.Iservermode ) SqliteHelper2.TransferDataBase("ObneDexClientDB");
 
 
             }
@@ -621,7 +621,7 @@ namespace SelsaVio
             {
                 // This passes an empty database name, while the closing handler passes
                 // "ObneDexClientDB".
-                if (!CommonClass.gConnRec.Iservermode) SqliteHelper2.TansferDataBase("");
+                if (!CommonClass.gConnRec.Iservermode) SqliteHelper2.TransferDataBase("");
             }
             catch
             {

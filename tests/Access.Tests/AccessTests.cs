@@ -74,7 +74,7 @@ namespace Access.Tests
         /// <summary>As Program goes on after a successful licence check, in a folder that holds no database yet.</summary>
         static void StartBehindTheCheck()
         {
-            SqliteHelper2.CashedDBList.Clear();
+            SqliteHelper2.CachedDBList.Clear();
             if (Directory.Exists("PushDB"))
                 Directory.Delete("PushDB", true);
             CommonClass.RefreshSystmIniData();

@@ -38,7 +38,7 @@ namespace SelsaVio.Tests
         /// </summary>
         internal static void StartBehindTheCheck()
         {
-            SqliteHelper2.CashedDBList.Clear();
+            SqliteHelper2.CachedDBList.Clear();
             foreach (string dir in new[] { "PushDB", "Capture" })
                 if (Directory.Exists(dir))
                     Directory.Delete(dir, true);
@@ -360,7 +360,7 @@ namespace SelsaVio.Tests
             }
             // Started again in that folder without ObneDexWeb.ini: client mode writes no company
             // database, so none is offered.
-            SqliteHelper2.CashedDBList.Clear();
+            SqliteHelper2.CachedDBList.Clear();
             using (SMSMngTab sms = new SMSMngTab())
                 Assert.Equal(new object[] { "", "Server" }, MainFormTests.Find<ComboBox>(sms, "cmb_DBID").Items.Cast<object>());
         }

@@ -74,7 +74,7 @@ namespace AccessControls
                         + "[IsStandAloneMode]=?,[ISActive]=?,[ConnectionType]=?,[ConnectionTypei]=? where [DBID]=?", values.ToArray());
                 }
                 // The database list is read once and kept; it is read again with this change.
-                SqliteHelper2.CashedDBList.Clear();
+                SqliteHelper2.CachedDBList.Clear();
                 DialogResult = DialogResult.OK;
                 Close();
             }

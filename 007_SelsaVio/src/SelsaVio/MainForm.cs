@@ -506,9 +506,9 @@ namespace SelsaVio
             }
             try
             {
-               // Only client mode calls TansferDataBase on close, and its errors are ignored so
+               // Only client mode calls TransferDataBase on close, and its errors are ignored so
                // closing goes on.
-               if (CommonClass.gConnRec.Iservermode == false) SqliteHelper2.TansferDataBase("ObneDexClientDB");
+               if (CommonClass.gConnRec.Iservermode == false) SqliteHelper2.TransferDataBase("ObneDexClientDB");
             }
             catch { }
 
@@ -538,7 +538,7 @@ namespace SelsaVio
             try
             {
                 // Closing with this button passes an empty name, unlike the FormClosing path.
-                if (CommonClass.gConnRec.Iservermode == false) SqliteHelper2.TansferDataBase("");
+                if (CommonClass.gConnRec.Iservermode == false) SqliteHelper2.TransferDataBase("");
             }
             catch { }
 
