@@ -2242,7 +2242,7 @@ namespace Dal
         }
         public static bool createserverDBTables(bool AlterOnly = false)
         {
-            OleDbConnection oConnstring11 = getServerDBConnection();
+            OleDbConnection conn = getServerDBConnection();
             string sqlstr = "";
 
             if (!CheckIfTableFieldsExist("", "DBList", @"*", ""))
@@ -2271,7 +2271,7 @@ namespace Dal
                                      + "       ConnectionType varchar(254),"
                                      + "        ConnectionTypei integer,"
                                     + "      primary key(DBID)) ;";
-                Excute_SQLOLE("", oConnstring11, sqlstr);
+                Excute_SQLOLE("", conn, sqlstr);
             }
             if (!CheckIfTableFieldsExist("", "Device", @"*", ""))
             {
@@ -2287,7 +2287,7 @@ namespace Dal
                                                                 + " [VendorName] varchar(50),   [Parent_ID] integer,   [Is_Group] bit default 0 , [Is_Active] bit default 0   "
                                                                 + " );";
 
-                Excute_SQLOLE("", oConnstring11, sqlstr);
+                Excute_SQLOLE("", conn, sqlstr);
             }
 
             if (!CheckIfTableFieldsExist("", "UnkownDevices", @"*", ""))
@@ -2304,29 +2304,29 @@ namespace Dal
                                                                 + " [VendorName] varchar(50),   [Parent_ID] integer,   [Is_Group] bit default 0 , [Is_Active] bit default 0   "
                                                                 + " );";
 
-                Excute_SQLOLE("", oConnstring11, sqlstr);
+                Excute_SQLOLE("", conn, sqlstr);
             }
             if (!CheckIfTableFieldsExist("", "DBList", @"PortNo", ""))
             {
-                Excute_SQLOLE("", oConnstring11, "Alter table DBList  add PortNo varchar(10);");
+                Excute_SQLOLE("", conn, "Alter table DBList  add PortNo varchar(10);");
 
             }
             if (!CheckIfTableFieldsExist("", "DBList", @"DriverName", ""))
             {
-                Excute_SQLOLE("", oConnstring11, "Alter table DBList  add DriverName varchar(254); ");
+                Excute_SQLOLE("", conn, "Alter table DBList  add DriverName varchar(254); ");
 
             }
             if (!CheckIfTableFieldsExist("", "DBList", @"ConnectionType", ""))
             {
-                Excute_SQLOLE("", oConnstring11, "Alter table DBList  add ConnectionType varchar(254); ");
-                Excute_SQLOLE("", oConnstring11, "update  DBList  set ConnectionType='Access' where ISAccess=-1; ");
-                Excute_SQLOLE("", oConnstring11, "update  DBList  set ConnectionType='SQLServer' where (ISAccess=0); ");
+                Excute_SQLOLE("", conn, "Alter table DBList  add ConnectionType varchar(254); ");
+                Excute_SQLOLE("", conn, "update  DBList  set ConnectionType='Access' where ISAccess=-1; ");
+                Excute_SQLOLE("", conn, "update  DBList  set ConnectionType='SQLServer' where (ISAccess=0); ");
             }
             if (!CheckIfTableFieldsExist("", "DBList", @"ConnectionTypei", ""))
             {
-                Excute_SQLOLE("", oConnstring11, "Alter table DBList  add ConnectionTypei integer; ");
-                Excute_SQLOLE("", oConnstring11, "update  DBList  set ConnectionTypei=0 where ISAccess=-1; ");
-                Excute_SQLOLE("", oConnstring11, "update  DBList  set ConnectionTypei=1 where ISAccess=0; ");
+                Excute_SQLOLE("", conn, "Alter table DBList  add ConnectionTypei integer; ");
+                Excute_SQLOLE("", conn, "update  DBList  set ConnectionTypei=0 where ISAccess=-1; ");
+                Excute_SQLOLE("", conn, "update  DBList  set ConnectionTypei=1 where ISAccess=0; ");
             }
             return true;
         }
