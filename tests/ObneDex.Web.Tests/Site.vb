@@ -9,7 +9,7 @@ Imports System.Text.RegularExpressions
 Imports System.Threading
 
 ''' <summary>
-''' The web application as its users start it (002_ObneDex/start.sh, on free ports with an empty database
+''' The web application as its users start it (ObneDex/start.sh, on free ports with an empty database
 ''' folder), set up once through the setup wizard as a user does it. The ini file the site writes to is put
 ''' back as it was when the site stops.
 ''' </summary>
@@ -39,9 +39,9 @@ Public Class Site
     Private ReadOnly Server As Process
 
     Public Sub New()
-        IniPath = Path.Combine(Root, "002_ObneDex", "src", "DBScript", "ObneDex.ini")
+        IniPath = Path.Combine(Root, "ObneDex", "src", "DBScript", "ObneDex.ini")
         IniBytes = File.ReadAllBytes(IniPath)
-        Dim start As New ProcessStartInfo("bash", """" & Path.Combine(Root, "002_ObneDex", "start.sh") & """") With {.UseShellExecute = False}
+        Dim start As New ProcessStartInfo("bash", """" & Path.Combine(Root, "ObneDex", "start.sh") & """") With {.UseShellExecute = False}
         start.EnvironmentVariables("PORT") = Port.ToString()
         start.EnvironmentVariables("SQL_PORT") = SqlPort.ToString()
         start.EnvironmentVariables("DATA") = Data
@@ -125,7 +125,7 @@ Public Class Site
 
     Private Shared Function FindRoot() As String
         Dim d As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not File.Exists(Path.Combine(d, "002_ObneDex", "start.sh"))
+        While Not File.Exists(Path.Combine(d, "ObneDex", "start.sh"))
             d = Path.GetDirectoryName(d.TrimEnd(Path.DirectorySeparatorChar))
         End While
         Return d

@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Starts the ObneDex web application on http://127.0.0.1:$PORT/ (builds nothing: run ./build.sh first):
-# the SQL Server stand-in, fastcgi-mono-server4 on the site root 002_ObneDex/src, and nginx in front.
+# the SQL Server stand-in, fastcgi-mono-server4 on the site root ObneDex/src, and nginx in front.
 # Runs until stopped (Ctrl-C or a signal), then stops all three.
 #   PORT      web port (8080)
 #   SQL_PORT  the SQL Server stand-in's port (1433, the one DBScript/ObneDex.ini names)
