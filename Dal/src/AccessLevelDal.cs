@@ -26,8 +26,7 @@ namespace Dal
                 fileds.Add("DoorID");
 
 
-                // A fresh ID is taken on every call, so Update re-inserts the level under a new ID
-                // rather than the one it deleted.
+                // A fresh ID is taken on every call.
                 model.ID = CommonClass.T11.AsIntegerF(SqliteHelper2.GetNextID(dbname, "AccessLevel", "ID", ""));
                 values.Add(CommonClass.T11.IntAsStrF(model.ID));
                 values.Add(CommonClass.T11.QuotedStr(model.Name));
@@ -57,10 +56,12 @@ namespace Dal
         }
         public int Update(string dbname,Model.AccessLevelModel model)
         {
-            // Delete then re-add is not one transaction; if Add fails the old row is already gone,
-            // and its result here is ignored.
-            SqliteHelper2.Exec_S_Access(dbname, "delete from AccessLevel  where [ID]=" + model.ID.ToString());
-            return Add(dbname, model);
+            // The row is changed in place, so it keeps its ID.
+            string sql = "update AccessLevel set [Name]=" + CommonClass.T11.QuotedStr(model.Name)
+                + ",[TimeZoneID]=" + CommonClass.T11.IntAsStrF(model.TimeZoneID)
+                + ",[DoorID]=" + CommonClass.T11.IntAsStrF(model.DoorID)
+                + " where [ID]=" + model.ID.ToString();
+            return SqliteHelper2.Exec_S_Access(dbname, sql);
         }
         public Model.AccessLevelModel GetByName(string dbname,string name)
         {
