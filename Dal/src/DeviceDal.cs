@@ -309,6 +309,7 @@ namespace Dal
                 FieldNameList.Add("MaxMultiBioDataCount");
                 FieldNameList.Add("MaxMultiBioPhotoCount");
                 FieldNameList.Add("TransTables");
+                FieldNameList.Add("TerminalID");
 
                 // A zero ID takes the next free Id from the table, and a zero TerminalID then
                 // follows it. For example, with ID 0 and next Id 7, both become 7. A
@@ -366,6 +367,7 @@ namespace Dal
                 FieldConList.Add(CommonClass.T11.QuotedStr(device.MaxMultiBioDataCount));
                 FieldConList.Add(CommonClass.T11.QuotedStr(device.MaxMultiBioPhotoCount));
                 FieldConList.Add(CommonClass.T11.QuotedStr(device.TransTables));
+                FieldConList.Add(CommonClass.T11.IntAsStrF(device.TerminalID));
 
 
 
