@@ -67,8 +67,25 @@ namespace Dal
         /// </summary>
         public int Update(string dbname, HolidayModel model)
         {
+            DataTable old = GetByName(dbname, model.Name);
             Delete(dbname, model.Name);
-            return Add(dbname, model);
+            int ret = Add(dbname, model);
+            if (ret == 0)
+            {
+                foreach (DataRow row in old.Rows)
+                {
+                    List<string> Fields = new List<string> { "ID", "Name", "StartDay", "EndDay", "Type", "Loop" };
+                    List<string> Values = new List<string>();
+                    Values.Add(CommonClass.T11.IntAsStrF(Convert.ToInt32(row["ID"])));
+                    Values.Add(CommonClass.T11.QuotedStr(Convert.ToString(row["Name"])));
+                    Values.Add(CommonClass.T11.QuotedStr(Convert.ToString(row["StartDay"])));
+                    Values.Add(CommonClass.T11.QuotedStr(Convert.ToString(row["EndDay"])));
+                    Values.Add(CommonClass.T11.IntAsStrF(Convert.ToInt32(row["Type"])));
+                    Values.Add(CommonClass.T11.IntAsStrF(Convert.ToInt32(row["Loop"])));
+                    SqliteHelper2.Exec_S_Access(dbname, "insert into HolidayPush " + CommonClass.FillSQLStatement(Fields, Values, false));
+                }
+            }
+            return ret;
         }
 
         public DataTable GetAll(string dbname)
