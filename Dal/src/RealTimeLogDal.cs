@@ -207,7 +207,7 @@ namespace Dal
             {
                 // PIN is compared as an integer on the database side, so a stored "007" and a
                 // typed "7" match.
-                strSql.Append(" and " + SqliteHelper2.GetIntSQLFun(dbname, "PIN") + "=" + CommonClass.T11.AsIntegerF(userid.Trim()).ToString());
+                strSql.Append(" and " + SqliteHelper2.GetIntSQLFun(dbname, "AttLog.[PIN]") + "=" + CommonClass.T11.AsIntegerF(userid.Trim()).ToString());
             }
             else
             {
@@ -221,8 +221,8 @@ namespace Dal
             }
             if (orderbyDevice)
                 strSql.Append(" order by  DeviceID asc,AttTime asc");
-            if (orderbyuserid)
-                strSql.Append(" order by " + SqliteHelper2.GetIntSQLFun(dbname, "PIN") + " asc,AttTime asc");
+            else if (orderbyuserid)
+                strSql.Append(" order by " + SqliteHelper2.GetIntSQLFun(dbname, "AttLog.[PIN]") + " asc,AttTime asc");
             // With neither ordering flag set, the newest punches come first. Either flag switches
             // to ascending time within device or within user.
             if (!orderbyDevice && !orderbyuserid)
