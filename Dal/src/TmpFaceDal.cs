@@ -64,7 +64,7 @@ namespace Dal
         public int GetCount(string dbname, string pin,string ver)
         {
             string sWhere = string.Format(@"
- pin='{0}' and ver='{1}'
+ pin={0} and Version={1}
 ", pin.ToLower().QuotedStr(), ver.ToLower().QuotedStr());
             return SqliteHelper2.DLookup(dbname, "Face", "count(*)", sWhere).AsIntegerF();
         }
