@@ -125,9 +125,10 @@ namespace Dal
                     user.UserName = CommonClass.T11.AsstringF(row["UserName"]);
                     user.Passwd = CommonClass.T11.AsstringF(row["Passwd"]);
                     user.IDCard =  CommonClass.T11.AsstringF(row["IDCard"]);
-                    // EndTime is never read back here, so a user loaded and then saved through
-                    // Update gets the EndTime already on the model.
+                    // EndTime is read back here, so a user loaded and then saved through Update
+                    // keeps its stored EndTime.
                     user.IDCard = CommonClass.T11.AsstringF(row["IDCard"]);
+                    user.EndTime = CommonClass.T11.AsstringF(row["EndTime"]);
                     user.Grp = CommonClass.T11.AsstringF(row["Grp"]);
                     user.TZ = CommonClass.T11.AsstringF(row["TZ"]);
 
@@ -165,6 +166,7 @@ namespace Dal
                     user.Passwd = CommonClass.T11.AsstringF(row["Passwd"]);
                     user.IDCard =  CommonClass.T11.AsstringF(row["IDCard"]);
                     user.IDCard = CommonClass.T11.AsstringF(row["IDCard"]);
+                    user.EndTime = CommonClass.T11.AsstringF(row["EndTime"]);
                     user.Grp = CommonClass.T11.AsstringF(row["Grp"]);
                     user.TZ = CommonClass.T11.AsstringF(row["TZ"]);
 
@@ -387,7 +389,7 @@ namespace Dal
 
         /// <summary>
         /// This returns each user with template counts per kind, plus the access level name. The
-        /// Access form uses IIf and the SQLite form uses CASE, and the two must be kept in step.
+        /// Access and SQLite forms are separate texts, and the two must be kept in step.
         /// pins takes priority over deviceid, and an empty value for both returns all users.
         /// </summary>
         public System.Data.DataTable GetAll(string dbname, string pins = "", string deviceid = "")
@@ -396,9 +398,8 @@ namespace Dal
             StringBuilder strSql = new StringBuilder();
             if( dbdata1.ISAccess)
             {
-                // Joining every biometric table at once multiplies rows. For example, a user with
-                // 2 FPVer9 rows and 3 Face rows yields 6 joined rows, so each sum counts 6 rather
-                // than 2 and 3. FP9Count appears twice in the select list.
+                // Each count comes from its own subquery, so the rows of one biometric table do
+                // not multiply another's. FP9Count appears twice in the select list.
                 strSql.Append(@"
 SELECT u2.FP9Count,
 u2.FP10Count,
@@ -410,31 +411,20 @@ u2.PalmCount,
 u2.BIODATACount2,a.name as AccessLevel,u.*
 from 
 ((
-sELECT UserInfo.pin,
-(sum(IIf(TmpFP.MajorVer='9',1 , 0 ))   +
-sum(IIf(  FPVer9.id >= 0 , 1 , 0 )) )as FP9Count,
-(sum(IIf(TmpFP.MajorVer='10' , 1 , 0 ))+
-sum(IIf(  FPVer10.id >= 0 , 1 , 0 )) )as FP10Count,
-sum(IIf( TmpFP.MajorVer='12' , 1 , 0 )) as FP12Count ,
-  (sum(IIf(  TmpFace.id >= 0 , 1 , 0 )) +
-    sum(IIf(  Face.id >= 0, 1 , 0 ))) as FaceCount,
-  sum(IIf(  TmpBioData.[type]='9' , 1 , 0 )) as BioPhotoCount ,
-  sum(IIf(  TmpBioData.[type]='8' , 1 , 0 )) as PalmCount ,  
-  sum(IIf(  BIODATA.id >= 0 , 1 , 0 )) as BIODATACount2
+sELECT p.pin,
+((select count(*) from TmpFP where TmpFP.PIN = p.PIN and TmpFP.MajorVer='9') +
+(select count(*) from FPVer9 where FPVer9.PIN = p.PIN and FPVer9.id >= 0)) as FP9Count,
+((select count(*) from TmpFP where TmpFP.PIN = p.PIN and TmpFP.MajorVer='10') +
+(select count(*) from FPVer10 where FPVer10.PIN = p.PIN and FPVer10.id >= 0)) as FP10Count,
+(select count(*) from TmpFP where TmpFP.PIN = p.PIN and TmpFP.MajorVer='12') as FP12Count ,
+  ((select count(*) from TmpFace where TmpFace.PIN = p.PIN and TmpFace.id >= 0) +
+    (select count(*) from Face where Face.PIN = p.PIN and Face.id >= 0)) as FaceCount,
+  (select count(*) from TmpBioData where TmpBioData.PIN = p.PIN and TmpBioData.[type]='9') as BioPhotoCount ,
+  (select count(*) from TmpBioData where TmpBioData.PIN = p.PIN and TmpBioData.[type]='8') as PalmCount ,
+  (select count(*) from [BIODATA] where BIODATA.PIN = p.PIN and BIODATA.id >= 0) as BIODATACount2
   
-  FROM 
-(((((((UserInfo   left join Face 
-  ON (UserInfo.PIN = Face.PIN )  )
-  left join   FPVer10  ON (UserInfo.PIN = FPVer10.PIN ) 
-)  
- left join   FPVer9  ON (UserInfo.PIN = FPVer9.PIN ) 
-)left join   [BIODATA] ON (UserInfo.PIN = BIODATA.PIN ) 
-)left join TmpFP   ON (UserInfo.PIN = TmpFP.PIN ) 
-)left join TmpFace   ON (UserInfo.PIN = TmpFace.PIN ) 
-)left join TmpBioPhoto   ON (UserInfo.PIN = TmpBioPhoto.PIN ) 
-)left join TmpBioData   ON (UserInfo.PIN = TmpBioData.PIN ) 
-
-group by UserInfo.pin) as u2 left join UserInfo as u 
+  FROM (select distinct PIN from UserInfo) as p
+) as u2 left join UserInfo as u 
 on (u.PIN = u2.PIN ) )
 LEFT JOIN 
   AccessLevel  as a on (u.accesslevelid=a.id ) 
@@ -454,31 +444,20 @@ u2.PalmCount,
 u2.BIODATACount2,a.name as AccessLevel,u.*
 from 
 ((
-sELECT UserInfo.pin,
-(sum(CASE WHEN TmpFP.MajorVer='9' then 1 else  0  END)   +
-sum(CASE WHEN FPVer9.id >= 0  then  1  else  0   END) )as FP9Count,
-(sum(CASE WHEN TmpFP.MajorVer='10'  then  1  else  0   END)+
-sum(CASE WHEN FPVer10.id >= 0  then  1  else  0   END) )as FP10Count,
-sum(CASE WHEN  TmpFP.MajorVer='12'  then  1  else  0   END) as FP12Count ,
-  (sum(CASE WHEN TmpFace.id >= 0  then  1 else  0   END) +
-    sum(CASE WHEN  Face.id >= 0 then  1  else  0   END)) as FaceCount,
-  sum(CASE WHEN  TmpBioData.[type]='9'  then  1  else  0   END) as BioPhotoCount ,
-  sum(CASE WHEN  TmpBioData.[type]='8'  then  1 else  0   END) as PalmCount ,  
-  sum(CASE WHEN  BIODATA.id >= 0  then  1  else  0   END) as BIODATACount2
+sELECT p.pin,
+((select count(*) from TmpFP where TmpFP.PIN = p.PIN and TmpFP.MajorVer='9') +
+(select count(*) from FPVer9 where FPVer9.PIN = p.PIN and FPVer9.id >= 0)) as FP9Count,
+((select count(*) from TmpFP where TmpFP.PIN = p.PIN and TmpFP.MajorVer='10') +
+(select count(*) from FPVer10 where FPVer10.PIN = p.PIN and FPVer10.id >= 0)) as FP10Count,
+(select count(*) from TmpFP where TmpFP.PIN = p.PIN and TmpFP.MajorVer='12') as FP12Count ,
+  ((select count(*) from TmpFace where TmpFace.PIN = p.PIN and TmpFace.id >= 0) +
+    (select count(*) from Face where Face.PIN = p.PIN and Face.id >= 0)) as FaceCount,
+  (select count(*) from TmpBioData where TmpBioData.PIN = p.PIN and TmpBioData.[type]='9') as BioPhotoCount ,
+  (select count(*) from TmpBioData where TmpBioData.PIN = p.PIN and TmpBioData.[type]='8') as PalmCount ,
+  (select count(*) from [BIODATA] where BIODATA.PIN = p.PIN and BIODATA.id >= 0) as BIODATACount2
   
-  FROM 
-(((((((UserInfo   left join Face 
-  ON (UserInfo.PIN = Face.PIN )  )
-  left join   FPVer10  ON (UserInfo.PIN = FPVer10.PIN ) 
-)  
- left join   FPVer9  ON (UserInfo.PIN = FPVer9.PIN ) 
-)left join   [BIODATA] ON (UserInfo.PIN = BIODATA.PIN ) 
-)left join TmpFP   ON (UserInfo.PIN = TmpFP.PIN ) 
-)left join TmpFace   ON (UserInfo.PIN = TmpFace.PIN ) 
-)left join TmpBioPhoto   ON (UserInfo.PIN = TmpBioPhoto.PIN ) 
-)left join TmpBioData   ON (UserInfo.PIN = TmpBioData.PIN ) 
-
-group by UserInfo.pin) as u2 left join UserInfo as u 
+  FROM (select distinct PIN from UserInfo) as p
+) as u2 left join UserInfo as u 
 on (u.PIN = u2.PIN ) )
 LEFT JOIN 
   AccessLevel  as a on (u.accesslevelid=a.id ) 
