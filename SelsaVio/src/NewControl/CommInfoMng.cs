@@ -52,9 +52,9 @@ namespace SelsaVio.NewControl
                 string[] vArray = info.Split(new Char[] { '\r', '\n' });
                 string strData = "";
                 int iCount = vArray.Count();
-                // The last segment is never copied. "a\r\nb" splits into ["a","","b"], and only
-                // "a" is kept.
-                for (int i = 0; i < iCount - 1; i++)
+                // Every segment is examined, including the last. "a\r\nb" splits into ["a","","b"],
+                // and "a" and "b" are kept.
+                for (int i = 0; i < iCount; i++)
                 {
                     // These are case-sensitive substring tests, so any line containing them is
                     // dropped, for example "Accept-Encoding".
