@@ -85,20 +85,22 @@ namespace SelsaVio
 
                     if (imgIndex > -1)
                     {
+                        pTabImg.Dispose();
                         pTabImg = ImageList.Images[imgIndex];
                     }
 
                     if (!String.IsNullOrEmpty(imgKey))
                     {
+                        pTabImg.Dispose();
                         pTabImg = ImageList.Images[imgKey];
                     }
 
                     // The icon is centred horizontally, 10 pixels below the top padding.
                     e.Graphics.DrawImage(pTabImg, tabRect.X + (tabRect.Width - pTabImg.Width) / 2, tabRect.Top + Padding.Y + 10);
+                    pTabImg.Dispose();
                 }
 
 
-                Application.DoEvents();
             }
         }
 
