@@ -90,7 +90,7 @@ namespace SelsaVio
             string GroupName = Prompt.ShowDialog("Enter Main Group Name", "Group1");
             if (GroupName != "")
             {
-                string newid = CommonClass.T11.AsstringF(SqliteHelper.GetNextID("", "Table_02", "Group_id", ""));
+                string newid = CommonClass.T11.AsstringF(SqliteHelper.GetNextID("", "DBList", "DBID", ""));
                 string parentid = "0";
                 TreeNode CurrentNode = tr_UserGroups.SelectedNode;
                 // Tree node text is read as "id:name"; the part before the first ':' becomes the
@@ -483,7 +483,7 @@ namespace SelsaVio
             }
             private void rdbIsStanaloneServer_CheckedChanged(object sender, EventArgs e)
             {
-                IniFileHelper.WriteValue("Server", "IsStanaloneServer", CommonClass.T11.IIf(true, "1", "0"),
+                IniFileHelper.WriteValue("Server", "IsStanaloneServer", CommonClass.T11.IIf(((RadioButton)sender).Checked, "0", "1"),
                 Path.GetDirectoryName(Assembly.GetEntryAssembly().Location) + "\\" + "PushGrndingDBserverList.ini");
                 CommonClass.serverRec.IsStanaloneServer = IniFileHelper.ReadValue("Server", "IsStanaloneServer",
                     Path.GetDirectoryName(Assembly.GetEntryAssembly().Location) + "\\" + "PushGrndingDBserverList.ini", "0") == "0";
@@ -492,7 +492,7 @@ namespace SelsaVio
 
             private void rbdIsMultidbserver_CheckedChanged(object sender, EventArgs e)
             {
-                IniFileHelper.WriteValue("Server", "IsStanaloneServer", CommonClass.T11.IIf(true, "1", "0"),
+                IniFileHelper.WriteValue("Server", "IsStanaloneServer", CommonClass.T11.IIf(((RadioButton)sender).Checked, "1", "0"),
                 Path.GetDirectoryName(Assembly.GetEntryAssembly().Location) + "\\" + "PushGrndingDBserverList.ini");
                 CommonClass.serverRec.IsStanaloneServer = IniFileHelper.ReadValue("Server", "IsStanaloneServer",
                     Path.GetDirectoryName(Assembly.GetEntryAssembly().Location) + "\\" + "PushGrndingDBserverList.ini", "0") == "0";
