@@ -318,10 +318,15 @@ namespace Access
                 ModTime.holiday3e3 = dt_time.Rows[9][6].ToString();
                 ModTime.Name = cb_Name.Text.Trim();
                 int i = 0;
-                // The schedule name decides the action: an existing name is updated using the ID
-                // held in ModTime.ID, and a new name is inserted.
+                // The schedule name decides the action: an existing name is updated under that
+                // name's ID from the name list, and a new name is inserted.
                 if (_bll.GetByName(CommonClass.GetlistDatabaseName(cmb_DBID),cb_Name.Text.Trim())>0)
+                {
+                    DataRow[] found = ((DataTable)cb_Name.DataSource).Select("Name = '" + ModTime.Name.Replace("'", "''") + "'");
+                    if (found.Length > 0)
+                        ModTime.ID = Convert.ToInt32(found[0]["ID"]);
                     i = _bll.Update(CommonClass.GetlistDatabaseName(cmb_DBID),ModTime);
+                }
                 else
                     i = _bll.Add(CommonClass.GetlistDatabaseName(cmb_DBID),ModTime);
 
@@ -345,9 +350,9 @@ namespace Access
             string cellValue = dgvTimeZone.Rows[e.RowIndex].Cells[e.ColumnIndex].Value.ToString();
             string partnerValue = "";
 
-            // Accepts one or two hour digits, a colon, and up to two minute digits. Example:
+            // Accepts one or two hour digits, a colon, and one or two minute digits. Example:
             // "8:05" and "23:59" match, while "8" and "123:00" do not.
-            Regex reg = new Regex(@"^[0-9]{1,2}:([0-9]{1,2})?$");
+            Regex reg = new Regex(@"^[0-9]{1,2}:[0-9]{1,2}$");
             if (!reg.IsMatch(cellValue))
             {
                 MessageBox.Show(ShowMsgInfos.GetInfo("Inputtimeformaterror", "Input time format error, please re-enter"));
@@ -485,6 +490,7 @@ namespace Access
         {
             dt_time.Rows.Clear();
             cb_Name.Text = "";
+            invalidCells = new List<string>();
             for (int i = 0; i < 10; i++)
             {
                 DataRow dr = dt_time.NewRow();
