@@ -32,7 +32,7 @@ namespace SelsaVio.Commu
         /// split it into an extra field.
         /// </summary>
         public const string Command_UserInfo = "DATA UPDATE USERINFO PIN={0}\tName={1}\tPri={2}\tPasswd={3}\tCard={4}\tGrp={5}\tTZ={6}";//修改用户信息
-        public const string Command_AddorModifyUserExtended = "DATA  UPDATE USEREXTINFO PIN={0}\tRecheckMin={1}\tLockoutOverride={2}User1to1FpThreshold={3}";//修改用户扩展信息
+        public const string Command_AddorModifyUserExtended = "DATA  UPDATE USEREXTINFO PIN={0}\tRecheckMin={1}\tLockoutOverride={2}\tUser1to1FpThreshold={3}";//修改用户扩展信息
         public const string Command_FingerTmp = "DATA UPDATE FINGERTMP PIN={0}\tFID={1}\tSize={2}\tValid={3}\tTMP={4}";//修改指纹模板
         public const string Command_FaceTmp = "DATA UPDATE FACE PIN={0}\tFID={1}\tSIZE={2}\tVALID={3}\tReserved={4}\tTMP={5}";//修改人脸模板
         public const string Command_BioDataTmp = "DATA UPDATE biodata Pin={0}\tNo={1}\tType={2}\tIndex={3}\tValid={4}\tDuress={5}\tMajorVer={6}\tMinorVer={7}\tFormat={8}\tTmp={9}";//上传生物模板。
@@ -71,7 +71,7 @@ namespace SelsaVio.Commu
         /// way before the text is queued.
         /// </summary>
         public const string Command_UpdateJOBCODEGROUP = "DATA UPDATE JOBCODEGROUP ID=%d\tName=%s\tEnable=%d";//更新职位代码组
-        public const string Command_UpdateJOBCODE = "DATA UPDATE JOBCODE Number=%d\tName=%s\tJobCodeGroupId%d";//更新职位代码
+        public const string Command_UpdateJOBCODE = "DATA UPDATE JOBCODE Number=%d\tName=%s\tJobCodeGroupId=%d";//更新职位代码
         public const string Command_DeleteJOBCODEGROUP = "DATA DELETE JOBCODEGROUP ID=%d";//删除指定代码组
         public const string Command_DeleteJOBCODE = "DATA DELETE JOBCODE Number=%d\tJobCodeGroupId =%d";//删除指定职位代码组
         public const string Command_UpdateTIPCODE = "DATA UPDATE TIPCODE ID=%d\tName=%s\tEnable=%d";//更新提示码
