@@ -43,7 +43,9 @@ namespace SelsaVio.NewControl
             // throws from this method.
             ScanPhotoFile();
 
+            Image old = this.picAttpho.Image;
             this.picAttpho.Image = Image.FromFile(Path);
+            if (old != null) old.Dispose();
             this.picAttpho.SizeMode = PictureBoxSizeMode.StretchImage;
 
             this.picAttpho.Update();
@@ -67,7 +69,9 @@ namespace SelsaVio.NewControl
                 this.labPhotoName.Text = photoFiles[0].Name;
                 // Cleared before loading so that a failed load leaves the box empty rather than
                 // showing the previous photo.
+                Image old = this.picAttpho.Image;
                 this.picAttpho.Image = null;
+                if (old != null) old.Dispose();
                 try
                 {
                     // Image.FromFile hands the path to native code, so it is built with the
@@ -115,7 +119,9 @@ namespace SelsaVio.NewControl
             // selected, the current image stays.
             if (1 == this.lvAttPhoto.SelectedItems.Count)
             {
+                Image old = this.picAttpho.Image;
                 this.picAttpho.Image = null;
+                if (old != null) old.Dispose();
                 try
                 {
                     this.labPhotoName.Text = this.lvAttPhoto.SelectedItems[0].SubItems[1].Text;
@@ -158,7 +164,9 @@ namespace SelsaVio.NewControl
             ScanPhotoFile();
             // Drops the first photo the scan just loaded, so the box stays empty until a row is
             // selected.
+            Image old = this.picAttpho.Image;
             this.picAttpho.Image = null;
+            if (old != null) old.Dispose();
             this.picAttpho.Update();
 
         }
