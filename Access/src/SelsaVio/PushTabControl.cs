@@ -53,16 +53,18 @@ namespace SelsaVio
                     Image image = new Bitmap(1, 1);
                     if (imageIndex > -1)
                     {
+                        image.Dispose();
                         image = ImageList.Images[imageIndex];
                     }
                     // ImageKey, when set, wins over ImageIndex.
                     if (!string.IsNullOrEmpty(imageKey))
                     {
+                        image.Dispose();
                         image = ImageList.Images[imageKey];
                     }
                     e.Graphics.DrawImage(image, tabrect.X + (tabrect.Width - image.Width) / 2, tabrect.Top + Padding.Y + 10);
+                    image.Dispose();
                 }
-                System.Windows.Forms.Application.DoEvents();
             }
         }
         protected override void Dispose(bool disposing)
