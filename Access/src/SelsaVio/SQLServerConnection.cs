@@ -155,7 +155,7 @@ namespace SelsaVio
             string n = Prompt.ShowDialog("Enter Main Group Name", "Group1");
             if (n != "")
             {
-                string N0 = CommonClass.T11.AsstringF(Dal.SqliteHelper2.GetNextID ("", "Table_02", "Group_id", ""));
+                string N0 = CommonClass.T11.AsstringF(Dal.SqliteHelper2.GetNextID ("", "DBList", "DBID", ""));
                string P0 = "0";
 
                TreeNode tn = tr_UserGroups.SelectedNode;
@@ -584,14 +584,14 @@ namespace SelsaVio
 
         private void rdbIsStanaloneServer_CheckedChanged(object sender, EventArgs e)
         {
-            Dal.IniFileHelper.WriteValue("Server", "IsStanaloneServer", Dal.CommonClass.T11.IIf(true, "1", "0"), System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location) + "\\PushGrndingDBserverList.ini");
+            Dal.IniFileHelper.WriteValue("Server", "IsStanaloneServer", Dal.CommonClass.T11.IIf(((RadioButton)sender).Checked, "0", "1"), System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location) + "\\PushGrndingDBserverList.ini");
             Dal.CommonClass.serverRec.IsStanaloneServer = Dal.IniFileHelper.ReadValue("Server", "IsStanaloneServer", System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location) + "\\PushGrndingDBserverList.ini", "0") == "0";
 
         }
 
         private void rbdIsMultidbserver_CheckedChanged(object sender, EventArgs e)
         {
-            Dal.IniFileHelper.WriteValue("Server", "IsStanaloneServer", Dal.CommonClass.T11.IIf(true, "1", "0"), System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location) + "\\PushGrndingDBserverList.ini");
+            Dal.IniFileHelper.WriteValue("Server", "IsStanaloneServer", Dal.CommonClass.T11.IIf(((RadioButton)sender).Checked, "1", "0"), System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location) + "\\PushGrndingDBserverList.ini");
             Dal.CommonClass.serverRec.IsStanaloneServer = Dal.IniFileHelper.ReadValue("Server", "IsStanaloneServer", System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetEntryAssembly().Location) + "\\PushGrndingDBserverList.ini", "0") == "0";
 
         }
