@@ -84,7 +84,8 @@ Public Class ACTrans_List
         For Each dr As DataRow In dsTransList.Tables(0).Rows
             dr("TransTime_") = MinIndexStrToTimestr(dr("TransTime").ToString)
         Next
-        gvTransList.DataSource = dsTransList
+        dt.DefaultView.Sort = Convert.ToString(Me.ViewState("SortExpression"))
+        gvTransList.DataSource = dt.DefaultView
         gvTransList.DataBind()
 
         conn.Close()
