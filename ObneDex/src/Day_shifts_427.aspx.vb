@@ -133,9 +133,9 @@ Public Class Day_shifts_427
         ' Removes transaction rows with neither a sign-in nor a sign-out before the report reads
         ' them.
         Exec_S("delete from Emp_Trans where (Time_in=0)and(Time_out=0);")
-        Exec_S("Update Emp_Days set Total_Duty=0 where Total_Duty = Null;")
-        Exec_S("Update Emp_Days set Total_Late=0 where Total_Late = Null;")
-        Exec_S("Update Emp_Days set Total_Over=0 where Total_Over = Null;")
+        Exec_S("Update Emp_Days set Total_Duty=0 where Total_Duty Is Null;")
+        Exec_S("Update Emp_Days set Total_Late=0 where Total_Late Is Null;")
+        Exec_S("Update Emp_Days set Total_Over=0 where Total_Over Is Null;")
 
         BuildCriteria(CRI, VarLisT)
         FillTimeandDateParameters(SQL)
