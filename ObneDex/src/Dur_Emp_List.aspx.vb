@@ -65,7 +65,8 @@ Public Class Dur_Emp_List
             r("End_Date_") = DateToString(AsIntegerF(r("End_Date")))
         Next
 
-        Me.gvTransList.DataSource = dsTransList
+        dsTransList.Tables(0).DefaultView.Sort = Convert.ToString(ViewState("SortExpression"))
+        Me.gvTransList.DataSource = dsTransList.Tables(0).DefaultView
         Me.gvTransList.DataBind()
         conn.Close()
     End Sub
@@ -197,6 +198,10 @@ Public Class Dur_Emp_List
     Protected Sub CalendarExtender1_Disposed(ByVal sender As Object, ByVal e As System.EventArgs)
     End Sub
     Protected Sub btnaddall_Click(sender As Object, e As EventArgs) Handles btnaddall.Click
+        If UserSec.CanUserDoOperation(formname, "Add") = False Then
+            RaiseError(BiMsg(MSG0001A, MSG0001E))
+            Exit Sub
+        End If
         Dim CurDur_id As Integer
         CurDur_id = CType(Session("CurDurId"), Integer)
         Dim Start_date, End_date, Actdate As Integer
@@ -222,6 +227,10 @@ Public Class Dur_Emp_List
 
 
     Protected Sub btnAddAllEmployess_Click(sender As Object, e As EventArgs) Handles btnAddAllEmployess.Click
+        If UserSec.CanUserDoOperation(formname, "Add") = False Then
+            RaiseError(BiMsg(MSG0001A, MSG0001E))
+            Exit Sub
+        End If
         Dim StrSQL As String
         Dim CurDur_id As Integer
         CurDur_id = CType(Session("CurDurId"), Integer)
@@ -236,15 +245,19 @@ Public Class Dur_Emp_List
             Actdate = DateToInt(Now())
         End If
         StrSQL = "Insert Into Times_C (Dur_id, Emp_id,Start_Date,End_date)" + _
-                 "   select " + IntToStr(CurDur_id) + ", Emp_ID," + AsstringF(Start_date) + "," + AsstringF(End_date) + _
+                 "   select " + IntToStr(CurDur_id) + ", Emp_ID," + AsstringF(Actdate) + "," + AsstringF(End_date) + _
                 " from  employees " & _
-                "   where (employees.Firm_Id=1)"
+                "   where (employees.Firm_Id=" + IntToStr(strFirm_id) + ")"
 
         Excute_SQL(Nothing, StrSQL)
         BindGridView()
     End Sub
 
     Protected Sub btnClear_Click(sender As Object, e As EventArgs) Handles btnClear.Click
+        If UserSec.CanUserDoOperation(formname, "Delete") = False Then
+            RaiseError(BiMsg(MSG0001A, MSG0001E))
+            Exit Sub
+        End If
         Dim CurDur_id As Integer
         CurDur_id = CType(Session("CurDurId"), Integer)
         ' This removes every assignment of the current period, whichever firm is selected in the
@@ -254,6 +267,10 @@ Public Class Dur_Emp_List
     End Sub
 
     Protected Sub btn_Add_Click(sender As Object, e As EventArgs) Handles btn_Add.Click
+        If UserSec.CanUserDoOperation(formname, "Add") = False Then
+            RaiseError(BiMsg(MSG0001A, MSG0001E))
+            Exit Sub
+        End If
         Dim StrSQL As String
         ' With no employee selected, the click does nothing.
         If Me.gvEmployees.SelectedRow Is Nothing Then
@@ -274,7 +291,7 @@ Public Class Dur_Emp_List
             Else
                 Actdate = DateToInt(Now())
             End If
-            StrSQL = "Insert Into Times_C (Dur_id, Emp_id,Start_Date,End_date) values  ( " + IntToStr(CurDur_id) + ", " + currAsStrF(strEmp_id) + "," + AsstringF(Start_date) + "," + AsstringF(End_date) + " )"
+            StrSQL = "Insert Into Times_C (Dur_id, Emp_id,Start_Date,End_date) values  ( " + IntToStr(CurDur_id) + ", " + currAsStrF(strEmp_id) + "," + AsstringF(Actdate) + "," + AsstringF(End_date) + " )"
             Excute_SQL(Nothing, StrSQL)
             BindGridView()
         End If

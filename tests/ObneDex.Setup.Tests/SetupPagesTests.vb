@@ -144,17 +144,17 @@ Public Class SetupPagesTests
 
     <Fact>
     Public Sub AnEmployeeIsAssignedToAScheduleForItsPeriodAndTheAssignmentEditedAndRemoved()
-        Site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Shift_Type, Start_Date, End_Date) VALUES (@p0, @p1, @p2, 1, 20260101, 20261231)", 61, "ليلي", "Night")
+        Site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Shift_Type, Start_Date, End_Date) VALUES (@p0, @p1, @p2, 1, 20260101, 20991231)", 61, "ليلي", "Night")
         Site.Exec("INSERT INTO Employees (Emp_id, Firm_id, Dur_id, Name_a, Name_e) VALUES (@p0, 1, 0, @p1, @p2)", 601, "سالم", "Salem")
         Dim page As Page = Open("SetupForms/DurationGroups")
         page = B.Submit(B.PostBack(page, "gvDurGroups", "Select$" & RowIndex(page, "gvDurGroups", "61")), "btnDurDetails0")
         Assert.EndsWith("/Main/SetupForms/Dur_Emp_List.aspx", page.Url.AbsolutePath)
         page = B.PostBack(page, "TreeView1", Node(page, "Head office"))
         page = B.Submit(B.PostBack(page, "gvEmployees", "Select$" & RowIndex(page, "gvEmployees", "601")), "btn_Add")
-        Assert.Equal({"Edit|Delete|601|سالم|Salem|61|01/01/2026|31/12/2026"}, Rows(page, "gvTransList").Skip(1).Select(Function(r) r.Replace("تعديل / ", "").Replace("حذف / ", "")))
+        Assert.Equal({"Edit|Delete|601|سالم|Salem|61|" & Date.Today.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture) & "|31/12/2099"}, Rows(page, "gvTransList").Skip(1).Select(Function(r) r.Replace("تعديل / ", "").Replace("حذف / ", "")))
         page = B.PostBack(page, "gvTransList", "Edit$0")
-        page = B.PostBack(page, "gvTransList", "Update$0", "gvTransList$ctl02$TxtEnd_Date_", "30/06/2026")
-        Assert.EndsWith("|601|سالم|Salem|61|01/01/2026|30/06/2026", Rows(page, "gvTransList")(1))
+        page = B.PostBack(page, "gvTransList", "Update$0", "gvTransList$ctl02$TxtEnd_Date_", "30/06/2099")
+        Assert.EndsWith("|601|سالم|Salem|61|" & Date.Today.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture) & "|30/06/2099", Rows(page, "gvTransList")(1))
         page = B.PostBack(page, "gvTransList", "Delete$0")
         Assert.Empty(Rows(page, "gvTransList"))
     End Sub
