@@ -83,7 +83,7 @@ Public Class DurationGroups
             SqlStr = "INSERT INTO[Times_a] ([Dur_id], [Name_a], [Name_e], [Total_duty], [Shift_Type],Start_Date,End_Date) " & _
                            "VALUES ('" & txtDur_id.Text.Replace("'", "''") & "','" & txtNameA.Text.Replace("'", "''") & "','" & txtNameE.Text.Replace("'", "''") & "',0," & _
                            AsstringF(dlShifttype.SelectedValue) & "," & IIf(IsEmpty(txtstDate.Text), "0", IntToStr(DateToInt(StrToDate(txtstDate.Text)))) & "," & _
-                           IIf(IsEmpty(txtstDate.Text), "0", IntToStr(DateToInt(StrToDate(txtenddate.Text)))) & ")"
+                           IIf(IsEmpty(txtenddate.Text), "0", IntToStr(DateToInt(StrToDate(txtenddate.Text)))) & ")"
 
 
             If DBconnection Is Nothing Then T11_AdoDB.InitConnection_2(DBconnection, GetConnectionStr())
@@ -91,7 +91,7 @@ Public Class DurationGroups
 
             If Not IsEmpty(txtstDate.Text) And Not IsEmpty(txtNameE.Text) Then
                 T11_AdoDB.Excute_SQL(DBconnection, "Update times_c set Start_Date=" + IIf(IsEmpty(txtstDate.Text), "0", IntToStr(DateToInt(StrToDate(txtstDate.Text)))) + " ,End_Date=" + _
-                IIf(IsEmpty(txtstDate.Text), "0", IntToStr(DateToInt(StrToDate(txtenddate.Text)))) + " where start_date =0 and end_date=0 and Dur_ID=" + CStr(AsIntegerF(txtDur_id.Text)))
+                IIf(IsEmpty(txtenddate.Text), "0", IntToStr(DateToInt(StrToDate(txtenddate.Text)))) + " where start_date =0 and end_date=0 and Dur_ID=" + CStr(AsIntegerF(txtDur_id.Text)))
             End If
 
             getdata()
@@ -119,7 +119,7 @@ Public Class DurationGroups
             End If
             SqlStr = "UPDATE Times_a SET Dur_id = '" & txtDur_id.Text.Replace("'", "''") & "', Shift_Type=" & AsstringF(dlShifttype.SelectedValue) & _
             ",Start_Date=" & IIf(IsEmpty(txtstDate.Text), "0", IntToStr(DateToInt(StrToDate(txtstDate.Text)))) & _
-            " ,End_Date=" & IIf(IsEmpty(txtstDate.Text), "0", IntToStr(DateToInt(StrToDate(txtenddate.Text)))) & _
+            " ,End_Date=" & IIf(IsEmpty(txtenddate.Text), "0", IntToStr(DateToInt(StrToDate(txtenddate.Text)))) & _
             ",Name_a = '" & txtNameA.Text.Replace("'", "''") & "', Name_e = '" & txtNameE.Text.Replace("'", "''") & "'" & _
             "Where [Dur_id] = '" & txtDur_id.Text.Replace("'", "''") & "'"
             If DBconnection Is Nothing Then T11_AdoDB.InitConnection_2(DBconnection, GetConnectionStr())
@@ -182,6 +182,10 @@ Public Class DurationGroups
     End Sub
 
     Protected Sub btnDurDetails_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnDurDetails.Click
+        If gvDurGroups.SelectedRow Is Nothing Then
+            LblError.Text = BiMsg("يجب اختيار الدوام اولا ", "You must select duration")
+            Return
+        End If
         Session("DurID") = gvDurGroups.SelectedRow.Cells(1).Text
         Session("DayID") = 1
         Response.Redirect("~/Main/SetupForms/Schedules.aspx")

@@ -126,6 +126,9 @@ Public Class SetupPagesTests
                                     "txtDur_id", "", "txtNameA", "مسائي", "txtNameE", "Evening", "dlShifttype", "1", "txtstDate", "01/01/2026", "txtenddate", "31/12/2026")
         Dim row As String = Rows(page, "gvDurGroups").Single(Function(r) r.Contains("|Evening|"))
         Assert.EndsWith("|Evening|Fixed shift|00:00|01-01-2026|31-12-2026", row)
+        ' A schedule with no end date keeps it empty.
+        Dim openEnded As Page = B.Submit(page, "btnNew", "txtDur_id", "", "txtNameA", "مفتوح", "txtNameE", "Open", "dlShifttype", "1", "txtstDate", "01/01/2026", "txtenddate", "")
+        Assert.EndsWith("|Open|Fixed shift|00:00|01-01-2026|", Rows(openEnded, "gvDurGroups").Single(Function(r) r.Contains("|Open|")))
         Dim id As String = row.Split("|"c)(1)
         page = B.Submit(B.PostBack(page, "gvDurGroups", "Select$" & RowIndex(page, "gvDurGroups", id)), "btnDurDetails")
         Assert.EndsWith("/Main/SetupForms/Schedules.aspx", page.Url.AbsolutePath)
