@@ -69,7 +69,7 @@ Public Class Emp_No_Dur
         txtEmpNameE.Text = ds.Tables(0).Rows(0)(4).ToString
         txtBadgeID.Text = ds.Tables(0).Rows(0)(5).ToString
         cbAllowOvertime.Checked = CBool(ds.Tables(0).Rows(0)(6))
-        cbAllowOvertime.Checked = CBool(ds.Tables(0).Rows(0)(7))
+        cbAllowOvertime.Checked = CBool(ds.Tables(0).Rows(0)(6))
         cbAllowOvertimeHolidays.Checked = CBool(ds.Tables(0).Rows(0)(8))
         cbAllowBalancing.Checked = CBool(ds.Tables(0).Rows(0)(9))
         cbAutoCheckOut.Checked = CBool(ds.Tables(0).Rows(0)(11))
@@ -114,11 +114,14 @@ Public Class Emp_No_Dur
                 cmd.Parameters.AddWithValue("@UseHoliday", Me.cbAllowOvertimeHolidays.Checked.ToString)
                 cmd.Parameters.AddWithValue("@FixLate", Me.cbAllowBalancing.Checked.ToString)
                 cmd.Parameters.AddWithValue("@AutoCheckOut", Me.cbAutoCheckOut.Checked.ToString)
-                If DBconnection.State <> ConnectionState.Open Then
-                    DBconnection.Open()
-                End If
-                cmd.ExecuteNonQuery()
-                DBconnection.Close()
+                Try
+                    If DBconnection.State <> ConnectionState.Open Then
+                        DBconnection.Open()
+                    End If
+                    cmd.ExecuteNonQuery()
+                Finally
+                    DBconnection.Close()
+                End Try
             End Using
 
             ' Rebinding after the save drops the employee from the grid once they have a nonzero

@@ -165,12 +165,14 @@ Public Class SetupPagesTests
     <Fact>
     Public Sub AnEmployeeWithNoScheduleIsGivenOneAndLeavesTheList()
         Site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Shift_Type) VALUES (@p0, @p1, @p2, 1)", 62, "مرن", "Flexible")
-        Site.Exec("INSERT INTO Employees (Emp_id, Firm_id, Dur_id, Name_a, Name_e, Badge) VALUES (@p0, 1, 0, @p1, @p2, @p3)", 602, "خالد", "Khaled", "602")
+        Site.Exec("INSERT INTO Employees (Emp_id, Firm_id, Dur_id, Name_a, Name_e, Badge, UseOverTime, UseHourOverTime) VALUES (@p0, 1, 0, @p1, @p2, @p3, 1, 0)", 602, "خالد", "Khaled", "602")
         Dim page As Page = Open("SetupForms/Emp_No_Dur")
         page = B.PostBack(page, "gvEmployees", "Select$" & RowIndex(page, "gvEmployees", "602.0000"))
         Assert.Equal({"602.0000", "602", "Khaled"}, {page.Value("txtEmpID"), page.Value("txtBadgeID"), page.Value("txtEmpNameE")})
         page = B.Submit(page, "btnSave", "dlSchedule", "62")
         Assert.Equal(-1, RowIndex(page, "gvEmployees", "602.0000"))
+        ' The overtime box shows UseOverTime, so saving keeps it.
+        Assert.Equal("True", Site.Rows("SELECT UseOverTime FROM Employees WHERE Emp_id = 602"))
         Assert.Equal("مرن", B.PostBack(Open("SetupForms/Employees"), "gvEmployees", "Select$" & RowIndex(Open("SetupForms/Employees"), "gvEmployees", "602.0000")).Selected("dlSchedule"))
     End Sub
 
