@@ -1,6 +1,7 @@
 Imports System.Web.UI.WebControls
 Imports System.Web.Security
 Imports System.Resources
+Imports System.Configuration
 
 Public Class FormLogin
     Inherits BasForm
@@ -25,7 +26,9 @@ Public Class FormLogin
         Dim GR, UserID As Integer
 
 
-        If txtUserName.Text = "setup" And txtUserPassword.Text = "admin" Then
+        Dim SetupUser As String = ConfigurationManager.AppSettings("SetupUserName")
+        Dim SetupPass As String = ConfigurationManager.AppSettings("SetupPassword")
+        If Not String.IsNullOrEmpty(SetupUser) AndAlso Not String.IsNullOrEmpty(SetupPass) AndAlso txtUserName.Text = SetupUser AndAlso txtUserPassword.Text = SetupPass Then
             FormsAuthentication.RedirectFromLoginPage("setup", False)
             Session("UserName") = txtUserName.Text
             Session("Pass") = txtUserPassword.Text
