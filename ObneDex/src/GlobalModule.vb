@@ -118,7 +118,7 @@ Module GlobalModule
     Public Function GetCRC32(ByVal sFileName As String) As String
 
         Try
-            Dim fs As New System.IO.FileStream(sFileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read, 8192)
+            Using fs As New System.IO.FileStream(sFileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read, 8192)
             Dim CRC32Result As Integer = &HFFFFFFFF
             Dim Buffer(4096) As Byte
             Dim ReadSize As Integer = 4096
@@ -162,6 +162,7 @@ Module GlobalModule
                 Count = fs.Read(Buffer, 0, ReadSize)
             Loop
             Return Hex(Not (CRC32Result))
+            End Using
         Catch ex As Exception
             Return ""
         End Try
