@@ -195,6 +195,10 @@ Public Class Group_User_Details
     End Sub
 
     Protected Sub gvPerson_RowUpdating(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewUpdateEventArgs)
+        If Not UserSec.CanUserDoOperation(Formname, "Edit") Then
+            RaiseError(T11.BiMsg(MSG0001A, MSG0001E))
+            Exit Sub
+        End If
 
         Dim User_id As Integer = T11.AsIntegerF(Session("CurUser_id"))
 
