@@ -43,9 +43,9 @@ Public Class GroupsList
     End Sub
 
     Protected Sub gvGroups_SelectedIndexChanged(sender As Object, e As EventArgs) Handles gvGroups.SelectedIndexChanged
-        txtGroupID.Text = gvGroups.SelectedRow.Cells(1).Text
-        txtNameA.Text = gvGroups.SelectedRow.Cells(2).Text
-        txtNameE.Text = gvGroups.SelectedRow.Cells(3).Text
+        txtGroupID.Text = HttpUtility.HtmlDecode(gvGroups.SelectedRow.Cells(1).Text.Replace("&nbsp;", ""))
+        txtNameA.Text = HttpUtility.HtmlDecode(gvGroups.SelectedRow.Cells(2).Text.Replace("&nbsp;", ""))
+        txtNameE.Text = HttpUtility.HtmlDecode(gvGroups.SelectedRow.Cells(3).Text.Replace("&nbsp;", ""))
         lGroupName.Text = gvGroups.SelectedRow.Cells(2).Text
         Dim tmpstr As String
         tmpstr = GetConnectionStr()
@@ -160,6 +160,7 @@ Public Class GroupsList
             If Trace.IsEnabled Then
             End If
             getdata()
+            gvGroups_SelectedIndexChanged(sender, EventArgs.Empty)
         Catch ex As Exception
             AddToLog(formname & ":" & ex.Message, 0)
             Show_msg(ex.Message, "")
@@ -181,6 +182,7 @@ Public Class GroupsList
             If Trace.IsEnabled Then
             End If
             getdata()
+            gvGroups_SelectedIndexChanged(sender, EventArgs.Empty)
         Catch ex As Exception
             AddToLog(formname & ":" & ex.Message, 0)
             Show_msg(ex.Message, "")
