@@ -9,6 +9,11 @@ Public Class HolidaysList : Inherits BasForm
         Return Replace(value, "'", "''")
     End Function
 
+    Private Function CellText(ByVal cell As TableCell) As String
+        If cell.Text = "&nbsp;" Then Return ""
+        Return Server.HtmlDecode(cell.Text)
+    End Function
+
     Public Sub getdata()
         InitConnection_2(DBconnection, GetConnectionStr)
 
@@ -98,10 +103,10 @@ Public Class HolidaysList : Inherits BasForm
     End Sub
 
     Protected Sub gvHolidays_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles gvHolidays.SelectedIndexChanged
-        txtVacID.Text = gvHolidays.SelectedRow.Cells(1).Text
-        txtMonth.Text = gvHolidays.SelectedRow.Cells(2).Text
-        txtDay.Text = gvHolidays.SelectedRow.Cells(3).Text
-        txtDesc.Text = gvHolidays.SelectedRow.Cells(4).Text
+        txtVacID.Text = CellText(gvHolidays.SelectedRow.Cells(1))
+        txtMonth.Text = CellText(gvHolidays.SelectedRow.Cells(2))
+        txtDay.Text = CellText(gvHolidays.SelectedRow.Cells(3))
+        txtDesc.Text = CellText(gvHolidays.SelectedRow.Cells(4))
     End Sub
 
     Protected Sub gvHolidays_PageIndexChanging(ByVal sender As Object, ByVal e As GridViewPageEventArgs) Handles gvHolidays.PageIndexChanging
