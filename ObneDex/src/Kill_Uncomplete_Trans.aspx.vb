@@ -36,8 +36,8 @@ Public Class Kill_Uncomplete_Trans
             T11_AdoDB.Excute_SQL(Nothing, "Delete From Emp_trans Where Check_in <> Check_out")
             Return True
         Catch ex As Exception
-            ' Any failure, counting or deleting, shows the same "no records" text.
-            Label7.Text = T11.BiMsg("لا يوجد بيانات للحذف", "No records for uncomplete transactions")
+            ' Any failure, counting or deleting, shows an error text.
+            Label7.Text = T11.BiMsg("حدث خطأ أثناء حذف البيانات", "An error occurred while deleting uncomplete transactions")
             Return False
         End Try
 
