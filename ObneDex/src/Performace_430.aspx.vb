@@ -93,7 +93,7 @@ Public Class Performace_430
         End If
 
 
-        If Search_CRI1.Ch_EmpId And IsEmpty(Search_CRI1.EmpId_From) Then
+        If Search_CRI1.Ch_EmpId And (IsEmpty(Search_CRI1.EmpId_From) Or IsEmpty(Search_CRI1.EmpId_To)) Then
             lblStatus.Text = BiMsg("مجال أرقام الموظفين غير صحيحة.", "Incorrect employee numbers range.")
             CheckFilter = False
         End If
@@ -208,6 +208,7 @@ Public Class Performace_430
 
         Catch ex As Exception
             AddToLog(formname & ":" + ex.Message, 0)
+            lblStatus.Text = BiMsg("تعذر عرض التقرير", "Unable to show the report") : lblStatus.Visible = True
         End Try
 
         HttpContext.Current.Session("Salary_summary_db0") = Nothing
