@@ -114,11 +114,10 @@ Public Class OptionsSetup
         security.SetupData.FirmInfo_Fax = txtFax.Text
         security.SetupData.FooterText = txtFooter.Text
 
-        ' CInt throws on empty or non-numeric text, so a blank badge field ends the handler before
-        ' SaveSetupData runs.
-        security.SetupData.BadgeDigits = CInt(txtBadgeDigits.Text)
-        security.SetupData.MaxBadgeDigits = CInt(txtMaxBadgeDigits.Text)
-        security.SetupData.BadgeOffset = CInt(txtBadgeOffset.Text)
+        ' Badge fields are converted with StrToInt, like the other numeric fields.
+        security.SetupData.BadgeDigits = StrToInt(txtBadgeDigits.Text)
+        security.SetupData.MaxBadgeDigits = StrToInt(txtMaxBadgeDigits.Text)
+        security.SetupData.BadgeOffset = StrToInt(txtBadgeOffset.Text)
         security.SetupData.AlphaNumericBabge = cbAlphaNumericBabge.Checked
         security.SetupData.BadgeSeqStart = txtBabgeseqStart.Text
         security.SetupData.BadgeSeq = rblBadgeNumber.SelectedIndex
