@@ -5,6 +5,7 @@ Public Class Time_summary_Detailed_428
     Inherits BasForm
     Dim formname As String = "Rep_Time_Summary_Details"
     Dim DBconnection As SqlConnection
+    Dim baseSQL As String
     Sub BuildCriteria(ByRef Cri As String, ByRef VarLisT As TVarRec)
         Dim Desc, D1, D2 As String
         Dim Value As String
@@ -22,35 +23,35 @@ Public Class Time_summary_Detailed_428
         VarLisT.VarLisT.Add(Desc)
 
         If Search_CRI1.Ch_Firm_ID Then
-            Value = "[Employees].[Firm_id] =" + Search_CRI1.Firm_ID
+            Value = "[Employees].[Firm_id] =" + Str(Val(Search_CRI1.Firm_ID))
             Add(Value, Cri)
         End If
 
         If Search_CRI1.Ch_Group_ID Then
-            Value = "[Employees].[Group_id] =" + Search_CRI1.Group_ID
+            Value = "[Employees].[Group_id] =" + Str(Val(Search_CRI1.Group_ID))
             Add(Value, Cri)
         End If
 
         If Search_CRI1.Ch_dur_ID Then
-            Value = "[Employees].[Dur_id] =" + Search_CRI1.Duration_Id
+            Value = "[Employees].[Dur_id] =" + Str(Val(Search_CRI1.Duration_Id))
             Add(Value, Cri)
         End If
         If Search_CRI1.Ch_nationalID Then
-            Value = "[Employees].[National_id] =" + Search_CRI1.national_ID
+            Value = "[Employees].[National_id] =" + Str(Val(Search_CRI1.national_ID))
             Add(Value, Cri)
         End If
         If Search_CRI1.Ch_EmpId Then
-            Value = "Emp_Days.Emp_id Between " + Search_CRI1.EmpId_From + " And " + Search_CRI1.EmpId_To
+            Value = "Emp_Days.Emp_id Between " + Str(Val(Search_CRI1.EmpId_From)) + " And " + Str(Val(Search_CRI1.EmpId_To))
             Add(Value, Cri)
         End If
 
         If Search_CRI1.Ch_Religion Then
-            Value = "Employees.Religion= " + Search_CRI1.Religion_ID
+            Value = "Employees.Religion= " + Str(Val(Search_CRI1.Religion_ID))
             Add(Value, Cri)
         End If
 
         If Search_CRI1.Ch_Job Then
-            Value = "Employees.Job_id = " + Search_CRI1.Job_ID
+            Value = "Employees.Job_id = " + Str(Val(Search_CRI1.Job_ID))
             Add(Value, Cri)
         End If
 
@@ -75,6 +76,10 @@ Public Class Time_summary_Detailed_428
             CheckFilter = False
         End If
 
+        If Search_CRI1.Ch_Firm_ID And IsEmpty(Search_CRI1.Firm_ID) Then
+            lblStatus.Text = BiMsg("القسم غير صحيح.", "Incorrect department.")
+            CheckFilter = False
+        End If
         If Search_CRI1.Ch_Group_ID And IsEmpty(Search_CRI1.Group_ID) Then
             lblStatus.Text = BiMsg("مجموعة الموظفين غير صحيحة.", "Incorrect employee group.")
 
@@ -84,7 +89,7 @@ Public Class Time_summary_Detailed_428
             lblStatus.Text = BiMsg("مجموعة أوقات العمل غير صحيحة.", "Incorrect schedule.")
             CheckFilter = False
         End If
-        If Search_CRI1.Ch_EmpId And IsEmpty(Search_CRI1.EmpId_From) Then
+        If Search_CRI1.Ch_EmpId And (IsEmpty(Search_CRI1.EmpId_From) Or IsEmpty(Search_CRI1.EmpId_To)) Then
             lblStatus.Text = BiMsg("مجال أرقام الموظفين غير صحيحة.", "Incorrect employee numbers range.")
             CheckFilter = False
         End If
@@ -258,7 +263,7 @@ Public Class Time_summary_Detailed_428
         Dim SQL, ReportQuery, Cri, ReportFile As String
 
         SortFields = " Emp_Days.Dur_id,Emp_Days.Emp_id,nDate"
-        SQL = txtSQL.Text
+        SQL = baseSQL
         FillTimeandDateParameters(SQL)
 
         Cri = ""
@@ -268,9 +273,9 @@ Public Class Time_summary_Detailed_428
         VarLisT.VarLisT = New List(Of String)()
 
         Exec_S("delete from Emp_Trans where (Time_in=0)and(Time_out=0);")
-        Exec_S("Update Emp_Days set Total_Duty=0 where Total_Duty = Null;")
-        Exec_S("Update Emp_Days set Total_Late=0 where Total_Late = Null;")
-        Exec_S("Update Emp_Days set Total_Over=0 where Total_Over = Null;")
+        Exec_S("Update Emp_Days set Total_Duty=0 where Total_Duty Is Null;")
+        Exec_S("Update Emp_Days set Total_Late=0 where Total_Late Is Null;")
+        Exec_S("Update Emp_Days set Total_Over=0 where Total_Over Is Null;")
         BuildCriteria(Cri, VarLisT)
         If EmployeeLogin Then SetEmpCRI(Cri, "Emp_Days")
 
@@ -318,6 +323,11 @@ Public Class Time_summary_Detailed_428
         End If
     End Sub
 
+
+    Private Sub txtSQL_Init(sender As Object, e As EventArgs) Handles txtSQL.Init
+        ' The base query comes from the page markup; posted values are not used.
+        baseSQL = txtSQL.Text
+    End Sub
 
     Protected Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles txtSQL.TextChanged
 
