@@ -62,7 +62,14 @@ Public Class RepEmpInOutFirm
         End If
 
         If Search_CRI1.Ch_EmpId And Not T11.IsEmpty(Search_CRI1.EmpId_From) Then
-            Add("Employees.Emp_id Between " & Search_CRI1.EmpId_From & " And " & Search_CRI1.EmpId_To, Cri)
+            Dim EmpFrom, EmpTo As Long
+            If Long.TryParse(Search_CRI1.EmpId_From, EmpFrom) Then
+                If Long.TryParse(Search_CRI1.EmpId_To, EmpTo) Then
+                    Add("Employees.Emp_id Between " & EmpFrom & " And " & EmpTo, Cri)
+                Else
+                    Add("Employees.Emp_id >= " & EmpFrom, Cri)
+                End If
+            End If
         End If
 
     End Sub
@@ -88,8 +95,8 @@ Public Class RepEmpInOutFirm
             If LoadRep_2(Rep, Rep1, VarLisT, , IsArabic) Then
                 Me.Rep.ReportFile = Rep1
                 Me.Rep.Report = Rep
-                If rblInOut.SelectedIndex = 0 Then Me.Rep.Report.SetParameterValue("RepTitle", BiMsg("Emps. Inside firm", "الموظفين داخل المنشأة"))
-                If rblInOut.SelectedIndex = 1 Then Me.Rep.Report.SetParameterValue("RepTitle", BiMsg("Emps. outside firm", "الموظفين خارج المنشأة"))
+                If rblInOut.SelectedIndex = 0 Then Me.Rep.Report.SetParameterValue("RepTitle", BiMsg("الموظفين داخل المنشأة", "Emps. Inside firm"))
+                If rblInOut.SelectedIndex = 1 Then Me.Rep.Report.SetParameterValue("RepTitle", BiMsg("الموظفين خارج المنشأة", "Emps. outside firm"))
                 Me.Rep.Report.SetParameterValue("Date1", Date_From_TO1.DateFrom)
 
                 Me.Rep.Report.SetParameterValue("FromTime", txtFromTime.Text)
