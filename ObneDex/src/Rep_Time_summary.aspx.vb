@@ -75,9 +75,9 @@ Public Class Rep_Time_summary
         VrL.NameLisT = New System.Collections.Generic.List(Of String)
         VrL.VarLisT = New System.Collections.Generic.List(Of String)
 
-        Exec_S("Update Emp_Days set Total_Duty=0 where Total_Duty = Null;")
-        Exec_S("Update Emp_Days set Total_Late=0 where Total_Late = Null;")
-        Exec_S("Update Emp_Days set Total_Over=0 where Total_Over = Null;")
+        Exec_S("Update Emp_Days set Total_Duty=0 where Total_Duty Is Null;")
+        Exec_S("Update Emp_Days set Total_Late=0 where Total_Late Is Null;")
+        Exec_S("Update Emp_Days set Total_Over=0 where Total_Over Is Null;")
 
 
         BuildCriteria(Criteria, VrL)
