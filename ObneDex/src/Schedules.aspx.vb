@@ -113,10 +113,11 @@ Public Class Schedules
             '------------------Update Times_a Total-Duty ---------------------------------------------
             Excute_SQL(DBconnection, "Update Times_a Set Total_duty = " & currAsStrF(SumDuty) & " Where Dur_id=" & DurID.ToString)
 
-            DBconnection.Close()
         Catch ex As Exception
             AddToLog(formname & ":" & ex.Message, 0)
             Show_msg(ex.Message, "")
+        Finally
+            If DBconnection IsNot Nothing Then DBconnection.Close()
         End Try
     End Sub
     Sub ReadrowData(ByVal ds As DataSet)
