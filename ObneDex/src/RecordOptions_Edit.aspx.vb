@@ -162,7 +162,11 @@ Public Class OptionsSetup
 
         ' Uses the same arguments as ReadOptions in Page_Load, so the values loaded and the values
         ' saved belong to the same settings.
-        security.SaveSetupData(0, 0)
+        Try
+            security.SaveSetupData(0, 0)
+        Catch ex As Exception
+            RaiseError(ex.Message)
+        End Try
 
     End Sub
 End Class

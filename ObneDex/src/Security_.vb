@@ -121,7 +121,6 @@ Public Class Security_
         AddToScreenList("Full_Auto_Pull", "Autopoll in progress", "جاري السحب التلقائي للحركات")
         AddToScreenList("Emp_Training", "Emp. Training", "تدريب الموظفين")
         AddToScreenList("Emp_BuzTrip", "Emp. Business Trips", "رحلات عمل الموظفين")
-        AddToScreenList("Setup_list_Form", "Setup programs lists", "اعداد قوائم البرنامج ")
     End Sub
    
     Public Sub GetUserMainPerm(ByVal pUser_Id As Integer, ByRef pFeatures As String)
@@ -132,14 +131,14 @@ Public Class Security_
 
         Dim rsTemp As DataTable
         Dim tempRow As DataRow
-        rsTemp = OpenRecordSet("Select * From secUsersList Where User_Id = " & IntToStr(pUserID))
-        If Not rsTemp Is Nothing And rsTemp.Rows.Count <= 0 Then
+        rsTemp = OpenRecordSet("Select * From secUsers Where User_Id = " & IntToStr(pUserID))
+        If rsTemp Is Nothing OrElse rsTemp.Rows.Count <= 0 Then
             Exit Function
         End If
         tempRow = rsTemp.Rows(0)
         R.User_id = tempRow("User_id")
         R.User_name = tempRow("User_name")
-        GetUserPremRecValues(Asstring(tempRow("wFeatures")), R)
+        GetUserPremRecValues(DecryptStr(Asstring(tempRow("wFeatures"))), R)
         Return R
     End Function
     Public Sub GetUserInfo(ByVal pUserID As Integer, ByRef R As TzSecUserInfo)
@@ -152,7 +151,7 @@ Public Class Security_
         For I = 0 To ScreenSec.Length - 1
             CopySecUsersFormPreviliges(ScreenSec(I), R.ScreenSec(I))
         Next
-        If Not rsTemp Is Nothing And rsTemp.Rows.Count > 0 Then
+        If Not rsTemp Is Nothing AndAlso rsTemp.Rows.Count > 0 Then
             tempRow = rsTemp.Rows(0)
             R.User_id = AsIntegerF(tempRow("User_id"))
             R.User_name = AsstringF(tempRow("User_name"))
@@ -161,12 +160,12 @@ Public Class Security_
             R.Expired = AsBooleanF(tempRow("Expired"))
             R.Expire_date = AsIntegerF(tempRow("Expire_date"))
             R.Expires = AsBooleanF(tempRow("Expires"))
-            GetUserPremRecValues(Asstring(tempRow("WFeatures")), R)
+            GetUserPremRecValues(R.Features, R)
             rsTemp.Dispose()
 
             ' Get the users form previliges
             rsTemp = OpenRecordSet("Select * From [secUsersList] Where [User_id] = " & IntToStr(R.User_id))
-            If Not rsTemp Is Nothing And rsTemp.Rows.Count > 0 Then
+            If Not rsTemp Is Nothing AndAlso rsTemp.Rows.Count > 0 Then
                 For Each tempRow In rsTemp.Rows
                     I = GetFormIndex(R, AsstringF(tempRow("Sec_name")))
                     If Not I = -1 Then
@@ -281,8 +280,9 @@ Public Class Security_
         Dim anException As Exception
         Dim dbconn As SqlConnection = Nothing
         Try
-            If pFeatures = 0 Then
+            If pFeatures = "" OrElse pFeatures = "0" Then
                 GetUserMainPerm(pParent_Id, pFeatures)
+                pFeatures = EncryptStr(pFeatures)
             End If
             Excute_SQL(dbconn, "update [secUsers] set [wFeatures]='" & Replace(pFeatures, "'", "''") & "' where parent_Id=" & IntToStr(pParent_Id) & "  ")
             RetVar = True
@@ -529,6 +529,7 @@ Public Class Security_
             SaveSetting(156, "Clock1.TimeOut", SetupData.Clock1.TimeOut, User_id, 0)
             SaveSetting(157, "Clock1.TcpAddress", SetupData.Clock1.TcpAddress, User_id, 0)
             SaveSetting(158, "Clock1.TcpPort", SetupData.Clock1.TcpPort, User_id, 0)
+            SaveSetting(162, "Clock1.LinkType", SetupData.Clock1.LinkType, User_id, 0)
             SaveSetting(160, "Clock2.Code_out", SetupData.Clock2.Code_out, User_id, 0)
             SaveSetting(162, "Clock3.Password", SetupData.Clock3.Password, User_id, 0)
             SaveSetting(164, "Clock4.CommPort", SetupData.Clock4.CommPort, User_id, 0)
@@ -550,7 +551,9 @@ Public Class Security_
             SaveSetting(180, "HDiscOUTAM", SetupData.HDiscOUTAM, User_id, 0)
             SaveSetting(181, "HDiscOUTPM", SetupData.HDiscOUTPM, User_id, 0)
 
-        Catch
+        Catch ex As Exception
+            AddToLog(ex.Message, 0)
+            Throw
         End Try
 
     End Sub
@@ -596,9 +599,9 @@ Public Class Security_
         For I = 0 To ScreenSec.Count - 1
             If ScreenSec(I).ScreenKey = ScreenKey Then
                 If IsArabic() Then
-                    RetStr = ScreenSec(I).ScreenNameE
-                Else
                     RetStr = ScreenSec(I).ScreenNameA
+                Else
+                    RetStr = ScreenSec(I).ScreenNameE
                 End If
             End If
         Next
