@@ -76,6 +76,7 @@ Public Class SetupDatabase
                 Dim srvConn As New ServerConnection(servername)
                 srvConn.ConnectionString = ConnStr
                 srvConn.Connect()
+                Try
                 server = New Server(srvConn)
 
                 Dim dbase As New Database
@@ -85,6 +86,9 @@ Public Class SetupDatabase
                         Return False
                     End If
                 Next
+                Finally
+                    srvConn.Disconnect()
+                End Try
 
                 objDBCreate = New DatabaseCreator
                 If objDBCreate.CreateSQLDb(txtServer.Text, txtDBName.Text, txtUserID.Text, txtPassword.Text) Then
@@ -114,8 +118,15 @@ Public Class SetupDatabase
         Dim ObjConnection As New SqlClient.SqlConnection()
         ObjConnection.ConnectionString = ConnStr
         If ObjConnection.State = ConnectionState.Closed Then
-            ObjConnection.Open()
-            Return True
+            Try
+                ObjConnection.Open()
+                Return True
+            Catch ex As SqlClient.SqlException
+                CreateMessageAlert(Page, "Test connection failed for Server : " & txtServer.Text, "Database")
+                Return False
+            Finally
+                ObjConnection.Dispose()
+            End Try
         Else
             CreateMessageAlert(Page, "Test connection failed for Server : " & txtServer.Text, "Database")
             Return False

@@ -24,5 +24,13 @@ namespace Microsoft.SqlServer.Management.Common
             connection.Open();
             SqlConnectionObject = connection;
         }
+
+        public void Disconnect()
+        {
+            if (SqlConnectionObject == null)
+                return;
+            SqlConnectionObject.Close();
+            SqlConnectionObject = null;
+        }
     }
 }
