@@ -12,6 +12,12 @@ Public Class SetupList
         Return value.Replace("'", "''")
     End Function
 
+    Private Shared Function CellText(ByVal cell As TableCell) As String
+        Dim text As String = System.Web.HttpUtility.HtmlDecode(cell.Text)
+        If text = ChrW(160) Then Return ""
+        Return text
+    End Function
+
     Sub LaodData()
 
         ' start loading data
@@ -65,9 +71,9 @@ Public Class SetupList
     End Sub
 
     Protected Sub gvDetails_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles gvDetails.SelectedIndexChanged
-        Me.txtItemID.Text = gvDetails.SelectedRow.Cells(1).Text
-        Me.txtNameA.Text = gvDetails.SelectedRow.Cells(2).Text
-        Me.txtNameE.Text = gvDetails.SelectedRow.Cells(3).Text
+        Me.txtItemID.Text = CellText(gvDetails.SelectedRow.Cells(1))
+        Me.txtNameA.Text = CellText(gvDetails.SelectedRow.Cells(2))
+        Me.txtNameE.Text = CellText(gvDetails.SelectedRow.Cells(3))
     End Sub
 
     Protected Sub btnNew_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnNew.Click
@@ -87,6 +93,7 @@ Public Class SetupList
             If Trace.IsEnabled Then
             End If
             LaodData()
+            opendetails()
 
         Catch ex As Exception
             T11.AddToLog(Me.formname & ":" & ex.Message, 0)
@@ -113,6 +120,7 @@ Public Class SetupList
             If Trace.IsEnabled Then
             End If
             LaodData()
+            opendetails()
         Catch ex As Exception
             T11.AddToLog(Me.formname & ":" & ex.Message, 0)
             Me.Show_msg(ex.Message, "")
@@ -135,6 +143,7 @@ Public Class SetupList
             End If
             T11_AdoDB.AdapterOperation(DBconnection, stmt, "Delete")
             LaodData()
+            opendetails()
         Catch ex As Exception
             T11.AddToLog(Me.formname & ":" & ex.Message, 0)
             Me.Show_msg(ex.Message, "")
