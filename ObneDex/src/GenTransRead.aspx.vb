@@ -318,7 +318,12 @@ Public Class GenTransRead
     End Function
 
     Protected Sub btnRead_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRead.Click
-        Call ReadTransFiles()
+        Try
+            Call ReadTransFiles()
+        Catch ex As Exception
+            AddToLog(ex.Message, 0)
+            Show_msg(ex.Message, "")
+        End Try
     End Sub
 
     Protected Sub Button_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btndownloadFingers.Click, btnDwnloadAmano.Click, btnGetFingersFromAmano.Click

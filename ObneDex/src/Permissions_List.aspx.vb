@@ -151,8 +151,13 @@ Public Class Permissions_List
         If DBconnection Is Nothing Then
             InitConnection_2(DBconnection, GetConnectionStr())
         End If
-        AdapterOperation(DBconnection, Sqlstr, "Insert")
-        GetData_()
+        Try
+            AdapterOperation(DBconnection, Sqlstr, "Insert")
+            GetData_()
+        Catch ex As Exception
+            AddToLog(ex.Message, 0)
+            Show_msg(ex.Message, "")
+        End Try
     End Sub
 
     Protected Sub btn_Edit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btn_Edit.Click

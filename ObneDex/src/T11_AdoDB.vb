@@ -243,7 +243,7 @@ Module T11_AdoDB
             End If
         Catch ex As Exception
             AddToLog(ex.Message, errlog.InfoLog)
-
+            Throw
         End Try
     End Sub
     Public Sub FillDatasetMultipleTableCommandBuilder(ByVal conn As SqlConnection, ByRef ds As DataSet, ByRef cmdBuilder As SqlCommandBuilder, ByVal SQL As String, ByVal strTable As String, _
@@ -264,7 +264,7 @@ Module T11_AdoDB
 
         Catch ex As Exception
             AddToLog(ex.Message, errlog.InfoLog)
-
+            Throw
         End Try
     End Sub
     Public Function OpenRecordSet(ByVal SQL As String) As System.Data.DataTable
@@ -318,9 +318,11 @@ Module T11_AdoDB
    
     Sub AdapterOperation(ByVal conn As SqlConnection, ByVal strSQL As String, ByVal OpType As String)
         Dim oda As New SqlDataAdapter
+        Dim ownConn As Boolean = False
         Try
             If (conn Is Nothing) Then
                 conn = New SqlConnection(GetConnectionString())
+                ownConn = True
             End If
             If (conn.State = ConnectionState.Closed) Then conn.Open()
 
@@ -345,6 +347,9 @@ Module T11_AdoDB
             End If
         Catch ex As Exception
             AddToLog(ex.Message, errlog.InfoLog)
+            Throw
+        Finally
+            If ownConn Then conn.Dispose()
         End Try
     End Sub
 
@@ -357,16 +362,17 @@ Module T11_AdoDB
     ''' <param name="DataText">dataText AS name (view value in drop down list)</param>
     ''' <remarks></remarks>
     Public Sub FillDropDownList(ByRef ddl As DropDownList, ByVal SQLStr As String, ByVal DataValue As String, ByVal DataText As String, ByVal strConn As String)
-
+        Dim cmd As SqlCommand = Nothing
+        Dim dr As SqlDataReader = Nothing
         Try
             If (strConn = "") Then
                 strConn = GetConnectionString()
             End If
-            Dim cmd As New SqlCommand(SQLStr, New SqlConnection(strConn))
+            cmd = New SqlCommand(SQLStr, New SqlConnection(strConn))
             If cmd.Connection.State = ConnectionState.Closed Then
                 cmd.Connection.Open()
             End If
-            Dim dr As SqlDataReader = cmd.ExecuteReader
+            dr = cmd.ExecuteReader
             ddl.DataSource = dr
             ddl.DataValueField = DataValue
             ddl.DataTextField = DataText
@@ -377,6 +383,8 @@ Module T11_AdoDB
             cmd.Connection.Dispose()
         Catch ex As Exception
             AddToLog(ex.Message, errlog.InfoLog)
+            If dr IsNot Nothing Then dr.Close()
+            If cmd IsNot Nothing Then cmd.Connection.Dispose()
         End Try
     End Sub
     Public Function FillTablefromAdapter(ByVal strConn As String, ByVal SelectCommand As String) As DataTable
@@ -385,7 +393,7 @@ Module T11_AdoDB
 
             Dim table As New DataTable()
 
-            InitConnection_2(conn, GetConnectionString())
+            InitConnection_2(conn, If(String.IsNullOrEmpty(strConn), GetConnectionString(), strConn))
             Dim com As New SqlCommand()
             com.CommandText = SelectCommand
             com.CommandType = CommandType.Text
@@ -465,10 +473,10 @@ Module T11_AdoDB
                 token = GetToken(fields, ";")
 
                 If [CSTR] = "" Then
-                    [CSTR] = "(" & token & "='" & AsstringF(values(i)) & "' )"
+                    [CSTR] = "(" & token & "='" & AsstringF(values(i)).Replace("'", "''") & "' )"
                 Else
 
-                    [CSTR] = [CSTR] & "and  (" & token & "='" & AsstringF(values(i)) & "')"
+                    [CSTR] = [CSTR] & "and  (" & token & "='" & AsstringF(values(i)).Replace("'", "''") & "')"
                 End If
 
             End While
@@ -620,8 +628,9 @@ Module T11_AdoDB
 
     End Function
     Public Function TableExists(ByVal TableName As String) As Boolean
+        Dim oconn As New OleDb.OleDbConnection
         Try
-            Dim dt As DataTable = Nothing, i As Integer, oconn As New OleDb.OleDbConnection, _
+            Dim dt As DataTable = Nothing, i As Integer, _
         RestrictionArray As String()
             oconn.ConnectionString = GetConnectionOleStr()
             ReDim RestrictionArray(4)
@@ -641,6 +650,7 @@ Module T11_AdoDB
 
         Catch ex As Exception
             AddToLog(ex.Message, errlog.InfoLog)
+            oconn.Close()
             Return False
         End Try
        
@@ -791,6 +801,9 @@ Module T11_AdoDB
 
         If pDate <= 0 Then Return l
         If Setupdata.UseHijri Then
+            PYear = pDate \ 10000
+            PMonth = (pDate \ 100) Mod 100
+            PDay = pDate Mod 100
 
             l = ((PYear <= 2099 And PYear >= 1900) Or (PYear <= 1499 And PYear >= 1300)) And (1 <= PMonth <= 12) And (1 <= PDay <= 29)
 
