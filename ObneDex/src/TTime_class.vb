@@ -39,6 +39,7 @@ Public Class TTime_class
         Time_b.OpenShift = T11_AdoDB.DLookup("Times_a", "Shift_Type", "Dur_id=" & T11.IntToStr(DurID)) = 2
         Time_b.nStart_1 = T11.IIf(Row_Local("nStart_1") Is Nothing, 0, T11.AsIntegerF(Row_Local("nStart_1")))
         Time_b.nStart_2 = T11.IIf(Row_Local("nStart_2") Is Nothing, 0, T11.AsIntegerF(Row_Local("nStart_2")))
+        Time_b.nStart_3 = T11.IIf(Row_Local("nStart_3") Is Nothing, 0, T11.AsIntegerF(Row_Local("nStart_3")))
         Time_b.nStart_4 = T11.IIf(Row_Local("nStart_4") Is Nothing, 0, T11.AsIntegerF(Row_Local("nStart_4")))
         Time_b.nEnd_1 = T11.IIf(Row_Local("nEnd_1") Is Nothing, 0, T11.AsIntegerF(Row_Local("nEnd_1")))
         Time_b.nEnd_2 = T11.IIf(Row_Local("nEnd_2") Is Nothing, 0, T11.AsIntegerF(Row_Local("nEnd_2")))
@@ -52,9 +53,12 @@ Public Class TTime_class
         ' An overlapping day with no next-day end of its own takes Next_Day_nEnd from the previous
         ' weekday's row, then locates today's row again.
         If Time_b.IS_OverLap And Time_b.Next_Day_nEnd = 0 Then
-            T11_AdoDB.LocateDatatable(DTime_b, "(Dur_id=" & T11.Asstring(DurID) & ")and (Day_id=" & T11.Asstring(inDayinWeek - 1) & ")", Row_Array)
-            Row_Local = Row_Array(0)
-            Time_b.Next_Day_nEnd = T11.IIf(Row_Local("Next_Day_nEnd") Is Nothing, 0, Row_Local("Next_Day_nEnd"))
+            Dim PrevDay As Integer = inDayinWeek - 1
+            If PrevDay < 1 Then PrevDay = 7
+            If T11_AdoDB.LocateDatatable(DTime_b, "(Dur_id=" & T11.Asstring(DurID) & ")and (Day_id=" & T11.Asstring(PrevDay) & ")", Row_Array) Then
+                Row_Local = Row_Array(0)
+                Time_b.Next_Day_nEnd = If(IsDBNull(Row_Local("Next_Day_nEnd")), 0, T11.AsIntegerF(Row_Local("Next_Day_nEnd")))
+            End If
             T11_AdoDB.LocateDatatable(DTime_b, "(Dur_id=" & T11.Asstring(DurID) & ")and (Day_id=" & T11.Asstring(inDayinWeek) & ")", Row_Array)
             Row_Local = Row_Array(0)
 
@@ -74,8 +78,11 @@ Public Class TTime_class
         Dim VacDays As Integer
 
         Dim Duration As Integer = T11_AdoDB.DLookup("Employees", "Dur_id", "Emp_id= " & EmpIdLiteral(Emp_id))
-        ' With no Dur_id the T fields keep whatever values they had before.
-        If Duration = 0 Then Exit Sub
+        ' With no Dur_id all T fields are cleared.
+        If Duration = 0 Then
+            T1a = 0 : T1b = 0 : T2a = 0 : T2b = 0 : T3a = 0 : T3b = 0 : T4a = 0 : T4b = 0
+            Exit Sub
+        End If
         Dur_id = Duration
 
         ReadTimes(Duration)
