@@ -249,6 +249,10 @@ Partial Public Class UncompleteTrans
 
     End Sub
     Protected Sub Button4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button4.Click
+        If Not UserSec.CanUserDoOperation(formname, "edit") Then
+            RaiseError(BiMsg(MSG0001A, MSG0001E))
+            Exit Sub
+        End If
         Dim SQL As String
         Trans_ID = Session("Trans_ID")
         Emp_ID = Session("Emp_ID")
@@ -294,6 +298,10 @@ Partial Public Class UncompleteTrans
     End Sub
 
     Protected Sub Button5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button5.Click
+        If Not UserSec.CanUserDoOperation(formname, "edit") Then
+            RaiseError(BiMsg(MSG0001A, MSG0001E))
+            Exit Sub
+        End If
         Dim dt As DataTable
         Dim sSql As String
 
