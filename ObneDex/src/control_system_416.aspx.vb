@@ -98,7 +98,7 @@ Public Class Control_system_416
             CheckFilter = False
         End If
 
-        If Search_CRI1.Ch_EmpId And (IsEmpty(Search_CRI1.EmpId_From)) Then
+        If Search_CRI1.Ch_EmpId And (IsEmpty(Search_CRI1.EmpId_From) Or IsEmpty(Search_CRI1.EmpId_To)) Then
             lblStatus.Text = BiMsg("مجال أرقام الموظفين غير صحيحة.", "Incorrect employee numbers range.")
             CheckFilter = False
         End If
@@ -169,12 +169,14 @@ Public Class Control_system_416
                 If ok Then Rep.Report.ShowPrepared()
 
             End If
+            If Not ok Then lblStatus.Text = BiMsg("تعذر إعداد التقرير.", "Unable to prepare the report.")
 
 
             If DBconnection IsNot Nothing Then DBconnection.Close()
 
         Catch ex As Exception
             AddToLog(formname & ":" & ex.Message, 0)
+            lblStatus.Text = BiMsg("تعذر إعداد التقرير.", "Unable to prepare the report.")
         End Try
     End Sub
 
