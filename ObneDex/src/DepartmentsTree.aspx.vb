@@ -105,9 +105,9 @@ Public Class DepartmentsTree
     End Sub
 
     Protected Sub gvDepartments_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles gvDepartments.SelectedIndexChanged
-        Me.txtFirmID.Text = gvDepartments.SelectedRow.Cells(1).Text
-        Me.txtNameA.Text = gvDepartments.SelectedRow.Cells(2).Text
-        Me.txtNameE.Text = gvDepartments.SelectedRow.Cells(3).Text
+        Me.txtFirmID.Text = HttpUtility.HtmlDecode(gvDepartments.SelectedRow.Cells(1).Text.Replace("&nbsp;", ""))
+        Me.txtNameA.Text = HttpUtility.HtmlDecode(gvDepartments.SelectedRow.Cells(2).Text.Replace("&nbsp;", ""))
+        Me.txtNameE.Text = HttpUtility.HtmlDecode(gvDepartments.SelectedRow.Cells(3).Text.Replace("&nbsp;", ""))
 
     End Sub
 

@@ -88,9 +88,9 @@ Public Class NationalsList : Inherits BasForm
     End Sub
 
     Protected Sub GridView1_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles GridView1.SelectedIndexChanged
-        txtNationalID.Text = GridView1.SelectedRow.Cells(1).Text
-        txtNameA.Text = GridView1.SelectedRow.Cells(2).Text
-        txtNameE.Text = GridView1.SelectedRow.Cells(3).Text
+        txtNationalID.Text = HttpUtility.HtmlDecode(GridView1.SelectedRow.Cells(1).Text.Replace("&nbsp;", ""))
+        txtNameA.Text = HttpUtility.HtmlDecode(GridView1.SelectedRow.Cells(2).Text.Replace("&nbsp;", ""))
+        txtNameE.Text = HttpUtility.HtmlDecode(GridView1.SelectedRow.Cells(3).Text.Replace("&nbsp;", ""))
         GridView1.SelectedIndex = -1
     End Sub
 
