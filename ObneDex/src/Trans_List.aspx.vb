@@ -141,7 +141,8 @@ Public Class TransList
 
 
             Next
-            gvTransList.DataSource = dsTransList
+            dsTransList.Tables(0).DefaultView.Sort = Convert.ToString(Me.ViewState("SortExpression"))
+            gvTransList.DataSource = dsTransList.Tables(0).DefaultView
             gvTransList.DataBind()
             conn.Close()
         End Sub
