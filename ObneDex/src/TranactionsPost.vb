@@ -148,7 +148,7 @@ Partial Public Class TranactionsPost
                 T11.AddToLog("_Initialze_" & ex.Message, 0)
             End Try
 
-            T11_AdoDB.Excute_SQL(DBConn, "Update Employees set Dur_id=0 where Dur_Id = Null ")
+            T11_AdoDB.Excute_SQL(DBConn, "Update Employees set Dur_id=0 where Dur_Id Is Null ")
             ' A record with no Time_in has its Check_in flag cleared, and Sql2 then skips it until
             ' the time is set.
             T11_AdoDB.Excute_SQL(DBConn, "Update [Emp_Trans]   Set  [Emp_Trans].[Check_in]= 0 ,[Emp_Trans].[Posted]=0  where  [Emp_Trans].[Time_in]=0 ")
