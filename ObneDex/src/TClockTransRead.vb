@@ -1427,11 +1427,12 @@ Public Class TClockTransRead
         Time_b.Is_Vac = AsBooleanF(dr("Is_Vac"))
         Time_b.IS_OverLap = AsBooleanF(dr("IS_OverLap"))
         ' An overlapping day without its own Next_Day_nEnd takes the value from the row whose
-        ' Day_id is one lower.
+        ' Day_id is one lower, the week's last day for its first.
         If Time_b.IS_OverLap And Time_b.Next_Day_nEnd = 0 Then
-            LocateDatatable(QTimes_b, "(Dur_id=" & Asstring(DurID) & ")and (Day_id=" & Asstring(Day - 1) & ")", TimesArr)
-            dr = TimesArr(0)
-            Time_b.Next_Day_nEnd = IIf(dr("Next_Day_nEnd") Is Nothing, 0, dr("Next_Day_nEnd"))
+            If LocateDatatable(QTimes_b, "(Dur_id=" & Asstring(DurID) & ")and (Day_id=" & Asstring(If(Day = 1, 7, Day - 1)) & ")", TimesArr) Then
+                dr = TimesArr(0)
+                Time_b.Next_Day_nEnd = AsIntegerF(dr("Next_Day_nEnd"))
+            End If
             LocateDatatable(QTimes_b, "(Dur_id=" & Asstring(DurID) & ")and (Day_id=" & Asstring(Day) & ")", TimesArr)
             dr = TimesArr(0)
         End If
