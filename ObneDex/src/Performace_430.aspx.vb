@@ -25,40 +25,40 @@ Public Class Performace_430
 
         'Section
         If Search_CRI1.Ch_Firm_ID Then
-            tmp = "[Employees].[Firm_id] =" & Search_CRI1.Firm_ID
+            tmp = "[Employees].[Firm_id] =" & Val(Search_CRI1.Firm_ID)
             Add(tmp, Cri)
         End If
 
         If Search_CRI1.Ch_Group_ID Then
-            tmp = "[Employees].[Group_id] =" & Search_CRI1.Group_ID
+            tmp = "[Employees].[Group_id] =" & Val(Search_CRI1.Group_ID)
             Add(tmp, Cri)
         End If
 
         'Duration
         If Search_CRI1.Ch_dur_ID Then
-            tmp = "[Employees].[Dur_id] =" & Search_CRI1.Duration_Id
+            tmp = "[Employees].[Dur_id] =" & Val(Search_CRI1.Duration_Id)
             Add(tmp, Cri)
         End If
 
         'nationallty
         If Search_CRI1.Ch_nationalID Then
-            tmp = "[Employees].[National_id] =" & Search_CRI1.national_ID
+            tmp = "[Employees].[National_id] =" & Val(Search_CRI1.national_ID)
             Add(tmp, Cri)
         End If
 
         ' from , to
         If Search_CRI1.Ch_EmpId Then
-            tmp = "Employees.Emp_id Between " & Search_CRI1.EmpId_From & " And " & Search_CRI1.EmpId_To
+            tmp = "Employees.Emp_id Between " & Val(Search_CRI1.EmpId_From) & " And " & Val(Search_CRI1.EmpId_To)
             Add(tmp, Cri)
         End If
 
         If Search_CRI1.Ch_Religion Then
-            tmp = "Employees.Religion= " & Search_CRI1.Religion_ID
+            tmp = "Employees.Religion= " & Val(Search_CRI1.Religion_ID)
             Add(tmp, Cri)
         End If
 
         If Search_CRI1.Ch_Job Then
-            tmp = "Employees.Job_id = " & Search_CRI1.Job_ID
+            tmp = "Employees.Job_id = " & Val(Search_CRI1.Job_ID)
             Add(tmp, Cri)
         End If
 

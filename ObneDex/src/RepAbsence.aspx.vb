@@ -18,31 +18,31 @@ Public Class RepAbsence
 
         Dim Cr As String
         If Search_CRI1.Ch_Firm_ID Then
-            Cr = "[Employees].[Firm_id] =" + Search_CRI1.Firm_ID
+            Cr = "[Employees].[Firm_id] =" + Str(Val(Search_CRI1.Firm_ID))
             Add(Cr, Cri)
         End If
         If Search_CRI1.Ch_Group_ID Then
-            Cr = "[Employees].[Group_id] =" + Search_CRI1.Group_ID
+            Cr = "[Employees].[Group_id] =" + Str(Val(Search_CRI1.Group_ID))
             Add(Cr, Cri)
         End If
         If Search_CRI1.Ch_dur_ID Then
-            Cr = "[Employees].[Dur_id] =" + Search_CRI1.Duration_Id
+            Cr = "[Employees].[Dur_id] =" + Str(Val(Search_CRI1.Duration_Id))
             Add(Cr, Cri)
         End If
         If Search_CRI1.Ch_nationalID Then
-            Cr = "[Employees].[National_id] =" + Search_CRI1.national_ID
+            Cr = "[Employees].[National_id] =" + Str(Val(Search_CRI1.national_ID))
             Add(Cr, Cri)
         End If
         If Search_CRI1.Ch_EmpId Then
-            Cr = "Employees.Emp_id Between " + Search_CRI1.EmpId_From + " And " + Search_CRI1.EmpId_To
+            Cr = "Employees.Emp_id Between " + Str(Val(Search_CRI1.EmpId_From)) + " And " + Str(Val(Search_CRI1.EmpId_To))
             Add(Cr, Cri)
         End If
         If Search_CRI1.Ch_Religion Then
-            Cr = "Employees.Religion= " + Search_CRI1.Religion_ID
+            Cr = "Employees.Religion= " + Str(Val(Search_CRI1.Religion_ID))
             Add(Cr, Cri)
         End If
         If Search_CRI1.Ch_Job Then
-            Cr = "Employees.Job_id = " + Search_CRI1.Job_ID
+            Cr = "Employees.Job_id = " + Str(Val(Search_CRI1.Job_ID))
             Add(Cr, Cri)
         End If
     End Sub

@@ -48,17 +48,17 @@ Public Class RepEmpInOutFirm
 
         End If
         If Search_CRI1.Ch_Firm_ID And Not T11.IsEmpty(Search_CRI1.Firm_ID) Then
-            Add("[Employees].[Firm_id] =" & Search_CRI1.Firm_ID, Cri)
+            Add("[Employees].[Firm_id] =" & Val(Search_CRI1.Firm_ID), Cri)
         End If
 
         If Search_CRI1.Ch_Group_ID And Not T11.IsEmpty(Search_CRI1.Group_ID) Then
-            Add("[Employees].[Group_id] =" & Search_CRI1.Group_ID, Cri)
+            Add("[Employees].[Group_id] =" & Val(Search_CRI1.Group_ID), Cri)
         End If
         If Search_CRI1.Ch_dur_ID Then
-            Add("[Employees].[Dur_id] =" & Search_CRI1.Duration_Id, Cri)
+            Add("[Employees].[Dur_id] =" & Val(Search_CRI1.Duration_Id), Cri)
         End If
         If Search_CRI1.Ch_nationalID And Not T11.IsEmpty(Search_CRI1.national_ID) Then
-            Add("[Employees].[National_id] =" & Search_CRI1.national_ID, Cri)
+            Add("[Employees].[National_id] =" & Val(Search_CRI1.national_ID), Cri)
         End If
 
         If Search_CRI1.Ch_EmpId And Not T11.IsEmpty(Search_CRI1.EmpId_From) Then

@@ -18,20 +18,20 @@ Public Class RepEmpLists
 
         Cri = ""
         If Search_CRI1.Ch_Firm_ID Then
-            Add("[Firms].[Firm_id] =" & Search_CRI1.Firm_ID, Cri)
+            Add("[Firms].[Firm_id] =" & Val(Search_CRI1.Firm_ID), Cri)
         End If
         If Search_CRI1.Ch_Group_ID Then
-            Add("[Employees].[Group_id] =" & Search_CRI1.Group_ID, Cri)
+            Add("[Employees].[Group_id] =" & Val(Search_CRI1.Group_ID), Cri)
         End If
         If Search_CRI1.Ch_dur_ID Then
-            Add("[Employees].[Dur_id] =" & Search_CRI1.Duration_Id, Cri)
+            Add("[Employees].[Dur_id] =" & Val(Search_CRI1.Duration_Id), Cri)
         End If
         If Search_CRI1.Ch_nationalID Then
-            Add("[Employees].[National_id] =" & Search_CRI1.national_ID, Cri)
+            Add("[Employees].[National_id] =" & Val(Search_CRI1.national_ID), Cri)
         End If
 
         If Search_CRI1.Ch_EmpId Then
-            Add("Employees.Emp_id Between " & Search_CRI1.EmpId_From & " And " & Search_CRI1.EmpId_To, Cri)
+            Add("Employees.Emp_id Between " & Val(Search_CRI1.EmpId_From) & " And " & Val(Search_CRI1.EmpId_To), Cri)
         End If
 
     End Sub

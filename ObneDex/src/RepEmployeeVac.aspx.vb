@@ -33,27 +33,27 @@ Public Class RepEmpVac
 
         Dim Str As String
         If Search_CRI1.Ch_Firm_ID Then
-            Str = "[Firms].[Firm_id] =" & Search_CRI1.Firm_ID
+            Str = "[Firms].[Firm_id] =" & Val(Search_CRI1.Firm_ID)
             Add(Str, Cri)
         End If
 
         If Search_CRI1.Ch_Group_ID Then
-            Str = "[Employees].[Group_id] =" & Search_CRI1.Group_ID
+            Str = "[Employees].[Group_id] =" & Val(Search_CRI1.Group_ID)
             Add(Str, Cri)
         End If
 
         If Search_CRI1.Ch_dur_ID Then
-            Str = "[Employees].[Dur_id] =" & Search_CRI1.Duration_Id
+            Str = "[Employees].[Dur_id] =" & Val(Search_CRI1.Duration_Id)
             Add(Str, Cri)
         End If
 
         If Search_CRI1.Ch_nationalID Then
-            Str = "[Employees].[National_id] =" & Search_CRI1.national_ID
+            Str = "[Employees].[National_id] =" & Val(Search_CRI1.national_ID)
             Add(Str, Cri)
         End If
 
         If Search_CRI1.Ch_EmpId Then
-            Str = "Employees.Emp_id" & " Between " & Search_CRI1.EmpId_From & " And " & Search_CRI1.EmpId_To
+            Str = "Employees.Emp_id" & " Between " & Val(Search_CRI1.EmpId_From) & " And " & Val(Search_CRI1.EmpId_To)
             Add(Str, Cri)
         End If
 

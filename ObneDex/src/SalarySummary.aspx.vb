@@ -16,31 +16,31 @@ Public Class Salary_summary_422
         VarLisT.VarLisT.Add(S)
 
         If Search_CRI1.Ch_Firm_ID Then
-            Add("[Employees].[Firm_id] =" & Search_CRI1.Firm_ID, Cri)
+            Add("[Employees].[Firm_id] =" & Val(Search_CRI1.Firm_ID), Cri)
         End If
         If Search_CRI1.Ch_Group_ID Then
-            Add("[Employees].[Group_id] =" & Search_CRI1.Group_ID, Cri)
+            Add("[Employees].[Group_id] =" & Val(Search_CRI1.Group_ID), Cri)
         End If
 
         If Search_CRI1.Ch_dur_ID Then
-            Add("[Employees].[Dur_id] =" & Search_CRI1.Duration_Id, Cri)
+            Add("[Employees].[Dur_id] =" & Val(Search_CRI1.Duration_Id), Cri)
         End If
 
         If Search_CRI1.Ch_nationalID Then
-            Add("[Employees].[National_id] =" & Search_CRI1.national_ID, Cri)
+            Add("[Employees].[National_id] =" & Val(Search_CRI1.national_ID), Cri)
         End If
 
         If Search_CRI1.Ch_EmpId Then
-            Add("Employees.Emp_id Between " & Search_CRI1.EmpId_From _
-            & " And " & Search_CRI1.EmpId_To, Cri)
+            Add("Employees.Emp_id Between " & Val(Search_CRI1.EmpId_From) _
+            & " And " & Val(Search_CRI1.EmpId_To), Cri)
         End If
 
         If Search_CRI1.Ch_Religion Then
-            Add("Employees.Religion= " & Search_CRI1.Religion_ID, Cri)
+            Add("Employees.Religion= " & Val(Search_CRI1.Religion_ID), Cri)
         End If
 
         If Search_CRI1.Ch_Job Then
-            Add("Employees.Job_id = " & Search_CRI1.Job_ID, Cri)
+            Add("Employees.Job_id = " & Val(Search_CRI1.Job_ID), Cri)
 
         End If
 

@@ -26,34 +26,34 @@ Public Class Time_report_detailed_410
 
         Dim small_cri As String
         If Search_CRI1.Ch_Firm_ID Then
-            small_cri = "[Employees].[Firm_id] =" & Search_CRI1.Firm_ID
+            small_cri = "[Employees].[Firm_id] =" & Val(Search_CRI1.Firm_ID)
             T11_AdoDB.Add(small_cri, Cri)
         End If
         If Search_CRI1.Ch_Group_ID Then
-            small_cri = "[Employees].[Group_id] =" & Search_CRI1.Group_ID
+            small_cri = "[Employees].[Group_id] =" & Val(Search_CRI1.Group_ID)
             T11_AdoDB.Add(small_cri, Cri)
         End If
         If Search_CRI1.Ch_dur_ID Then
-            small_cri = "[Employees].[Dur_id] =" & Search_CRI1.Duration_Id
+            small_cri = "[Employees].[Dur_id] =" & Val(Search_CRI1.Duration_Id)
             T11_AdoDB.Add(small_cri, Cri)
         End If
 
         If Search_CRI1.Ch_nationalID Then
-            small_cri = "[Employees].[National_id] =" & Search_CRI1.national_ID
+            small_cri = "[Employees].[National_id] =" & Val(Search_CRI1.national_ID)
             T11_AdoDB.Add(small_cri, Cri)
         End If
         If Search_CRI1.Ch_EmpId Then
-            small_cri = "Emp_Days.Emp_id Between " & Search_CRI1.EmpId_From & " And " & Search_CRI1.EmpId_To
+            small_cri = "Emp_Days.Emp_id Between " & Val(Search_CRI1.EmpId_From) & " And " & Val(Search_CRI1.EmpId_To)
             T11_AdoDB.Add(small_cri, Cri)
         End If
         If Search_CRI1.Ch_Religion Then
-            small_cri = "Employees.Religion= " & Search_CRI1.Religion_ID
+            small_cri = "Employees.Religion= " & Val(Search_CRI1.Religion_ID)
 
             T11_AdoDB.Add(small_cri, Cri)
         End If
 
         If Search_CRI1.Ch_Job Then
-            small_cri = "Employees.Job_id = " & Search_CRI1.Job_ID
+            small_cri = "Employees.Job_id = " & Val(Search_CRI1.Job_ID)
 
             T11_AdoDB.Add(small_cri, Cri)
         End If
@@ -203,32 +203,32 @@ Public Class Time_report_detailed_410
         Cri = ""
         Str1 = ""
         If Search_CRI1.Ch_Firm_ID Then
-            small_cri = "[Employees].[Firm_id] =" & Search_CRI1.Firm_ID
+            small_cri = "[Employees].[Firm_id] =" & Val(Search_CRI1.Firm_ID)
             T11_AdoDB.Add(small_cri, Cri)
         End If
         If Search_CRI1.Ch_Group_ID Then
-            small_cri = "[Employees].[Group_id] =" & Search_CRI1.Group_ID
+            small_cri = "[Employees].[Group_id] =" & Val(Search_CRI1.Group_ID)
             T11_AdoDB.Add(small_cri, Cri)
         End If
         If Search_CRI1.Ch_dur_ID Then
-            small_cri = "[Employees].[Dur_id] =" & Search_CRI1.Duration_Id
+            small_cri = "[Employees].[Dur_id] =" & Val(Search_CRI1.Duration_Id)
             T11_AdoDB.Add(small_cri, Cri)
         End If
 
         If Search_CRI1.Ch_nationalID Then
-            small_cri = "[Employees].[National_id] =" & Search_CRI1.national_ID
+            small_cri = "[Employees].[National_id] =" & Val(Search_CRI1.national_ID)
             T11_AdoDB.Add(small_cri, Cri)
         End If
         If Search_CRI1.Ch_EmpId Then
-            small_cri = "Employees.Emp_id Between " & Search_CRI1.EmpId_From & " And " & Search_CRI1.EmpId_To
+            small_cri = "Employees.Emp_id Between " & Val(Search_CRI1.EmpId_From) & " And " & Val(Search_CRI1.EmpId_To)
             T11_AdoDB.Add(small_cri, Cri)
         End If
         If Search_CRI1.Ch_Religion Then
-            small_cri = "Employees.Religion= " & Search_CRI1.Religion_ID
+            small_cri = "Employees.Religion= " & Val(Search_CRI1.Religion_ID)
             T11_AdoDB.Add(small_cri, Cri)
         End If
         If Search_CRI1.Ch_Job Then
-            small_cri = "Employees.Job_id = " & Search_CRI1.Job_ID
+            small_cri = "Employees.Job_id = " & Val(Search_CRI1.Job_ID)
             T11_AdoDB.Add(small_cri, Cri)
         End If
         obj.initializedsEmp(UserDetailedDS)

@@ -30,35 +30,35 @@ Public Class Control_system_416
         VarLisT.VarLisT.Add(Def)
         Dim strCri As String
         If Search_CRI1.Ch_Firm_ID Then
-            strCri = "[Employees].[Firm_id] =" & Search_CRI1.Firm_ID
+            strCri = "[Employees].[Firm_id] =" & Val(Search_CRI1.Firm_ID)
             Add(strCri, Cri)
         End If
         If Search_CRI1.Ch_Group_ID Then
-            strCri = "[Employees].[Group_id] =" & Search_CRI1.Group_ID
+            strCri = "[Employees].[Group_id] =" & Val(Search_CRI1.Group_ID)
             Add(strCri, Cri)
         End If
 
         If Search_CRI1.Ch_dur_ID Then
-            strCri = "[Employees].[Dur_id] =" & Search_CRI1.Duration_Id
+            strCri = "[Employees].[Dur_id] =" & Val(Search_CRI1.Duration_Id)
             Add(strCri, Cri)
         End If
 
         If Search_CRI1.Ch_nationalID Then
-            strCri = "[Employees].[National_id] =" & Search_CRI1.national_ID
+            strCri = "[Employees].[National_id] =" & Val(Search_CRI1.national_ID)
             Add(strCri, Cri)
         End If
 
 
         If Search_CRI1.Ch_EmpId Then
-            strCri = "Emp_Trans.Emp_id Between " & Search_CRI1.EmpId_From & " And " & Search_CRI1.EmpId_To
+            strCri = "Emp_Trans.Emp_id Between " & Val(Search_CRI1.EmpId_From) & " And " & Val(Search_CRI1.EmpId_To)
             Add(strCri, Cri)
         End If
         If Search_CRI1.Ch_Religion Then
-            strCri = "Employees.Religion= " & Search_CRI1.Religion_ID
+            strCri = "Employees.Religion= " & Val(Search_CRI1.Religion_ID)
             Add(strCri, Cri)
         End If
         If Search_CRI1.Ch_Job Then
-            strCri = "Employees.Job_id = " & Search_CRI1.Job_ID
+            strCri = "Employees.Job_id = " & Val(Search_CRI1.Job_ID)
             Add(strCri, Cri)
         End If
 
