@@ -101,7 +101,7 @@ Public Class Day_shifts_427
         If Search_CRI1.Ch_dur_ID And IsEmpty(Search_CRI1.Duration_Id) Then
             lblStatus.Text = BiMsg("مجموعة أوقات العمل غير صحيحة.", "Incorrect schedule.") : Result = False
         End If
-        If Search_CRI1.Ch_EmpId And IsEmpty(Search_CRI1.EmpId_From) Then
+        If Search_CRI1.Ch_EmpId And (IsEmpty(Search_CRI1.EmpId_From) Or IsEmpty(Search_CRI1.EmpId_To)) Then
             lblStatus.Text = BiMsg("مجال أرقام الموظفين غير صحيحة.", "Incorrect employee numbers range.") : Result = False
         End If
         If Search_CRI1.Ch_nationalID And IsEmpty(Search_CRI1.national_ID) Then

@@ -77,7 +77,7 @@ Public Class RepAbsence
             lblStatus.Text = BiMsg("مجموعة أوقات العمل غير صحيحة.", "Incorrect schedule.")
             CheckFilter = False
         End If
-        If Search_CRI1.Ch_EmpId And IsEmpty(Search_CRI1.EmpId_From) Then
+        If Search_CRI1.Ch_EmpId And (IsEmpty(Search_CRI1.EmpId_From) Or IsEmpty(Search_CRI1.EmpId_To)) Then
             lblStatus.Text = BiMsg("مجال أرقام الموظفين غير صحيحة.", "Incorrect employee numbers range.")
             CheckFilter = False
         End If

@@ -78,7 +78,7 @@ Public Class Salary_summary_422
             CheckFilter = False
         End If
 
-        If Search_CRI1.Ch_EmpId And IsEmpty(Search_CRI1.EmpId_From) Then
+        If Search_CRI1.Ch_EmpId And (IsEmpty(Search_CRI1.EmpId_From) Or IsEmpty(Search_CRI1.EmpId_To)) Then
             lblStatus.Text = BiMsg("مجال أرقام الموظفين غير صحيحة.", "Incorrect employee numbers range.")
             CheckFilter = False
         End If

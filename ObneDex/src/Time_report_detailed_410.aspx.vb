@@ -83,7 +83,7 @@ Public Class Time_report_detailed_410
             lblStatus.Text = T11.BiMsg("مجموعة أوقات العمل غير صحيحة.", "Incorrect schedule.")
             Result = False
         End If
-        If Search_CRI1.Ch_EmpId And T11.IsEmpty(Search_CRI1.EmpId_From) Then
+        If Search_CRI1.Ch_EmpId And (T11.IsEmpty(Search_CRI1.EmpId_From) Or T11.IsEmpty(Search_CRI1.EmpId_To)) Then
             lblStatus.Text = T11.BiMsg("مجال أرقام الموظفين غير صحيحة.", "Incorrect employee numbers range.")
             Result = False
         End If
