@@ -9,6 +9,12 @@ Public Class Day_Status_421
     Public formname As String = "Rep_Day_Status"
 
     Dim DBconnection As SqlConnection
+    Dim baseSQL As String
+
+    Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
+        ' The base query comes from the page markup; posted values are not used.
+        baseSQL = txtSQL.Text
+    End Sub
 
     Private Function SqlQ(ByVal v As String) As String
         Return "'" + CStr(v).Replace("'", "''") + "'"
@@ -122,7 +128,7 @@ Public Class Day_Status_421
         Dim OrdeR_BY, sql2 As String
         OrdeR_BY = "  Emp_days.nDate,Emp_days.Emp_id"
 
-        Dim sql As String = (txtSQL.Text)
+        Dim sql As String = (baseSQL)
         FillTimeandDateParameters(sql)
         Cri = ""
         VarLisT.NameLisT = New List(Of String)

@@ -3,6 +3,7 @@ Public Class RepBrowseACTrans
     Dim formname As String = "RepBrowseACTrans"
     Public VarLisT As TVarRec
     Dim Cri As String
+    Dim baseSQL As String
     Public Sub BuildCriteria()
         Cri = ""
         Dim S As String
@@ -52,7 +53,7 @@ Public Class RepBrowseACTrans
 
         VarLisT.NameLisT = New List(Of String)
         VarLisT.VarLisT = New List(Of String)
-        Dim sql As String = txtSQL.Text
+        Dim sql As String = baseSQL
         BuildCriteria()
         If Not Cri = "" Then
             sql += " Where " + Cri
@@ -82,7 +83,8 @@ Public Class RepBrowseACTrans
         End Try
     End Sub
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
-        txtSQL.ReadOnly = True
+        ' The base query comes from the page markup; posted values are not used.
+        baseSQL = txtSQL.Text
     End Sub
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not UserSec.CanUserDoOperation(formname, "Open") Then

@@ -20,6 +20,7 @@ Public Class RepEmpInOutFirm
 
     Dim formname As String = ("RepEmpInOutFirm")
     Dim Cri, S As String
+    Dim baseSQL As String
 
     Public VarLisT As TVarRec
 
@@ -77,7 +78,7 @@ Public Class RepEmpInOutFirm
     Public Sub getdata()
         VarLisT.NameLisT = New List(Of String)
         VarLisT.VarLisT = New List(Of String)
-        Dim SQl As String = txtSQL.Text
+        Dim SQl As String = baseSQL
         BuildCriteria()
         If Cri <> "" Then
             SQl = SQl & " Where " & Cri
@@ -131,6 +132,7 @@ Public Class RepEmpInOutFirm
     End Sub
 
     Private Sub txtSQL_Init(sender As Object, e As EventArgs) Handles txtSQL.Init
-        txtSQL.ReadOnly = True
+        ' The base query comes from the page markup; posted values are not used.
+        baseSQL = txtSQL.Text
     End Sub
 End Class

@@ -12,6 +12,7 @@ Public Class RepEmpLists
 
     Dim formname As String = ("RepSetupLists")
     Dim Cri As String
+    Dim baseSQL As String
 
 
     Public Sub BuildCriteria()
@@ -42,7 +43,7 @@ Public Class RepEmpLists
         Dim VarLisT As New TVarRec
         VarLisT.NameLisT = New List(Of String)
         VarLisT.VarLisT = New List(Of String)
-        SQl = txtSQL.Text
+        SQl = baseSQL
         BuildCriteria()
         If Cri <> "" Then
             SQl = SQl & " Where " & Cri
@@ -85,7 +86,8 @@ Public Class RepEmpLists
     End Sub
 
     Private Sub txtSQL_Init(sender As Object, e As EventArgs) Handles txtSQL.Init
-        txtSQL.ReadOnly = True
+        ' The base query comes from the page markup; posted values are not used.
+        baseSQL = txtSQL.Text
     End Sub
 
 

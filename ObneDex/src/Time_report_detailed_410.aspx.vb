@@ -8,6 +8,12 @@ Public Class Time_report_detailed_410
 
     Private formname As String = "Rep_Time_Details"
     Private DBconnection As SqlConnection
+    Private baseSQL As String
+
+    Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
+        ' The base query comes from the page markup; posted values are not used.
+        baseSQL = txtSQL.Text
+    End Sub
 
     Public Sub BuildCriteria(ByRef Cri As String, ByRef VarLisT As TVarRec)
         Cri = " "
@@ -118,7 +124,7 @@ Public Class Time_report_detailed_410
         Dim Cri As String
         Dim Varlist As TVarRec
 
-        OldCommand = txtSQL.Text
+        OldCommand = baseSQL
 
         FillTimeandDateParameters(OldCommand)
 
