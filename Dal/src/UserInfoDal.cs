@@ -127,7 +127,6 @@ namespace Dal
                     user.IDCard =  CommonClass.T11.AsstringF(row["IDCard"]);
                     // EndTime is read back here, so a user loaded and then saved through Update
                     // keeps its stored EndTime.
-                    user.IDCard = CommonClass.T11.AsstringF(row["IDCard"]);
                     user.EndTime = CommonClass.T11.AsstringF(row["EndTime"]);
                     user.Grp = CommonClass.T11.AsstringF(row["Grp"]);
                     user.TZ = CommonClass.T11.AsstringF(row["TZ"]);
@@ -165,7 +164,6 @@ namespace Dal
                     user.UserName = CommonClass.T11.AsstringF(row["UserName"]);
                     user.Passwd = CommonClass.T11.AsstringF(row["Passwd"]);
                     user.IDCard =  CommonClass.T11.AsstringF(row["IDCard"]);
-                    user.IDCard = CommonClass.T11.AsstringF(row["IDCard"]);
                     user.EndTime = CommonClass.T11.AsstringF(row["EndTime"]);
                     user.Grp = CommonClass.T11.AsstringF(row["Grp"]);
                     user.TZ = CommonClass.T11.AsstringF(row["TZ"]);
@@ -219,7 +217,6 @@ namespace Dal
                     user.PIN = CommonClass.T11.AsstringF(row["PIN"]);
                     user.UserName = CommonClass.T11.AsstringF(row["UserName"]);
                     user.Passwd = CommonClass.T11.AsstringF(row["Passwd"]);
-                    user.IDCard = CommonClass.T11.AsstringF(row["IDCard"]);
                     user.IDCard = CommonClass.T11.AsstringF(row["IDCard"]);
                     user.Grp = CommonClass.T11.AsstringF(row["Grp"]);
                     user.TZ = CommonClass.T11.AsstringF(row["TZ"]);

@@ -69,7 +69,6 @@ Public Class Emp_No_Dur
         txtEmpNameE.Text = ds.Tables(0).Rows(0)(4).ToString
         txtBadgeID.Text = ds.Tables(0).Rows(0)(5).ToString
         cbAllowOvertime.Checked = CBool(ds.Tables(0).Rows(0)(6))
-        cbAllowOvertime.Checked = CBool(ds.Tables(0).Rows(0)(6))
         cbAllowOvertimeHolidays.Checked = CBool(ds.Tables(0).Rows(0)(8))
         cbAllowBalancing.Checked = CBool(ds.Tables(0).Rows(0)(9))
         cbAutoCheckOut.Checked = CBool(ds.Tables(0).Rows(0)(11))

@@ -127,7 +127,6 @@ Public Class Employeesaspx
         Me.txtEmpNameE.Text = ds.Tables(0).Rows(0).Item(4).ToString()
         Me.txtBadgeID.Text = ds.Tables(0).Rows(0).Item(5).ToString()
         Me.cbAllowOvertime.Checked = CBool(ds.Tables(0).Rows(0).Item(6))
-        Me.cbAllowOvertime.Checked = CBool(ds.Tables(0).Rows(0).Item(6))
         Me.cbAllowOvertimeHolidays.Checked = CBool(ds.Tables(0).Rows(0).Item(8))
         Me.cbAllowBalancing.Checked = CBool(ds.Tables(0).Rows(0).Item(9))
         Me.cbAutoCheckOut.Checked = CBool(ds.Tables(0).Rows(0).Item(11))

@@ -438,11 +438,6 @@ Public Class Security_
         SetupData.Clock1.TcpAddress = ReadSetting(160, "Clock1.TcpAddress", "", User_id)
         SetupData.Clock1.TcpPort = ReadSetting(161, "Clock1.TcpPort", "1001", User_id)
         SetupData.Clock1.LinkType = ReadSetting(162, "Clock1.LinkType", 0, User_id)
-        SetupData.Clock1.LinkType = ReadSetting(163, "Clock1.LinkType", 0, User_id)
-        SetupData.Clock1.LinkType = ReadSetting(164, "Clock1.LinkType", 0, User_id)
-        SetupData.Clock1.LinkType = ReadSetting(165, "Clock1.LinkType", 0, User_id)
-        SetupData.Clock1.LinkType = ReadSetting(166, "Clock1.LinkType", 0, User_id)
-        SetupData.Clock1.LinkType = ReadSetting(167, "Clock1.LinkType", 0, User_id)
 
         SetupData.Clock2.Code_out = ReadSetting(1, "Clock2.Code_out", "0002", User_id, 0)
         SetupData.Clock3.Password = ReadSetting(1, "Clock3.Password", "", User_id, 0)
