@@ -386,18 +386,15 @@ namespace Dal
 
         /// <summary>
         /// This returns each user with template counts per kind, plus the access level name. The
-        /// Access and SQLite forms are separate texts, and the two must be kept in step.
+        /// same text serves Access and SQLite.
         /// pins takes priority over deviceid, and an empty value for both returns all users.
         /// </summary>
         public System.Data.DataTable GetAll(string dbname, string pins = "", string deviceid = "")
         {
-            DBData dbdata1 = SqliteHelper2.GetDBRec(dbname);
             StringBuilder strSql = new StringBuilder();
-            if( dbdata1.ISAccess)
-            {
-                // Each count comes from its own subquery, so the rows of one biometric table do
-                // not multiply another's. FP9Count appears twice in the select list.
-                strSql.Append(@"
+            // Each count comes from its own subquery, so the rows of one biometric table do
+            // not multiply another's. FP9Count appears twice in the select list.
+            strSql.Append(@"
 SELECT u2.FP9Count,
 u2.FP10Count,
 u2.FP9Count,
@@ -427,39 +424,6 @@ LEFT JOIN
   AccessLevel  as a on (u.accesslevelid=a.id ) 
  where (1=1)
 ");
-            }
-            else
-            strSql.Append(@"
-
-SELECT u2.FP9Count,
-u2.FP10Count,
-u2.FP9Count,
-u2.FP12Count,
-u2.FaceCount,
-u2.BioPhotoCount,
-u2.PalmCount,
-u2.BIODATACount2,a.name as AccessLevel,u.*
-from 
-((
-sELECT p.pin,
-((select count(*) from TmpFP where TmpFP.PIN = p.PIN and TmpFP.MajorVer='9') +
-(select count(*) from FPVer9 where FPVer9.PIN = p.PIN and FPVer9.id >= 0)) as FP9Count,
-((select count(*) from TmpFP where TmpFP.PIN = p.PIN and TmpFP.MajorVer='10') +
-(select count(*) from FPVer10 where FPVer10.PIN = p.PIN and FPVer10.id >= 0)) as FP10Count,
-(select count(*) from TmpFP where TmpFP.PIN = p.PIN and TmpFP.MajorVer='12') as FP12Count ,
-  ((select count(*) from TmpFace where TmpFace.PIN = p.PIN and TmpFace.id >= 0) +
-    (select count(*) from Face where Face.PIN = p.PIN and Face.id >= 0)) as FaceCount,
-  (select count(*) from TmpBioData where TmpBioData.PIN = p.PIN and TmpBioData.[type]='9') as BioPhotoCount ,
-  (select count(*) from TmpBioData where TmpBioData.PIN = p.PIN and TmpBioData.[type]='8') as PalmCount ,
-  (select count(*) from [BIODATA] where BIODATA.PIN = p.PIN and BIODATA.id >= 0) as BIODATACount2
-  
-  FROM (select distinct PIN from UserInfo) as p
-) as u2 left join UserInfo as u 
-on (u.PIN = u2.PIN ) )
-LEFT JOIN 
-  AccessLevel  as a on (u.accesslevelid=a.id ) 
-  where (1=1)
-  ");
 
 
 
