@@ -16,10 +16,6 @@ Public Class Day_Status_421
         baseSQL = txtSQL.Text
     End Sub
 
-    Private Function SqlQ(ByVal v As String) As String
-        Return "'" + CStr(v).Replace("'", "''") + "'"
-    End Function
-
     Public Sub BuildCriteria(ByRef Cri As String, ByRef VarLisT As TVarRec)
         Dim s2 As String
 
@@ -38,33 +34,33 @@ Public Class Day_Status_421
         Dim ss As String
 
         If Search_CRI1.Ch_Firm_ID Then
-            ss = "[Employees].[Firm_id]" + " =" + SqlQ(Search_CRI1.Firm_ID)
+            ss = "[Employees].[Firm_id]" + " =" + QuotedStr(Search_CRI1.Firm_ID)
             Add(ss, Cri)
         End If
         If Search_CRI1.Ch_Group_ID Then
-            ss = "[Employees].[Group_id]" + " =" + SqlQ(Search_CRI1.Group_ID)
+            ss = "[Employees].[Group_id]" + " =" + QuotedStr(Search_CRI1.Group_ID)
             Add(ss, Cri)
         End If
         If Search_CRI1.Ch_dur_ID Then
-            ss = "[Employees].[Dur_id]" + " =" + SqlQ(Search_CRI1.Duration_Id)
+            ss = "[Employees].[Dur_id]" + " =" + QuotedStr(Search_CRI1.Duration_Id)
             Add(ss, Cri)
         End If
 
         If Search_CRI1.Ch_nationalID Then
-            ss = "[Employees].[National_id]" + " =" + SqlQ(Search_CRI1.national_ID)
+            ss = "[Employees].[National_id]" + " =" + QuotedStr(Search_CRI1.national_ID)
             Add(ss, Cri)
         End If
 
         If Search_CRI1.Ch_EmpId Then
-            ss = "Emp_days.Emp_id" + " Between " + SqlQ(Search_CRI1.EmpId_From) + " And " + SqlQ(Search_CRI1.EmpId_To)
+            ss = "Emp_days.Emp_id" + " Between " + QuotedStr(Search_CRI1.EmpId_From) + " And " + QuotedStr(Search_CRI1.EmpId_To)
             Add(ss, Cri)
         End If
         If Search_CRI1.Ch_Religion Then
-            ss = "Employees.Religion" + "= " + SqlQ(Search_CRI1.Religion_ID)
+            ss = "Employees.Religion" + "= " + QuotedStr(Search_CRI1.Religion_ID)
             Add(ss, Cri)
         End If
         If Search_CRI1.Ch_Job Then
-            ss = "Employees.Job_id" + " = " + SqlQ(Search_CRI1.Job_ID)
+            ss = "Employees.Job_id" + " = " + QuotedStr(Search_CRI1.Job_ID)
             Add(ss, Cri)
         End If
     End Sub
