@@ -105,9 +105,9 @@ Public Class DepartmentsTree
     End Sub
 
     Protected Sub gvDepartments_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles gvDepartments.SelectedIndexChanged
-        Me.txtFirmID.Text = HttpUtility.HtmlDecode(gvDepartments.SelectedRow.Cells(1).Text.Replace("&nbsp;", ""))
-        Me.txtNameA.Text = HttpUtility.HtmlDecode(gvDepartments.SelectedRow.Cells(2).Text.Replace("&nbsp;", ""))
-        Me.txtNameE.Text = HttpUtility.HtmlDecode(gvDepartments.SelectedRow.Cells(3).Text.Replace("&nbsp;", ""))
+        Me.txtFirmID.Text = CellText(gvDepartments.SelectedRow.Cells(1))
+        Me.txtNameA.Text = CellText(gvDepartments.SelectedRow.Cells(2))
+        Me.txtNameE.Text = CellText(gvDepartments.SelectedRow.Cells(3))
 
     End Sub
 

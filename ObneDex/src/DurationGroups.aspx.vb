@@ -218,11 +218,11 @@ Public Class DurationGroups
     Protected Sub gvDurGroups_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles gvDurGroups.SelectedIndexChanged
         txtDur_id.Text = AsIntegerF(gvDurGroups.Rows(gvDurGroups.SelectedIndex).Cells(1).Text)
 
-        txtNameA.Text = Asstring(HttpUtility.HtmlDecode(gvDurGroups.SelectedRow.Cells(2).Text.Replace("&nbsp;", "")))
-        txtNameE.Text = Asstring(HttpUtility.HtmlDecode(gvDurGroups.SelectedRow.Cells(3).Text.Replace("&nbsp;", "")))
+        txtNameA.Text = Asstring(CellText(gvDurGroups.SelectedRow.Cells(2)))
+        txtNameE.Text = Asstring(CellText(gvDurGroups.SelectedRow.Cells(3)))
         dlShifttype.SelectedValue = AsIntegerF(T11_AdoDB.DLookup("Times_a", "Shift_Type", "Dur_ID=" + txtDur_id.Text))
-        txtstDate.Text = Asstring(HttpUtility.HtmlDecode(gvDurGroups.SelectedRow.Cells(6).Text.Replace("&nbsp;", "")))
-        txtenddate.Text = Asstring(HttpUtility.HtmlDecode(gvDurGroups.SelectedRow.Cells(7).Text.Replace("&nbsp;", "")))
+        txtstDate.Text = Asstring(CellText(gvDurGroups.SelectedRow.Cells(6)))
+        txtenddate.Text = Asstring(CellText(gvDurGroups.SelectedRow.Cells(7)))
     End Sub
 
     Protected Sub btnDurDetails0_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnDurDetails0.Click

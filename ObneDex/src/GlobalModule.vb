@@ -362,4 +362,9 @@ Module GlobalModule
         End Property
     End Class
 
+    ''' <summary>The text of a grid cell as typed: decoded, and "" for an empty cell (&amp;nbsp;).</summary>
+    Public Function CellText(ByVal cell As System.Web.UI.WebControls.TableCell) As String
+        Return HttpUtility.HtmlDecode(cell.Text.Replace("&nbsp;", ""))
+    End Function
+
 End Module

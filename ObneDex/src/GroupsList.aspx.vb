@@ -43,9 +43,9 @@ Public Class GroupsList
     End Sub
 
     Protected Sub gvGroups_SelectedIndexChanged(sender As Object, e As EventArgs) Handles gvGroups.SelectedIndexChanged
-        txtGroupID.Text = HttpUtility.HtmlDecode(gvGroups.SelectedRow.Cells(1).Text.Replace("&nbsp;", ""))
-        txtNameA.Text = HttpUtility.HtmlDecode(gvGroups.SelectedRow.Cells(2).Text.Replace("&nbsp;", ""))
-        txtNameE.Text = HttpUtility.HtmlDecode(gvGroups.SelectedRow.Cells(3).Text.Replace("&nbsp;", ""))
+        txtGroupID.Text = CellText(gvGroups.SelectedRow.Cells(1))
+        txtNameA.Text = CellText(gvGroups.SelectedRow.Cells(2))
+        txtNameE.Text = CellText(gvGroups.SelectedRow.Cells(3))
         lGroupName.Text = gvGroups.SelectedRow.Cells(2).Text
         Dim tmpstr As String
         tmpstr = GetConnectionStr()

@@ -9,11 +9,6 @@ Public Class HolidaysList : Inherits BasForm
         Return Replace(value, "'", "''")
     End Function
 
-    Private Function CellText(ByVal cell As TableCell) As String
-        If cell.Text = "&nbsp;" Then Return ""
-        Return Server.HtmlDecode(cell.Text)
-    End Function
-
     Public Sub getdata()
         InitConnection_2(DBconnection, GetConnectionStr)
 

@@ -88,9 +88,9 @@ Public Class NationalsList : Inherits BasForm
     End Sub
 
     Protected Sub GridView1_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles GridView1.SelectedIndexChanged
-        txtNationalID.Text = HttpUtility.HtmlDecode(GridView1.SelectedRow.Cells(1).Text.Replace("&nbsp;", ""))
-        txtNameA.Text = HttpUtility.HtmlDecode(GridView1.SelectedRow.Cells(2).Text.Replace("&nbsp;", ""))
-        txtNameE.Text = HttpUtility.HtmlDecode(GridView1.SelectedRow.Cells(3).Text.Replace("&nbsp;", ""))
+        txtNationalID.Text = CellText(GridView1.SelectedRow.Cells(1))
+        txtNameA.Text = CellText(GridView1.SelectedRow.Cells(2))
+        txtNameE.Text = CellText(GridView1.SelectedRow.Cells(3))
         GridView1.SelectedIndex = -1
     End Sub
 

@@ -12,12 +12,6 @@ Public Class SetupList
         Return value.Replace("'", "''")
     End Function
 
-    Private Shared Function CellText(ByVal cell As TableCell) As String
-        Dim text As String = System.Web.HttpUtility.HtmlDecode(cell.Text)
-        If text = ChrW(160) Then Return ""
-        Return text
-    End Function
-
     Sub LaodData()
 
         ' start loading data
