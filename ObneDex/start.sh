@@ -39,7 +39,8 @@ http {
     root $site;
     # The pages are UTF-8 (web.config's responseEncoding); Mono's host does not name the charset.
     charset utf-8;
-    location ~ ^/(obj|bin)/ { return 404; }
+    # Files/ holds uploads and working files that the pages read on the server; none is served, in any letter case.
+    location ~* ^/(obj|bin|Files)/ { return 404; }
     location / {
       include /etc/nginx/fastcgi_params;
       fastcgi_param PATH_INFO "";

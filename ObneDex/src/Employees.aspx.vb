@@ -278,6 +278,11 @@ Lb1:
             Me.Show_msg("NO FILE SELECTED", "")
             Return False
         End If
+        ' The import reads the file as an Excel 97-2003 workbook (Excel 8.0), so only .xls is taken.
+        If Not String.Equals(System.IO.Path.GetExtension(FileUploader.FileName), ".xls", StringComparison.OrdinalIgnoreCase) Then
+            Me.Show_msg(T11.BiMsg("يمكن استيراد ملفات اكسل (.xls) فقط", "Only Excel (.xls) files can be imported"), "")
+            Return False
+        End If
         Dim SavePath As String = Server.MapPath("~/Files/Temp/")
 
         Dim uploadedFile As System.Web.HttpPostedFile = FileUploader.PostedFile
@@ -292,6 +297,10 @@ Lb1:
     End Function
 
     Protected Sub btnImport_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnImport.Click
+        If Not UserSec.CanUserDoOperation(formname, "Add") Then
+            Me.RaiseError(T11.BiMsg(MSG0001A, MSG0001E))
+            Exit Sub
+        End If
         Dim filename As String = ""
         If Not Me.UploadFileTOServer(filename) Then
 
