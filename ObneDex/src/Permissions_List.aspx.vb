@@ -101,15 +101,16 @@ Public Class Permissions_List
             RaiseError(BiMsg(MSG0001A, MSG0001E))
             Exit Sub
         End If
-        If ddlEmpName.Text = "" Then RaiseError(BiMsg(MSg100A, MSg100E))
+        If ddlEmpName.Text = "" Then RaiseError(BiMsg(MSg100A, MSg100E)) : Exit Sub
         If DCount("Employees", "Emp_id=" & SelectedEmpId()) = 0 Then
             RaiseError(BiMsg(MSg100A, MSg100E))
-
+            Exit Sub
         End If
         Dim Sqlstr As String
         Dim YearPermissionsCount As Integer = CInt(DLookup("Employees", "YearPermissions", "Emp_id=" & SelectedEmpId()))
         If txtRemarks.Text = "" Then
             RaiseError(BiMsg(Msg102A, Msg102E))
+            Exit Sub
         End If
         Dim Yr As New Date
         Yr = StrToDate(txtDate.Text)
@@ -120,6 +121,7 @@ Public Class Permissions_List
 
         If pcount = YearPermissionsCount Then
             RaiseError(BiMsg(Msg103A, Msg103E))
+            Exit Sub
         End If
 
         Dim T_In As String
@@ -139,6 +141,7 @@ Public Class Permissions_List
             & " or ((" & T_In & " <= Time_in )and (" & T_out & ">= Time_out ) ))")
         If num > 0 Then
             RaiseError(BiMsg("التاريخ او الوقت مكرر", "Date or time repeated"))
+            Exit Sub
         End If
         Dim NewID As Integer = CInt(GetNextID("Table_03", "Trans_id", ""))
 
@@ -225,6 +228,7 @@ Public Class Permissions_List
 
         If pcount = YearPermissionsCount Then
             RaiseError(BiMsg(Msg103A, Msg103E))
+            Exit Sub
         End If
 
         Dim Curdate As Integer

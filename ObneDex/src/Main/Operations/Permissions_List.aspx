@@ -39,7 +39,7 @@
         <asp:Button ID="btn_Add" runat="server" Text="إضافة / Add" />
         <asp:Button ID="btn_Edit" runat="server" Text="تعديل / Edit" />
         <asp:Button ID="btn_Del" runat="server" Text="حذف / Delete" OnClientClick="return confirm('Are you sure to delete this permission ?');" />
-        <asp:Button ID="btn_Post" runat="server" Text="اعتماد / Post" />
+        <asp:Button ID="btn_Post" runat="server" Text="اعتماد / Post" OnClientClick="return confirm('سيتم اعتماد هذه الحركة / This Record Will be Posted. Are you sure ?');" />
         <asp:GridView ID="gvPermissions" runat="server" AutoGenerateColumns="true" AutoGenerateSelectButton="true" />
     </form>
 </body>

@@ -70,7 +70,7 @@
             <asp:Label ID="Label44" runat="server" Text="التاريخ الجديد / New date" />
             <asp:TextBox ID="txtDateChangeAll" runat="server" AutoPostBack="true" />
             <asp:ImageButton ID="imgPopup3" runat="server" ImageUrl="~/Images/Calendar.png" CausesValidation="false" />
-            <asp:Button ID="Button1" runat="server" Text="تغيير / Change" />
+            <asp:Button ID="Button1" runat="server" Text="تغيير / Change" OnClientClick="return confirm('سيتم تغيير كل تاريخ الحركات / Transactions date will be changed. Are you sure ?');" />
         </asp:Panel>
         <asp:Panel ID="pnlAdd" runat="server" Visible="false">
             <table>
