@@ -50,8 +50,9 @@ Public Class Init_settings
  
 
     ''' <summary>
-    ''' Each ticked box runs one delete with no Where clause, so every row of that table goes. The
-    ''' deletes run in this fixed order. If no box is ticked, the click changes nothing.
+    ''' Each ticked box deletes the rows its label names: whole tables, or for the three transaction
+    ''' boxes the Emp_Trans rows in that state (and the posted days of Emp_Days with the posted ones).
+    ''' The deletes run in this fixed order. If no box is ticked, the click changes nothing.
     ''' </summary>
     Protected Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
@@ -64,35 +65,37 @@ Public Class Init_settings
         End If
 
         If CheckBox3.Checked Then
-            T11_AdoDB.Excute_SQL(Nothing, "Delete From Emp_Days;")
-        End If
-
-        If CheckBox4.Checked Then
-            T11_AdoDB.Excute_SQL(Nothing, "Delete From Emp_Trans;")
-        End If
-
-        If CheckBox5.Checked Then
             T11_AdoDB.Excute_SQL(Nothing, "Delete From Employees;")
         End If
 
-        If CheckBox6.Checked Then
-            T11_AdoDB.Excute_SQL(Nothing, "Delete From Emp_Vac;")
-        End If
-
-        If CheckBox7.Checked Then
-            T11_AdoDB.Excute_SQL(Nothing, "Delete From Table_01;")
-        End If
-
-        If CheckBox8.Checked Then
+        If CheckBox4.Checked Then
             T11_AdoDB.Excute_SQL(Nothing, "Delete From Table_02;")
         End If
 
-        If CheckBox9.Checked Then
+        If CheckBox5.Checked Then
+            T11_AdoDB.Excute_SQL(Nothing, "Delete From Times_b;")
             T11_AdoDB.Excute_SQL(Nothing, "Delete From Times_a;")
         End If
 
+        If CheckBox6.Checked Then
+            T11_AdoDB.Excute_SQL(Nothing, "Delete From Table_01;")
+        End If
+
+        If CheckBox7.Checked Then
+            T11_AdoDB.Excute_SQL(Nothing, "Delete From Emp_Trans Where (Posted=0) And (Check_in<>0) And (Check_out<>0);")
+        End If
+
+        If CheckBox8.Checked Then
+            T11_AdoDB.Excute_SQL(Nothing, "Delete From Emp_Trans Where (Check_in<>Check_out);")
+        End If
+
+        If CheckBox9.Checked Then
+            T11_AdoDB.Excute_SQL(Nothing, "Delete From Emp_Days;")
+            T11_AdoDB.Excute_SQL(Nothing, "Delete From Emp_Trans Where (Posted<>0);")
+        End If
+
         If CheckBox10.Checked Then
-            T11_AdoDB.Excute_SQL(Nothing, "Delete From Times_b;")
+            T11_AdoDB.Excute_SQL(Nothing, "Delete From Emp_Vac;")
         End If
 
 
