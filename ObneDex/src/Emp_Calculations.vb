@@ -161,6 +161,8 @@ Public Class Emp_Calculations
         Dim i, DayWeek As Integer
         For DayWeek = 0 To dest.Days.Length - 1
             dest.Days(DayWeek).Total_duty = orgin.Days(DayWeek).Total_duty
+            dest.Days(DayWeek).Is_Vac = orgin.Days(DayWeek).Is_Vac
+            dest.Days(DayWeek).Dur_ID = orgin.Days(DayWeek).Dur_ID
             For i = 0 To 4
                 dest.Days(DayWeek).TStart(i) = AsIntegerF(orgin.Days(DayWeek).TStart(i))
             Next

@@ -478,7 +478,7 @@ Partial Public Class TranactionsPost
                         ' Arriving anywhere inside the allowed late window makes the whole window
                         ' duty. This walks back over the contiguous 2 minutes before the arrival
                         ' and turns them into 6, so those minutes are not counted as late.
-                        While (Count1 >= 0) And (A(Count1) = 2)
+                        While (Count1 >= 0) AndAlso (A(Count1) = 2)
                             A(Count1) = 6   'Count1 Over
                             Dec(Count1)
                         End While
@@ -488,7 +488,7 @@ Partial Public Class TranactionsPost
                         ' Being present at any minute of the early-leave window turns the rest of
                         ' that window into duty. It walks forward over the contiguous 3 minutes,
                         ' so leaving inside the window is not counted as early leave.
-                        While (Count1 <= 1439) And (A(Count1) = 3)
+                        While (Count1 <= 1439) AndAlso (A(Count1) = 3)
                             A(Count1) = 6
                             Inc(Count1)
                         End While
@@ -524,14 +524,14 @@ Partial Public Class TranactionsPost
                         A(Count_) = 6   'Count_ Over->0
                     Case 2
                         Count1 = Count_
-                        While (Count1 >= 0) And (A(Count1) = 2)
+                        While (Count1 >= 0) AndAlso (A(Count1) = 2)
                             A(Count1) = 6   'Count1 Over
                             Dec(Count1)
                         End While
 
                     Case 3
                         Count1 = Count_
-                        While (Count1 <= 1439) And (A(Count1) = 3)
+                        While (Count1 <= 1439) AndAlso (A(Count1) = 3)
                             A(Count1) = 6
                             Inc(Count1)
                         End While
