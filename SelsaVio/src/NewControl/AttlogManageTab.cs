@@ -254,7 +254,8 @@ namespace SelsaVio.NewControl
         private void btnClearListLog_Click(object sender, EventArgs e)
         {
             // A running load stops at its next row, and the rows already shown are cleared now.
-            clearRequested = true;
+            // With no load running there is nothing to stop, so the next load is not cut short.
+            clearRequested = loadRunning;
             lvAttlogs.Items.Clear();
         }
 

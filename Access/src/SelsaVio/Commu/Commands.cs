@@ -292,7 +292,7 @@ namespace SelsaVio.Commu
         /// <summary>
         /// Maps the verification-mode code in an attendance record to readable text. Codes fall
         /// into two families, 0–25 with 200, and 128–150. Values in between, such as 26–127 or
-        /// 144–147, have no entry.
+        /// 145–147, have no entry.
         /// </summary>
         public static Dictionary<int, string> GetAttLogVerificationList()
         {
@@ -340,7 +340,7 @@ namespace SelsaVio.Commu
             list.Add(141, "PIN & Password & Finger");
             list.Add(142, "PIN Finger | Badge Finger");
             list.Add(143, "PIN | Badge");
-            list.Add(0, " Non-validation PIN or Non-validation Badge or  Non-val PIN | Non-val Badge");
+            list.Add(144, " Non-validation PIN or Non-validation Badge or  Non-val PIN | Non-val Badge");
             list.Add(148, "Face");
             list.Add(149, "Face & Card");
             list.Add(150, "Face & Pin");

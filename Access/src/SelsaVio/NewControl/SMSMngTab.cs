@@ -373,6 +373,10 @@ namespace SelsaVio.NewControl
             {
                 this.SMSMessageShow(5);
             }
+            else if (this.lstSMSInfo.SelectedItems.Count == 0)
+            {
+                this.SMSMessageShow(9);
+            }
             else
             {
                 DeviceCmdModel model = new DeviceCmdModel {
