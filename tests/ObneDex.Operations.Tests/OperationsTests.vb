@@ -76,6 +76,11 @@ Public Class OperationsTests
         Dim page As Page = u.Submit(open, "btn_Add", "ddlEmpName", open.OptionValue("ddlEmpName", "موظف 13"), "txtDate", Today.ToString("dd/MM/yyyy"), "txttimeIN", "10:00", "TxtTimeOut", "11:30", "txtRemarks", "Bank visit")
         Assert.Equal(Ymd(Today) & " 600 690 Bank visit", Site.Rows("SELECT Trans_date, Time_in, Time_out, Remarks FROM Table_03 WHERE Emp_id = 13"))
         Assert.Contains("Bank visit", page.Html)
+        ' One with no reason is refused, and posting asks in the browser first.
+        page = u.Submit(page, "btn_Add", "txttimeIN", "13:00", "TxtTimeOut", "14:00", "txtRemarks", "")
+        Assert.Contains("alert('You must enter permission reason.')", page.Html)
+        Assert.Equal("1", Site.Rows("SELECT COUNT(*) FROM Table_03 WHERE Emp_id = 13"))
+        Assert.Contains("return confirm(", Regex.Match(page.Html, "<input[^>]*name=""btn_Post""[^>]*>").Value)
     End Sub
 
     <Theory>

@@ -118,6 +118,9 @@ Public Class SetupPagesTests
         Assert.Contains("Select|201.0000|أحمد|Ahmad", Rows(page, "gvEmployees"))
         page = B.Submit(B.PostBack(page, "gvEmployees", "Select$" & RowIndex(page, "gvEmployees", "201.0000")), "btnDelete")
         Assert.Equal(-1, RowIndex(Open("SetupForms/Employees"), "gvEmployees", "201.0000"))
+        ' The import takes an Excel (.xls) file only.
+        page = B.Upload(B.PostBack(page, "cbReadFromFile", "", "cbReadFromFile", "on"), "btnImport", "FileUploader", "staff.txt", "Name_a" & vbTab & "Name_e")
+        Assert.Contains("alert('Only Excel (.xls) files can be imported')", page.Html)
     End Sub
 
     <Fact>
@@ -233,8 +236,14 @@ Public Class SetupPagesTests
     Public Sub InitializingDeletesTheTickedData()
         Site.Exec("INSERT INTO Clocks (Clock_ID, Clock_Name, Clock_Type, Connection_Type, Autopoll) VALUES (@p0, @p1, 1, 0, 0)", 9, "Old clock")
         Assert.NotEqual(-1, RowIndex(Open("SetupForms/Setup_Clock"), "gvClocks", "Old clock"))
-        B.Submit(Open("SetupForms/Init_settings"), "Button1", "CheckBox1", "on")
+        Site.Exec("INSERT INTO Employees (Emp_id, Firm_id, Dur_id, Name_a, Name_e) VALUES (77, 1, 77, N'باق', 'Kept')")
+        Site.Exec("INSERT INTO Table_01 (Vac_id, Month_id, Day_id, Description) VALUES (77, 2, 22, 'Founding day')")
+        Site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e) VALUES (77, N'مؤقت', 'Gone')")
+        Site.Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Check_in, Check_out) VALUES (77, 20260101, 1, 1, 1), (77, 20260102, 1, 1, 0)")
+        B.Submit(Open("SetupForms/Init_settings"), "Button1", "CheckBox1", "on", "CheckBox5", "on", "CheckBox7", "on")
         Assert.Empty(Rows(Open("SetupForms/Setup_Clock"), "gvClocks"))
+        ' Schedules and complete unposted transactions go; the employee, the holiday and the uncomplete day stay.
+        Assert.Equal("0 1 1 20260102", Site.Rows("SELECT (SELECT COUNT(*) FROM Times_a), (SELECT COUNT(*) FROM Employees WHERE Emp_id = 77), (SELECT COUNT(*) FROM Table_01 WHERE Vac_id = 77), Trans_date FROM Emp_Trans WHERE Emp_id = 77"))
     End Sub
 
     <Fact>
@@ -252,11 +261,19 @@ Public Class SetupPagesTests
         Uncheck(page, "$cb_CanOperate")
         page = B.PostBack(page, "gvTransList", "Update$" & row)
         Assert.Contains("Group_Sec", Rows(page, "gvTransList")(row + 1))
+        page = B.PostBack(page, "gvTransList", "Page$2")
+        row = RowIndex(page, "gvTransList", "Emp_List")
+        page = B.PostBack(page, "gvTransList", "Edit$" & row)
+        Uncheck(page, "$cb_CanAdd")
+        page = B.PostBack(page, "gvTransList", "Update$" & row)
 
         Dim c As New Browser(Site)
         c.LogIn("clerk", "456")
         Assert.EndsWith("/Default.aspx", c.Open("Main/SecForm/Group_User_Details.aspx").Url.AbsolutePath)
         Assert.EndsWith("/Main/SetupForms/GroupsList.aspx", c.Open("Main/SetupForms/GroupsList.aspx").Url.AbsolutePath)
+        ' Without the right to add employees, the import is refused too.
+        Dim import As Page = c.Submit(c.PostBack(c.Open("Main/SetupForms/Employees.aspx"), "cbReadFromFile", "", "cbReadFromFile", "on"), "btnImport")
+        Assert.Contains("alert('You have no premission to do this task')", import.Html)
         B.LogIn("admin", "123")
         Assert.EndsWith("/Main/SecForm/Group_User_Details.aspx", Open("SecForm/Group_User_Details").Url.AbsolutePath)
     End Sub

@@ -1,9 +1,25 @@
+Imports System.Data
 Imports Xunit
 Imports ObneDex
 
 ' The date, time, token and criteria rules the pages rest on (dates are yyyymmdd integers, times
 ' minutes after midnight).
 Public Class T11Tests
+
+    <Theory>
+    <InlineData(1)>
+    <InlineData(2)>
+    Public Sub PostingTurnsLateAndEarlyWindowsAtTheDaysEdgesIntoDuty(shiftType As Integer)
+        ' A late window from minute 0 (an overnight shift wrapped past midnight) and an early-leave
+        ' window up to minute 1439, each reached by a present minute.
+        Dim shift As New DataTable()
+        shift.Columns.Add("Shift_Type", GetType(Integer))
+        shift.Rows.Add(shiftType)
+        Dim minutes(1439) As Byte
+        minutes(0) = 2 : minutes(1) = 2 : minutes(1438) = 3 : minutes(1439) = 3
+        Call New TranactionsPost().StudyPeriod(shift.Rows(0), minutes, 1, 1439)
+        Assert.Equal("6 6 6 6", String.Join(" ", minutes(0), minutes(1), minutes(1438), minutes(1439)))
+    End Sub
 
     <Fact>
     Public Sub DatesRoundTripAsYyyymmddAndText()

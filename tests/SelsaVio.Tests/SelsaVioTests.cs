@@ -204,8 +204,11 @@ namespace SelsaVio.Tests
                     Press(sms, "btnSMSMngAdd");
                     ListViewItem saved = Find<ListView>(sms, "lstSMSInfo").Items.Cast<ListViewItem>().Single();
                     Assert.Equal("7", saved.Text);
-                    saved.Selected = true;
                     Find<ComboBox>(sms, "cbSMSDevSn").Text = "DEV1";
+                    saved.Selected = false;
+                    Press(sms, "btnSMSMngUpload");
+                    Assert.Equal("Queuing the SMS failed", Find<Label>(sms, "labSMSMsg").Text);
+                    saved.Selected = true;
                     Press(sms, "btnSMSMngUpload");
                     Assert.Equal("Upload done", Find<Label>(sms, "labSMSMsg").Text);
                     string command = Device(c => c.DownloadData(url + "getrequest?SN=DEV1"));
@@ -218,6 +221,8 @@ namespace SelsaVio.Tests
                 }
 
                 Control tab = Find<Control>(f, "AttlogManageTab");
+                // A clear with no load running does not cut the next load short.
+                Press(tab, "btnClearListAttLog");
                 Press(tab, "btnGetAllAttlog");
                 Assert.Equal(new[] { "1001 05/03/2024 08:01:02", "1002 05/03/2024 08:05:00" }, Find<ListView>(tab, "lvAttlogs").Items.Cast<ListViewItem>().Select(i => i.SubItems[2].Text + " " + i.SubItems[4].Text).OrderBy(s => s));
                 tab = Find<Control>(f, "UserMngTab");
