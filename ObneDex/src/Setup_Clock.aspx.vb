@@ -41,11 +41,12 @@ Public Class ClockSetup
             Response.Flush()
             Exit Sub
         End If
-        ' This runs on every request, postbacks included. The connection-type and grid handlers
-        ' run after Load and override this panel choice.
+        ' This runs on every request, postbacks included, and shows the panel of the selected
+        ' connection type. The connection-type and grid handlers run after Load and override it.
         PSerial.Visible = True
         PModem.Visible = False
         PTCPIP.Visible = False
+        DropDownList3_SelectedIndexChanged(sender, e)
         ' Lists load only on the first request. On postbacks the grid and drop-down keep their
         ' items from view state.
         If Not IsPostBack Then

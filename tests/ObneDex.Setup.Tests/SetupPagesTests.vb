@@ -217,6 +217,8 @@ Public Class SetupPagesTests
                      {page.Value("txtTerminalID"), page.Value("txtClockname"), page.Selected("ddlClocktype"), page.Selected("ddlConnType"), page.Value("txtTCPIPAddress"), page.Value("txtTCPPort")})
         page = B.Submit(page, "btnUpdate", "txtClockname", "Main gate")
         Assert.Contains("Select|7|Main gate", Rows(page, "gvClocks"))
+        ' The page after the update still shows the TCP/IP panel of the chosen type.
+        Assert.Contains("txtTCPIPAddress", page.Html)
         page = B.Submit(B.PostBack(page, "gvClocks", "Select$" & RowIndex(page, "gvClocks", "7")), "btnDelete")
         Assert.Equal(-1, RowIndex(Open("SetupForms/Setup_Clock"), "gvClocks", "7"))
     End Sub
