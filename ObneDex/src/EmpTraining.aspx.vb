@@ -49,7 +49,7 @@ Public Class EmpTraining
 
     Protected Sub ToDate_SelectionChanged(sender As Object, e As System.EventArgs) Handles ToDate.SelectionChanged
         txtEndDate.Text = T11.DateToString(T11.DateToInt(ToDate.SelectedDate))
-        txtPeriod.Text = T11.IntToStr(ToDate.SelectedDate.Subtract(Calendar1.SelectedDate).Days + 1)
+        txtPeriod.Text = T11.IntToStr(ToDate.SelectedDate.Subtract(T11.StrToDate(txtStartDate.Text)).Days + 1)
         ToDate.Visible = False
     End Sub
 

@@ -101,8 +101,8 @@ Partial Public Class EmpVacations
 
     Protected Sub ToDate_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToDate.SelectionChanged
         txtEndDate.Text = T11.DateToString(T11.DateToInt(ToDate.SelectedDate))
-        ' Counts from Calendar1's selected date, not from the text in txtStartDate.
-        Dim diff As Integer = ToDate.SelectedDate.Subtract(Calendar1.SelectedDate).Days
+        ' Counts from the start date in txtStartDate, whether picked, typed or loaded from a row.
+        Dim diff As Integer = ToDate.SelectedDate.Subtract(T11.StrToDate(txtStartDate.Text)).Days
         ' Adds one so both ends count as vacation days: 1 to 5 March gives a difference of 4 and a
         ' period of 5.
         txtPeriod.Text = T11.IntToStr(diff + 1)

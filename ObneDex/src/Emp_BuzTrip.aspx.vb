@@ -68,7 +68,7 @@ Public Class EmpBusinessTrips
 
     Protected Sub ToDate_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToDate.SelectionChanged
         txtEndDate.Text = T11.DateToString(T11.DateToInt(ToDate.SelectedDate))
-        txtPeriod.Text = T11.IntToStr((ToDate.SelectedDate - Calendar1.SelectedDate).Days + 1)
+        txtPeriod.Text = T11.IntToStr((ToDate.SelectedDate - T11.StrToDate(txtStartDate.Text)).Days + 1)
         ToDate.Visible = False
     End Sub
 

@@ -136,8 +136,8 @@ Public Class Permissions_List
         Dim EmpNo As Double = AscurrencyF(ddlEmpName.SelectedValue)
         Dim num As Integer = DCount("Table_03", "(Emp_id=" & AsString(EmpNo) & ")" _
             & " And(Trans_date = " & AsString(DateToInt(StrToDate(txtDate.Text))) & ")" _
-            & " and (((" & T_In & " >=Time_in   )and (" & T_out & " <= Time_out ) )" _
-            & "  or ((" & T_In & " <= Time_in )and (" & T_out & "<=Time_out ) )" _
+            & " and (((" & T_In & " >=Time_in   )and (" & T_In & " < Time_out ) )" _
+            & "  or ((" & T_In & " <= Time_in )and (" & T_out & ">Time_in ) )" _
             & " or ((" & T_In & " <= Time_in )and (" & T_out & ">= Time_out ) ))")
         If num > 0 Then
             RaiseError(BiMsg("التاريخ او الوقت مكرر", "Date or time repeated"))
@@ -215,6 +215,7 @@ Public Class Permissions_List
             RaiseError(BiMsg(MSG0001A, MSG0001E))
             Exit Sub
         End If
+        If gvPermissions.SelectedRow Is Nothing Then RaiseError(BiMsg("يجب اختيار موظف اولا", "You must select employee first.")) : Exit Sub
         Sure(BiMsg("سيتم اعتماد هذه الحركة", "This Record Will be Posted "))
 
         Dim YearPermissionsCount As Integer = CInt(DLookup("Employees", "YearPermissions", "Emp_id=" & SelectedEmpId()))
@@ -260,6 +261,7 @@ Public Class Permissions_List
 
             AddToLog(ex.Message, 0)
             Show_msg(ex.Message, "")
+            Exit Sub
         End Try
         RaiseError(BiMsg(Msg104A, Msg104E))
     End Sub

@@ -81,16 +81,29 @@ Public Class OperationsTests
         Assert.Contains("alert('You must enter permission reason.')", page.Html)
         Assert.Equal("1", Site.Rows("SELECT COUNT(*) FROM Table_03 WHERE Emp_id = 13"))
         Assert.Contains("return confirm(", Regex.Match(page.Html, "<input[^>]*name=""btn_Post""[^>]*>").Value)
+        ' One that starts inside it is refused, and one wholly before it is stored.
+        page = u.Submit(page, "btn_Add", "txttimeIN", "11:00", "TxtTimeOut", "12:30", "txtRemarks", "Overlap")
+        Assert.Contains("alert('Date or time repeated')", page.Html)
+        page = u.Submit(page, "btn_Add", "txttimeIN", "08:00", "TxtTimeOut", "09:00", "txtRemarks", "Early")
+        Assert.Equal("600 690|480 540", Site.Rows("SELECT Time_in, Time_out FROM Table_03 WHERE Emp_id = 13 ORDER BY Trans_id"))
+        ' Posting with no permission selected adds no time record.
+        page = u.Submit(u.Open("Main/Operations/Permissions_List.aspx"), "btn_Post", "ddlEmpName", open.OptionValue("ddlEmpName", "موظف 13"), "txtDate", Today.ToString("dd/MM/yyyy"), "txttimeIN", "15:00", "TxtTimeOut", "16:00", "txtRemarks", "Typed")
+        Assert.Contains("alert('You must select employee first.')", page.Html)
+        Assert.Equal("0", Site.Rows("SELECT COUNT(*) FROM Emp_Trans WHERE Emp_id = 13"))
     End Sub
 
     <Theory>
-    <InlineData("EmpVacations.aspx", 0)>
-    <InlineData("EmpTraining.aspx", 1)>
-    <InlineData("Emp_BuzTrip.aspx", 2)>
-    Public Sub AVacationTrainingOrBusinessTripIsAddedAndListed(url As String, transType As Integer)
+    <InlineData("EmpVacations.aspx", 0, "btnEndDate")>
+    <InlineData("EmpTraining.aspx", 1, "btnTodate")>
+    <InlineData("Emp_BuzTrip.aspx", 2, "btnToDate")>
+    Public Sub AVacationTrainingOrBusinessTripIsAddedAndListed(url As String, transType As Integer, endButton As String)
         Employee(20 + transType, CStr(200 + transType))
         Dim u As Browser = Site.Admin()
         Dim open As Page = u.Open("Main/Operations/" & url)
+        ' A typed start and an end picked in the calendar (its argument counts days from 1 January 2000) give the period.
+        Dim first As New Date(Today.Year, Today.Month, 1)
+        Dim picked As Page = u.PostBack(u.Submit(open, endButton, "txtStartDate", first.ToString("dd/MM/yyyy")), "ToDate", CStr((first.AddDays(2) - #1/1/2000#).Days))
+        Assert.Equal({first.AddDays(2).ToString("dd/MM/yyyy"), "3"}, {picked.Value("txtEndDate"), picked.Value("txtPeriod")})
         Dim page As Page = u.Submit(open, "btnAdd", "ddlEmpName", open.OptionValue("ddlEmpName", "موظف " & (20 + transType)),
                                    "txtStartDate", "01/03/2026", "txtPeriod", "3", "ddlVacType", "2", "txtDesc", "Entry " & url)
         Assert.Equal("20260301 20260303 3 2 " & transType, Site.Rows("SELECT nDate, EDate, Days, Vac_Type, Trans_Type FROM Emp_Vac WHERE Emp_ID = @p0", 20 + transType))
