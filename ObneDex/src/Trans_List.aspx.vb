@@ -612,7 +612,7 @@ Public Class TransList
                 CAccepted.Checked = True
 
                 txtRemPerm.Text = ""
-                DLEmpPermistion.SelectedValue = EmpTimes.Emp_id
+                DLEmpPermistion.SelectedValue = empID
                 rbstartday.Checked = True
                 rbDayEnd.Checked = False
                 pnlPerm.Visible = True
@@ -714,7 +714,7 @@ Public Class TransList
                     CAccepted.Checked = True
 
                     txtRemPerm.Text = ""
-                    DLEmpPermistion.SelectedValue = EmpTimes.Emp_id
+                    DLEmpPermistion.SelectedValue = empID
                     rbstartday.Checked = True
                     rbDayEnd.Checked = True
                     pnlPerm.Visible = True
@@ -741,7 +741,7 @@ Public Class TransList
                     LblError.Text = BiMsg(MSg100A, MSg100E)
                 Else
                     Dim MaxPerm As Integer = DLookup("Employees", "YearPermissions", "Emp_id=" & CurrToStr(AscurrencyF(ddlEmpName.SelectedValue)))
-                    If txtRemarks.Text = "" Then
+                    If txtRemPerm.Text = "" Then
                         LblError.Text = BiMsg(Msg102A, Msg102E)
 
 

@@ -30,6 +30,8 @@ Partial Public Class OperationsTests
         Dim page As Page = OnDate(u, "Main/Operations/Trans_List.aspx", "09/03/2026")
         page = u.Submit(u.Submit(u.PostBack(page, "gvTransList", "Select$0"), "btnAddPermission"), "mniAddStartofdayPermission1")
         Assert.Equal("20260309", page.Value("txtdatePrem"))
+        u.Submit(page, "btnAddPermn", "txttimeinPerm", "08:00", "txttimeOutPerm", "08:20", "txtRemPerm", "Late bus")
+        Assert.Equal("20260309 Late bus", Site.Rows("SELECT Trans_date, Remarks FROM Table_03 WHERE Emp_id = 52"))
     End Sub
 
     <Fact>
