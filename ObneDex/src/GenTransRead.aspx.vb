@@ -672,10 +672,10 @@ Public Class GenTransRead
             ' 0.
             For i = 0 To 9
                 CardNO = StrArray.Item(0) & "_" & Asstring(i) & ".s10"
-                If FileExists(GlobalModule.ProgPath & "Clock-Data\" & CardNO) Then
-                    Flags(i + 1) = "1"c
+                If FileExists(GlobalModule.ProgPath & "Files\Clock-Data\" & CardNO) Then
+                    Flags(i) = "1"c
                 Else
-                    Flags(i + 1) = "0"c
+                    Flags(i) = "0"c
                 End If
 
             Next
@@ -740,7 +740,7 @@ Public Class GenTransRead
         Dim EventState As String
         Dim DestDir As String
 
-        DestDir = SourceFile & "Files\"
+        DestDir = ExtractFileName(SourceFile)
 
         WM.UploadFile(GlobalModule.ProgPath & "Files\" & "Clock-Data\" & DestDir, SourceFile)
 
@@ -755,7 +755,7 @@ Public Class GenTransRead
 
 
         If T11_AdoDB.SameText(EventState, "Ok") Then
-            Call amDecrypt(GlobalModule.ProgPath & "Clock-Data\" & DestDir)
+            Call amDecrypt(GlobalModule.ProgPath & "Files\Clock-Data\" & DestDir)
         End If
 
     End Sub

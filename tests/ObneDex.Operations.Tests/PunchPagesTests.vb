@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Text.RegularExpressions
 Imports Xunit
 
@@ -64,6 +65,30 @@ Partial Public Class OperationsTests
         Dim read As Page = ReadFile("8", "551 1 20260330 0805" & vbCrLf & "551 1 20260330 1610" & vbCrLf)
         Assert.Contains("alert('Process complete ')", read.Html)
         Assert.Equal("485|970", Site.Rows("SELECT TransTime FROM Emp_ACTrans WHERE Emp_id = 55 ORDER BY TransTime"))
+    End Sub
+
+    <Fact>
+    Public Sub FingerprintsAndPasswordsFetchedFromAnAmanoClockAreWrittenIntoItsEmployeeFile()
+        Employee(57, "571")
+        Site.Exec("INSERT INTO Clocks (Clock_ID, Terminal_ID, Clock_Name, Clock_Type, Connection_Type, Settings, Autopoll) VALUES (71, 1, 'Amano', 7, 2, @p0, 0)",
+                  "IP Address =127.0.0.1" & vbCrLf & " TCP Port =4000" & vbCrLf & " User name=" & vbCrLf & " Password = " & vbCrLf)
+        ' The clock stand-in's folder (web.config's W4commsv.Device) holds its list of fingerprints (af) and passwords (um),
+        ' and finger 3 of employee 57.
+        Dim data As String = Path.Combine(Site.Root, "ObneDex", "src", "Files", "Clock-Data")
+        Dim device As String = Path.Combine(data, "W4commsv", "updata")
+        File.WriteAllText(Path.Combine(device, "wdgl.wds"), "57.0000,1,af,3" & vbCrLf & "57.0000,1,um,4321" & vbCrLf)
+        File.WriteAllText(Path.Combine(device, "57.0000_3.s10"), "finger")
+        Try
+            Dim u As Browser = Site.Admin()
+            Dim page As Page = u.Submit(u.PostBack(u.Open("Main/Operations/GenTransRead.aspx"), "ddlClockType", "", "ddlClockType", "7"), "btnDwnloadAmano")
+            u.Submit(page, "btnGetFingersFromAmano")
+            Assert.Contains("57.0000,57.0000,Employee 57,4321,0,1980-10-31,0,AAA57.0000,0001000000,0", File.ReadAllLines(Path.Combine(data, "wdda.wts")))
+        Finally
+            For Each f As String In {Path.Combine(device, "wdgl.wds"), Path.Combine(device, "57.0000_3.s10"), Path.Combine(data, "wdgl.wds"), Path.Combine(data, "wdgl.Txt"), Path.Combine(data, "57.0000_3.s10"), Path.Combine(data, "wdda.wts")}
+                File.Delete(f)
+            Next
+            If Directory.Exists(Path.Combine(data, "W4commsv", "dwdata")) Then Directory.Delete(Path.Combine(data, "W4commsv", "dwdata"), True)
+        End Try
     End Sub
 
     <Fact>
