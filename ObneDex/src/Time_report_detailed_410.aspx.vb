@@ -251,6 +251,7 @@ Public Class Time_report_detailed_410
         HttpContext.Current.Session("TimeDetails_db0") = UserDetailedDS
 
         HttpContext.Current.Session("TimeDetails_VarLisT") = Varlist
+        HttpContext.Current.Session("TimeDetails_Rep") = rpfn2
 
         e.UpdateProgress(CType(sender, ProgressBar).Maximum, "The task is done!")
     End Sub
@@ -266,7 +267,7 @@ Public Class Time_report_detailed_410
     End Sub
 
     Protected Sub btnPrev_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnPrev.Click
-        Dim rpfn2 As String = "Rep410-1".ToUpper
+        Dim rpfn2 As String = T11.AsstringF(HttpContext.Current.Session("TimeDetails_Rep"))
 
 
         Dim USD As DataTable

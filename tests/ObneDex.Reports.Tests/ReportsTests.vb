@@ -135,8 +135,12 @@ Public Class ReportsTests
         Day(52, #6/14/2021#, 480, 0, 30)
         Trans(52, #6/13/2021#, 1, 480, 960, 1, 1, 1)
         Trans(52, #6/14/2021#, 1, 480, 990, 1, 1, 1)
+        Trans(52, #6/14/2021#, 3, 1000, 1020, 1, 1, 1)
         Assert.Equal({"52.0000 | موظف 52 | Employee 52 | 20210614 | 480 | 990 |  |  | 480 | 0 | 30 | "},
                      Rows(Calculate("Time_report_detailed_410.aspx", "btnPrev", #6/13/2021#, #6/14/2021#, "CShowOverTime", "on")))
+        ' With the transactions expanded, the layout shows the third and fourth pairs too.
+        Assert.Equal({"52.0000 | موظف 52 | Employee 52 | 20210614 | 480 | 990 |  |  | 1000 | 1020 |  |  | 480 | 0 | 30 | "},
+                     Rows(Calculate("Time_report_detailed_410.aspx", "btnPrev", #6/13/2021#, #6/14/2021#, "CShowOverTime", "on", "CExpandTrans", "on")))
     End Sub
 
     <Fact>
