@@ -143,9 +143,13 @@ Public Class Change_Previous_Shifts
             Dim Sql1 As String = " Update [Emp_days]  Set " & MyCRI & " where " & Cri1
             Dim Sql2 As String = " Update [Emp_Trans]  Set " & MyCRI & " where " & Cri2
             ' Emp_days is updated first, then Emp_Trans, as two separate commands on one
-            ' connection.
-            ExecuteShiftUpdate(Sql1)
-            ExecuteShiftUpdate(Sql2)
+            ' connection, which is closed after both, or after a failed one.
+            Try
+                ExecuteShiftUpdate(Sql1)
+                ExecuteShiftUpdate(Sql2)
+            Finally
+                If DBconnection IsNot Nothing Then DBconnection.Close()
+            End Try
         End If
     End Sub
 

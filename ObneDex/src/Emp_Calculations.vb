@@ -333,7 +333,7 @@ Public Class Emp_Calculations
     End Function
 
 
-    Function IsEmpVacation(ByVal Emp_id As Double, ByVal EDate As Date, ByVal Vdays() As TVdays_, ByRef vacL() As TvacList_, ByRef ISbusinessTrip As Boolean, ByVal ISTraning As Boolean) As Boolean
+    Function IsEmpVacation(ByVal Emp_id As Double, ByVal EDate As Date, ByVal Vdays() As TVdays_, ByRef vacL() As TvacList_, ByRef ISbusinessTrip As Boolean, ByRef ISTraning As Boolean) As Boolean
         Dim i, X, id As Integer
         X = Vdays.Count
         X = Vdays.Count

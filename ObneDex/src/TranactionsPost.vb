@@ -798,7 +798,7 @@ Partial Public Class TranactionsPost
         Try
             ' First try an insert. If the insert throws, the same totals are written over the
             ' Emp_days row for that employee and date. Dur_id and Remarks are not part of that
-            ' update.
+            ' update, and the failed row is taken out of db3 so that later days are not held up.
             Me.db3.Rows.Add(dRdb3)   'This is Add without Update
             Me.db3Adapter.Update(Me.db3)
         Catch
@@ -809,7 +809,7 @@ Partial Public Class TranactionsPost
                             IntAsStrF(dRdb3("nDate")) & ")and(Emp_id =" & _
                             currAsStrF(dRdb1("Emp_id")) & ")"
             T11_AdoDB.Excute_SQL(Me.DBConn, ssql)
-
+            dRdb3.RejectChanges()
 
         End Try
 
@@ -1053,7 +1053,7 @@ Exit_L1:
         If SetupData.LinkToPayroll Then Me.PostToPayroll()
 
     End Sub
-    Public Function PostTransActions(ByVal ResetCounters As Boolean, ByVal pUser_ID As Integer, ByVal Isregistered As Boolean, ByRef UnPostedDelayedRecords As Integer, ByRef UnPostedOveRecords As Integer, ByRef Unpostedrecords As Integer, ByVal Uncompletedrecords As Integer, ByVal RightLeft As Boolean) As Boolean
+    Public Function PostTransActions(ByVal ResetCounters As Boolean, ByVal pUser_ID As Integer, ByVal Isregistered As Boolean, ByRef UnPostedDelayedRecords As Integer, ByRef UnPostedOveRecords As Integer, ByRef Unpostedrecords As Integer, ByRef Uncompletedrecords As Integer, ByVal RightLeft As Boolean) As Boolean
         Dim msgUnregA As String = "هذه النسخة غير مرخصة"
         Dim msgUnregE As String = "This is Unregistered Copy,for show only."
         ' An unregistered copy returns False before any database change.
@@ -1073,6 +1073,11 @@ Exit_L1:
         Me.Initialize(RightLeft)
         'Run exceplicitly
         Me.StartDoPost()
+        ' The counters DoPost left in the fields go back to the caller.
+        UnPostedDelayedRecords = Me.UnPostedDelayedRecords
+        UnPostedOveRecords = Me.UnPostedOveRecords
+        Unpostedrecords = Me.Unpostedrecords
+        Uncompletedrecords = Me.Uncompletedrecords
         PostTransActions = True
     End Function
 End Class ' TranactionsPost

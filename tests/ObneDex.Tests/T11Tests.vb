@@ -22,6 +22,17 @@ Public Class T11Tests
     End Sub
 
     <Fact>
+    Public Sub ATrainingDayIsToldApartFromAVacationDay()
+        ' Two days of training (Trans_Type 1) from 11 March 2024.
+        Dim days() As Emp_Calculations.TVdays_ = {New Emp_Calculations.TVdays_ With {.Emp_id = 7, .nDate = 20240311, .Days = 2, .VType = 1, .VTrans_type = 1}}
+        Dim vacations(0) As Emp_Calculations.TvacList_
+        Dim trip, training As Boolean
+        Assert.True(New Emp_Calculations().IsEmpVacation(7, New Date(2024, 3, 12), days, vacations, trip, training))
+        Assert.True(training)
+        Assert.False(trip)
+    End Sub
+
+    <Fact>
     Public Sub DatesRoundTripAsYyyymmddAndText()
         Assert.Equal(20240315, T11.DateToInt(New Date(2024, 3, 15)))
         Assert.Equal(New Date(2024, 2, 29), T11.IntToDate(20240229))
