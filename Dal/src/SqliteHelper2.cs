@@ -3396,7 +3396,7 @@ namespace Dal
             }
             if (!CheckIfTableFieldsExist(dbname, connection, "Device", "UserPicURLFunOn"))
             {
-                cmd.CommandText = "Alter table Device  add Clock_Serial varchar(1) DEFAULT '0';";
+                cmd.CommandText = "Alter table Device  add UserPicURLFunOn varchar(1) DEFAULT '0';";
                 cmd.ExecuteNonQuery();
 
             }

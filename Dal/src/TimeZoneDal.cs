@@ -378,14 +378,20 @@ namespace Dal
         }
 
         /// <summary>
-        /// Replace is done as delete then insert, not in one statement. If Add fails after the
-        /// delete, the old row is gone and 0 is returned. Because Add reassigns the ID, the
-        /// replaced record may come back under a different ID from the one deleted.
+        /// Replace is done as insert, then delete of the old row, then the new row takes the old ID,
+        /// so references to the ID stay valid. If Add fails, the old row is kept and 0 is returned.
         /// </summary>
         public int Update(string dbname, TimeZoneModel model)
         {
-            SqliteHelper2.Exec_S_Access(dbname, "delete from TimeZone  where [ID]=" + model.ID.ToString());
-            return Add(dbname, model);
+            int oldID = model.ID;
+            int result = Add(dbname, model);
+            if (result > 0)
+            {
+                SqliteHelper2.Exec_S_Access(dbname, "delete from TimeZone  where [ID]=" + oldID.ToString());
+                SqliteHelper2.Exec_S_Access(dbname, "update TimeZone set [ID]=" + oldID.ToString() + " where [ID]=" + model.ID.ToString());
+                model.ID = oldID;
+            }
+            return result;
         }
 
         /// <summary>

@@ -118,7 +118,8 @@ namespace Access.Tests
                 names.SelectedIndex = listed().ToList().IndexOf("Day");
                 Assert.Equal("18:00", times.Rows[0][2]);
                 // The standalone database "" is PushDB\Server.mdb, the database named "Server".
-                Assert.Equal(new[] { "24-Hour Accessible", "Day" }, SqliteHelper2.OpenRecordSet("Server", "select name from TimeZone order by id").Rows.Cast<DataRow>().Select(r => r[0].ToString()));
+                // The edited "Day" keeps its ID 2.
+                Assert.Equal(new[] { "1 24-Hour Accessible", "2 Day" }, SqliteHelper2.OpenRecordSet("Server", "select id, name from TimeZone order by id").Rows.Cast<DataRow>().Select(r => r[0] + " " + r[1]));
                 Assert.Equal(new[] { "Success!", "Success!", "Success!", "Do you want to delete this time slot?", "Operate success!" }, boxes.Texts);
             }
         }

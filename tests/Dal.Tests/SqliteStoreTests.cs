@@ -52,6 +52,20 @@ namespace Dal.Tests
         }
 
         [Fact]
+        public void OpeningAStoreWhoseDeviceTableIsOldAddsTheColumnsItLacks()
+        {
+            CommonClass.gConnRec.Iservermode = true;
+            using (SQLiteConnection old = new SQLiteConnection(SqliteHelper2.ConnString("t")))
+            {
+                old.Open();
+                new SQLiteCommand("create table Device (ID integer primary key, DevSN varchar(50))", old).ExecuteNonQuery();
+            }
+            SqliteHelper2.openDataBase("t").Close();
+            SqliteHelper2.openDataBase("t").Close();
+            Assert.Contains("UserPicURLFunOn", Column("select name from pragma_table_info('Device')"));
+        }
+
+        [Fact]
         public void RowsWrittenAreReadBackAndKeptOnlyInServerMode()
         {
             CommonClass.gConnRec.Iservermode = true;
