@@ -2952,7 +2952,7 @@ namespace Dal
                                                                        || sqliteDataReader.GetFieldType(i).ToString().ToUpper() == "System.Time".ToString().ToUpper()
                                                                        || sqliteDataReader.GetFieldType(i).ToString().ToUpper() == "System.DateTimeOffset".ToString().ToUpper())
                             {
-                                if (sqliteDataReader.GetOrdinal(fi) > 0)
+                                if (sqliteDataReader.GetOrdinal(fi) >= 0)
                                 {
                                     if (dat != "")
                                     {
@@ -2975,7 +2975,7 @@ namespace Dal
                                                                        || sqliteDataReader.GetFieldType(i).ToString().ToUpper() == "System.Real".ToString().ToUpper()
                                                                        || sqliteDataReader.GetFieldType(i).ToString().ToUpper() == "System.TinyInt".ToString().ToUpper())
                             {
-                                if (sqliteDataReader.GetOrdinal(fi) > 0)
+                                if (sqliteDataReader.GetOrdinal(fi) >= 0)
                                 {
                                     if (dat != "")
                                     {
@@ -2983,12 +2983,12 @@ namespace Dal
                                         dat += ",";
                                     }
                                     fields += "[" + fi + "]";
-                                    dat += sqliteDataReader.GetString(sqliteDataReader.GetOrdinal(fi));
+                                    dat += Convert.ToString(sqliteDataReader.GetValue(sqliteDataReader.GetOrdinal(fi)), System.Globalization.CultureInfo.InvariantCulture);
                                 }
                             }
                             else
                             {
-                                if (sqliteDataReader.GetOrdinal(fi) > 0)
+                                if (sqliteDataReader.GetOrdinal(fi) >= 0)
                                 {
                                     if (dat != "")
                                     {

@@ -95,6 +95,7 @@ Public Class Emp_Calculations
         dest.Total_DayTraining = orgin.Total_DayTraining
         dest.Total_DayBusinessTrip = orgin.Total_DayBusinessTrip
         dest.Total_DayEarlyExit = orgin.Total_DayEarlyExit
+        dest.Total_DayLate = orgin.Total_DayLate
         dest.VacList = orgin.VacList
     End Sub
 
@@ -922,6 +923,7 @@ Public Class Emp_Calculations
             EmpData(i).EmpNameE = Asstring(drEmp("Name_E"))
             EmpData(i).Badge = AsstringF(drEmp("Badge"))
             dStart = IntToDate(StrDate1)
+            dEnd = IntToDate(strDate2)
             While dStart <= dEnd
                 ISbusinessTrip = False
                 ISTraning = False
@@ -1009,7 +1011,7 @@ Public Class Emp_Calculations
             i4 = 0
             If Not sender Is Nothing Then e.UpdateProgress(0, "Running...")
 
-            sender.DataBind()
+            If Not sender Is Nothing Then sender.DataBind()
             For Each q In Dt.Rows
                 If Not sender Is Nothing Then
                     If e.IsStopped Then

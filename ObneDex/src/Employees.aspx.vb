@@ -121,7 +121,6 @@ Public Class Employeesaspx
         Me.dlReligion.SelectedValue = T11.AsstringF(T11.AsIntegerF(ds.Tables(0).Rows(0).Item(14).ToString()))
         Me.dlNational.SelectedValue = T11.AsstringF(T11.AsIntegerF(ds.Tables(0).Rows(0).Item(20).ToString()))
         Me.dlManagedDepart.SelectedValue = T11.AsstringF(T11.AsIntegerF(ds.Tables(0).Rows(0).Item(26).ToString()))
-        Me.dlManagedGroup.SelectedValue = T11.AsstringF(T11.AsIntegerF(ds.Tables(0).Rows(0).Item(27).ToString()))
 
         Me.txtEmpNameA.Text = ds.Tables(0).Rows(0).Item(3).ToString()
         Me.txtEmpNameE.Text = ds.Tables(0).Rows(0).Item(4).ToString()
@@ -210,7 +209,7 @@ Lb1:
                 Me.RaiseError(T11.BiMsg(MSG0001A, MSG0001E))
                 Exit Sub
             End If
-            strsql = "UPDATE Employees SET [Emp_id] = '" & SqlStr(Me.txtEmpID.Text) & "',Firm_id = '" & SqlStr(Me.dlDepartment.SelectedValue) & "', Dur_id = '" + SqlStr(Me.dlSchedule.SelectedValue) + "', Name_a = '" + SqlStr(Me.txtEmpNameA.Text) + "',Name_e = '" + SqlStr(Me.txtEmpNameE.Text) + "', Badge = '" + SqlStr(Me.txtBadgeID.Text) + "', UseOverTime = '" + Me.cbAllowOvertime.Checked.ToString + "',UseHourOverTime = '" & False & "', UseHoliday = '" + Me.cbAllowOvertimeHolidays.Checked.ToString + "', FixLate = '" + Me.cbAllowBalancing.Checked.ToString + "',Group_id = '" + SqlStr(Me.dlManagedGroup.SelectedValue) + "', AutoCheckOut = '" + Me.cbAutoCheckOut.Checked.ToString + "', Job_id = '" + SqlStr(Me.dlJob.SelectedValue) + "',Task_id = '" + SqlStr(Me.dlTask.SelectedValue) + "', Religion = '" + SqlStr(Me.dlReligion.SelectedValue) + "', Admin = '" + Me.cbEmpAccessControl.Checked.ToString + "',IgnorTransInShift = '" + Me.cbIgnoreTrans.Checked.ToString + "', AllowPermission = '" + Me.cbAllowPermission.Checked.ToString + "', YearPermissions = '" + SqlStr(Me.txtPermission.Text) + "',SerialAmano_id = '', National_id = '" + SqlStr(Me.dlNational.SelectedValue) + "', Iqama_id = '" + SqlStr(Me.txtIqamaID.Text) + "',Email = '" + SqlStr(Me.txtEmail.Text) + "', Password = '" + SqlStr(Me.txtPassword.Text) + "', IsManager = '" + Me.cbIsManager.Checked.ToString + "',AllowLogin = '" + Me.cbAllowLoging.Checked.ToString + "', Manage_Dept_ID = '" + SqlStr(Me.dlManagedDepart.SelectedValue) + "', Manage_Group_ID = '" + SqlStr(Me.dlManagedGroup.SelectedValue) + "' Where [Emp_id] = '" + SqlStr(Me.txtEmpID.Text) + "'"
+            strsql = "UPDATE Employees SET [Emp_id] = '" & SqlStr(Me.txtEmpID.Text) & "',Firm_id = '" & SqlStr(Me.dlDepartment.SelectedValue) & "', Dur_id = '" + SqlStr(Me.dlSchedule.SelectedValue) + "', Name_a = '" + SqlStr(Me.txtEmpNameA.Text) + "',Name_e = '" + SqlStr(Me.txtEmpNameE.Text) + "', Badge = '" + SqlStr(Me.txtBadgeID.Text) + "', UseOverTime = '" + Me.cbAllowOvertime.Checked.ToString + "',UseHourOverTime = '" + Me.cbAllowOvertime.Checked.ToString + "', UseHoliday = '" + Me.cbAllowOvertimeHolidays.Checked.ToString + "', FixLate = '" + Me.cbAllowBalancing.Checked.ToString + "',Group_id = '" + SqlStr(Me.dlManagedGroup.SelectedValue) + "', AutoCheckOut = '" + Me.cbAutoCheckOut.Checked.ToString + "', Job_id = '" + SqlStr(Me.dlJob.SelectedValue) + "',Task_id = '" + SqlStr(Me.dlTask.SelectedValue) + "', Religion = '" + SqlStr(Me.dlReligion.SelectedValue) + "', Admin = '" + Me.cbEmpAccessControl.Checked.ToString + "',IgnorTransInShift = '" + Me.cbIgnoreTrans.Checked.ToString + "', AllowPermission = '" + Me.cbAllowPermission.Checked.ToString + "', YearPermissions = '" + SqlStr(Me.txtPermission.Text) + "',SerialAmano_id = '', National_id = '" + SqlStr(Me.dlNational.SelectedValue) + "', Iqama_id = '" + SqlStr(Me.txtIqamaID.Text) + "',Email = '" + SqlStr(Me.txtEmail.Text) + "', Password = '" + SqlStr(Me.txtPassword.Text) + "', IsManager = '" + Me.cbIsManager.Checked.ToString + "',AllowLogin = '" + Me.cbAllowLoging.Checked.ToString + "', Manage_Dept_ID = '" + SqlStr(Me.dlManagedDepart.SelectedValue) + "', Manage_Group_ID = '" + SqlStr(Me.dlManagedGroup.SelectedValue) + "' Where [Emp_id] = '" + SqlStr(Me.txtEmpID.Text) + "'"
             If DBconnection Is Nothing Then
                 T11_AdoDB.InitConnection_2(DBconnection, GetConnectionStr)
             End If
@@ -372,7 +371,7 @@ Lb1:
                     da.Update(dsImport.Tables(0))
                 Catch ex As Exception
                     T11.AddToLog(formname & ":" & ex.Message, 0)
-
+                    dsImport.Tables(0).RejectChanges()
                 End Try
 
 Lb1:

@@ -369,9 +369,8 @@ Public Class GenTransRead
 
 
             Call ClockTrans.IntializeGenralVar(SetupData, IsRegistered(), ClockType, False, False)
-            ' The first clock row of the type is used; the selected clock is only checked for
-            ' being non-empty.
-            CUsrRow = DT.Rows(0)
+            ' The selected clock's row is used.
+            CUsrRow = DT.Select("Clock_ID=" & ddlClockid.SelectedValue)(0)
 
             Call ClockTrans.CopyClock(AsstringF(CUsrRow("Settings")), AsIntegerF(CUsrRow("Terminal_ID")), AsIntegerF(CUsrRow("Connection_Type")), AsIntegerF(CUsrRow("Clock_ID")))
 
@@ -427,10 +426,12 @@ Public Class GenTransRead
                     & "password=" & vbNewLine
         WM.LineZd(TcpAddress, StrHead)
 
-        ' The loop exits only on an ok reply; a clock that never answers keeps the request busy
-        ' here.
+        ' The wait ends on an ok reply; an Error reply, or none in 30 seconds, stops with a message.
+        Dim Deadline As Date = Now.AddSeconds(30)
         Do
-        Loop While T11.CompareText(WM.RunEvent, "ok") <> 0
+            System.Threading.Thread.Sleep(100)
+        Loop While T11.CompareText(WM.RunEvent, "ok") <> 0 AndAlso Not T11_AdoDB.SameText(WM.RunEvent, "Error") AndAlso Now < Deadline
+        If T11.CompareText(WM.RunEvent, "ok") <> 0 Then RaiseError(BiMsg("تعذر الاتصال بالآلة.", "Could not connect to the clock.")) : Throw New Exception("The clock did not answer.")
 
     End Sub
 
@@ -529,8 +530,11 @@ Public Class GenTransRead
 
             WM.LineZd(TcpAddress, zdStr)
 
+            Dim Deadline As Date = Now.AddSeconds(30)
             Do
-            Loop While T11.CompareText(WM.RunEvent, "ok") <> 0
+                System.Threading.Thread.Sleep(100)
+            Loop While T11.CompareText(WM.RunEvent, "ok") <> 0 AndAlso Not T11_AdoDB.SameText(WM.RunEvent, "Error") AndAlso Now < Deadline
+            If T11.CompareText(WM.RunEvent, "ok") <> 0 Then RaiseError(BiMsg("تعذر الاتصال بالآلة.", "Could not connect to the clock.")) : Throw New Exception("The clock did not answer.")
 
             WM.DwloadFile(SourceFile, "\\dwdata\wdda.wts")
             ' This waits while the transfer reports ok, that is, until RunEvent returns anything
@@ -813,8 +817,11 @@ Public Class GenTransRead
 
             WM.LineZd(TcpAddress, zdStr)
 
+            Dim Deadline As Date = Now.AddSeconds(30)
             Do
-            Loop While T11.CompareText(WM.RunEvent, "ok") <> 0
+                System.Threading.Thread.Sleep(100)
+            Loop While T11.CompareText(WM.RunEvent, "ok") <> 0 AndAlso Not T11_AdoDB.SameText(WM.RunEvent, "Error") AndAlso Now < Deadline
+            If T11.CompareText(WM.RunEvent, "ok") <> 0 Then RaiseError(BiMsg("تعذر الاتصال بالآلة.", "Could not connect to the clock.")) : Throw New Exception("The clock did not answer.")
             ' Order matters: wdgl is fetched before GetFingerPrints, which reads wdgl.txt. Then
             ' the fingerprint files come, and then wdda.wts, which must already exist, is
             ' rewritten.

@@ -216,6 +216,8 @@ Public Class Permissions_List
             Exit Sub
         End If
         If gvPermissions.SelectedRow Is Nothing Then RaiseError(BiMsg("يجب اختيار موظف اولا", "You must select employee first.")) : Exit Sub
+        ' The grid's Posted column (cell 8) shows a check box.
+        If CType(gvPermissions.SelectedRow.Cells(8).Controls(0), CheckBox).Checked Then RaiseError(BiMsg("تم اعتماد هذه الحركة من قبل", "This record is already posted.")) : Exit Sub
         Sure(BiMsg("سيتم اعتماد هذه الحركة", "This Record Will be Posted "))
 
         Dim YearPermissionsCount As Integer = CInt(DLookup("Employees", "YearPermissions", "Emp_id=" & SelectedEmpId()))

@@ -593,7 +593,7 @@ Public Class TClockTransRead
                     Else
                         Components(3) = Int2Str(StrToInt(Components(3)), 4)
                         Components(3) = Int2Str(CInt(Components(3)), 4)
-                        EmpRec.Trans_Time = (AsInteger(copy(Components(3), 1, 2)) * 60) + (AsInteger(copy(Components(3), 4, 2)))
+                        EmpRec.Trans_Time = (AsInteger(copy(Components(3), 1, 2)) * 60) + (AsInteger(copy(Components(3), 3, 2)))
                     End If
                     EmpRec.Clock_id = Clock_Setting.Clock_id
                     AddToTransFile(ToFile, EmpRec)
@@ -879,8 +879,8 @@ Public Class TClockTransRead
                         EmpRec.Trans_type = TTrans_Type.UnknownType
                     End If
                 End If
+                AddToTransFile(ToFile, EmpRec)
             End If
-            AddToTransFile(ToFile, EmpRec)
 1000:
         End While
         objReader.Dispose()
@@ -1011,6 +1011,7 @@ Public Class TClockTransRead
         End If
 
         Times = Nothing
+        Day = nDay_of_Week(TheDay)
         If Not LocateDatatable(QTimes_b, "(Dur_id=" & Asstring(Dur_id) & ")and (Day_id=" & Asstring(Day) & ")", Times) Then
             Return False
         End If
@@ -1020,7 +1021,6 @@ Public Class TClockTransRead
         t2 = Dr_E("nEnd_2") : t5 = Dr_E("nStart_2")
         t3 = Dr_E("nEnd_3") : t6 = Dr_E("nStart_3")
         t8 = Dr_E("nEnd_4") : t9 = Dr_E("nStart_4")
-        Day = nDay_of_Week(TheDay)
         Shift_Covered = LocateDatatable(QTimes_b, "(Dur_id=" & Asstring(Dur_id) & ")and (Day_id=" & Asstring(Day) & ")", Times)
         Dr_E = Times(0)
         Dim OpenShift As Boolean

@@ -618,11 +618,11 @@ Public Class TransList
                 pnlPerm.Visible = True
 
             Else
-                ' End-of-day reads the same edit-row controls RowUpdating reads, then prefills the
+                ' End-of-day reads the selected row's labels, as start-of-day does, then prefills the
                 ' panel from the day's last punch and latest scheduled end.
                 If sender Is mniAddEndofdayPermission1 Then
 
-                    FillDropDownList(ddlEmpName, "Select * from Employees Where Admin=0 Order By Emp_id", "Emp_id", "Name_a", Nothing)
+                    FillDropDownList(DLEmpPermistion, "Select * from Employees Where Admin=0 Order By Emp_id", "Emp_id", "Name_a", Nothing)
 
                     pnlPerm.Visible = True
 
@@ -645,11 +645,11 @@ Public Class TransList
                         RaiseError(BiMsg("يجب اختيار موظف اولا", "You must select employee first."))
                         Exit Sub
                     End If
-                    empID = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("EmP_ID_"), TextBox).Text()
-                    TransID = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("Trans_ID_"), TextBox).Text()
+                    empID = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("lbEmp_id_"), Label).Text()
+                    TransID = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("lbTrans_ID_"), Label).Text()
 
-                    TimeIn = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("Txtime_IN_"), TextBox).Text()
-                    Timeout = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("Txtime_Out_"), TextBox).Text()
+                    TimeIn = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("lbTime_IN_"), Label).Text()
+                    Timeout = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("lbTime_Out_"), Label).Text()
 
                     EmpTimes.Emp_id = CurrToStr(AscurrencyF(empID))
                     EmpTimes.FillTimes(curDate)
@@ -715,7 +715,7 @@ Public Class TransList
 
                     txtRemPerm.Text = ""
                     DLEmpPermistion.SelectedValue = empID
-                    rbstartday.Checked = True
+                    rbstartday.Checked = False
                     rbDayEnd.Checked = True
                     pnlPerm.Visible = True
 
@@ -820,15 +820,16 @@ Public Class TransList
 
 
                             If EmployeeLogin Then
-                                sql = sql & ",0" & "," & currAsStrF(UserSec.secEmp.Emp_ID)
+                                sql = sql & ",0" & "," & currAsStrF(UserSec.secEmp_.Emp_ID)
                                 If (Addrec) Then
-                                    If UserSec.secEmp.ISManager Then
-                                        sql = sql & "," & currAsStrF(UserSec.secEmp.Emp_ID)
+                                    If UserSec.secEmp_.ISManager Then
+                                        sql = sql & "," & currAsStrF(UserSec.secEmp_.Emp_ID)
                                     Else
 
                                         sql = sql & ",0"
                                     End If
-                                    sql = sql & "," & currAsStrF(UserSec.secEmp.Emp_ID)
+                                Else
+                                    sql = sql & ",0"
                                 End If
                             Else
                                 ' For non-employee logins, User_id is the signed-in user and both
@@ -854,7 +855,8 @@ Public Class TransList
                             If Dur_IDMan = 0 Then
                                 Dur_IDMan = DLookup("Employees", "Dur_id", "(Emp_id=" & CurrToStr(EmpTimes.Emp_id) & ")")
                             End If
-                            CTR.CorrectTransTimeOrder(TransEmpID, curDate, False, EmpTimes.Dur_id)
+                            TransEmpID = AscurrencyF(EmpTimes.Emp_id)
+                            CTR.CorrectTransTimeOrder(TransEmpID, curDate, False, Dur_IDMan)
                             Show_msg(BiMsg(Msg104A, Msg104E), "")
 
                         Else
@@ -871,10 +873,10 @@ Public Class TransList
                                     RaiseError(BiMsg("يجب اختيار موظف اولا", "You must select employee first."))
                                     Exit Sub
                                 End If
-                                empID = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("EmP_ID_"), TextBox).Text()
-                                TransID = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("Trans_ID_"), TextBox).Text()
-                                TimeIn = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("Txtime_IN_"), TextBox).Text()
-                                Timeout = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("Txtime_Out_"), TextBox).Text()
+                                empID = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("lbEmp_id_"), Label).Text()
+                                TransID = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("lbTrans_ID_"), Label).Text()
+                                TimeIn = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("lbTime_IN_"), Label).Text()
+                                Timeout = CType(gvTransList.Rows(gvTransList.SelectedIndex).FindControl("lbTime_Out_"), Label).Text()
 
                                 EmpTimes.Emp_id = CurrToStr(AscurrencyF(empID))
                                 EmpTimes.FillTimes(curDate)
@@ -962,15 +964,16 @@ Public Class TransList
 
 
                                 If EmployeeLogin Then
-                                    sql = sql & ",0" & "," & currAsStrF(UserSec.secEmp.Emp_ID)
+                                    sql = sql & ",0" & "," & currAsStrF(UserSec.secEmp_.Emp_ID)
                                     If (Addrec) Then
-                                        If UserSec.secEmp.ISManager Then
-                                            sql = sql & "," & currAsStrF(UserSec.secEmp.Emp_ID)
+                                        If UserSec.secEmp_.ISManager Then
+                                            sql = sql & "," & currAsStrF(UserSec.secEmp_.Emp_ID)
                                         Else
 
                                             sql = sql & ",0"
                                         End If
-                                        sql = sql & "," & currAsStrF(UserSec.secEmp.Emp_ID)
+                                    Else
+                                        sql = sql & ",0"
                                     End If
                                 Else
                                     sql = sql & "," & currAsStrF(UserSec.secEmp.Emp_ID) & ",0,0"
@@ -989,7 +992,8 @@ Public Class TransList
                                 If Dur_IDMan = 0 Then
                                     Dur_IDMan = DLookup("Employees", "Dur_id", "(Emp_id=" & CurrToStr(EmpTimes.Emp_id) & ")")
                                 End If
-                                CTR.CorrectTransTimeOrder(TransEmpID, curDate, False, EmpTimes.Dur_id)
+                                TransEmpID = AscurrencyF(EmpTimes.Emp_id)
+                                CTR.CorrectTransTimeOrder(TransEmpID, curDate, False, Dur_IDMan)
                                 Show_msg(BiMsg(Msg104A, Msg104E), "")
                             End If
                         End If

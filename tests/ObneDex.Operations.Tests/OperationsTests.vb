@@ -29,6 +29,7 @@ Public Class OperationsTests
     <Fact>
     Public Sub ReadingATransactionFileStoresItsPunchesAndTransListShowsThem()
         Employee(10, "101")
+        UnderTheUnregisteredLimit()
         Dim u As Browser = Site.Admin()
         ' An IDTI clock's file: yyyymmdd, hhmm and the badge in columns 17-32.
         Dim file As String = Ymd(Today) & " 0805   0000000000000101" & vbCrLf & Ymd(Today) & " 1602   0000000000000101" & vbCrLf
@@ -90,6 +91,13 @@ Public Class OperationsTests
         page = u.Submit(u.Open("Main/Operations/Permissions_List.aspx"), "btn_Post", "ddlEmpName", open.OptionValue("ddlEmpName", "موظف 13"), "txtDate", Today.ToString("dd/MM/yyyy"), "txttimeIN", "15:00", "TxtTimeOut", "16:00", "txtRemarks", "Typed")
         Assert.Contains("alert('You must select employee first.')", page.Html)
         Assert.Equal("0", Site.Rows("SELECT COUNT(*) FROM Emp_Trans WHERE Emp_id = 13"))
+        ' Posting the selected permission adds its time record once: a second post is refused.
+        For i As Integer = 1 To 2
+            page = u.Open("Main/Operations/Permissions_List.aspx")
+            page = u.Submit(u.PostBack(page, "gvPermissions", SelectOf(page, "Bank visit")), "btn_Post")
+        Next
+        Assert.Contains("alert('This record is already posted.')", page.Html)
+        Assert.Equal("600 690", Site.Rows("SELECT Time_in, Time_out FROM Emp_Trans WHERE Emp_id = 13"))
     End Sub
 
     <Theory>

@@ -33,6 +33,26 @@ Partial Public Class OperationsTests
         Assert.Equal("20260309", page.Value("txtdatePrem"))
         u.Submit(page, "btnAddPermn", "txttimeinPerm", "08:00", "txttimeOutPerm", "08:20", "txtRemPerm", "Late bus")
         Assert.Equal("20260309 Late bus", Site.Rows("SELECT Trans_date, Remarks FROM Table_03 WHERE Emp_id = 52"))
+        ' End of day, on the row as selected (not in edit mode): from the day's last punch to the shift's end.
+        page = OnDate(u, "Main/Operations/Trans_List.aspx", "09/03/2026")
+        page = u.Submit(u.Submit(u.PostBack(page, "gvTransList", "Select$0"), "btnAddPermission"), "mniAddEndofdayPermission1")
+        Assert.Equal("موظف 52", page.Selected("DLEmpPermistion"))
+        u.Submit(page, "btnAddPermn", "txtRemPerm", "Clinic")
+        Assert.Equal("1", Site.Rows("SELECT COUNT(*) FROM Table_03 WHERE Emp_id = 52 AND Remarks = 'Clinic' AND Time_out > 0"))
+    End Sub
+
+    <Fact>
+    Public Sub AnEmployeeSignedInSavesAPermissionInTransList()
+        Employee(58, "581")
+        Site.Exec("UPDATE Employees SET AllowLogin = 1, Password = 'pw58' WHERE Emp_id = 58")
+        Site.Exec("INSERT INTO Emp_Trans (Emp_id, Trans_date, Trans_id, Time_in, Time_out, Check_in, Check_out, Dur_id) VALUES (58, 20260323, 1, 500, 960, 1, 1, 1)")
+        Site.Admin()
+        Dim e As New Browser(Site)
+        e.Submit(e.Open("FormLogin.aspx"), "btnSinIn", "txtUserName", "58", "txtUserPassword", "pw58", "ch_EmpLog", "on")
+        Dim page As Page = OnDate(e, "Main/Operations/Trans_List.aspx", "23/03/2026")
+        page = e.Submit(e.Submit(e.PostBack(page, "gvTransList", "Select$0"), "btnAddPermission"), "mniAddStartofdayPermission1")
+        e.Submit(page, "btnAddPermn", "txtRemPerm", "Traffic")
+        Assert.Equal("Traffic True 0 58 0", Site.Rows("SELECT Remarks, Is_Accepted, User_id, CAST(Added_Emp_ID AS INT), CAST(Managed_Emp_ID AS INT) FROM Table_03 WHERE Emp_id = 58"))
     End Sub
 
     <Fact>
@@ -70,6 +90,8 @@ Partial Public Class OperationsTests
     <Fact>
     Public Sub FingerprintsAndPasswordsFetchedFromAnAmanoClockAreWrittenIntoItsEmployeeFile()
         Employee(57, "571")
+        ' A serial clock of the same type, listed first; the buttons work on the clock chosen.
+        Site.Exec("INSERT INTO Clocks (Clock_ID, Terminal_ID, Clock_Name, Clock_Type, Connection_Type, Settings, Autopoll) VALUES (70, 1, 'Amano serial', 7, 0, @p0, 0)", "COM=1" & vbCrLf & " Baude=9600" & vbCrLf)
         Site.Exec("INSERT INTO Clocks (Clock_ID, Terminal_ID, Clock_Name, Clock_Type, Connection_Type, Settings, Autopoll) VALUES (71, 1, 'Amano', 7, 2, @p0, 0)",
                   "IP Address =127.0.0.1" & vbCrLf & " TCP Port =4000" & vbCrLf & " User name=" & vbCrLf & " Password = " & vbCrLf)
         ' The clock stand-in's folder (web.config's W4commsv.Device) holds its list of fingerprints (af) and passwords (um),
@@ -80,9 +102,16 @@ Partial Public Class OperationsTests
         File.WriteAllText(Path.Combine(device, "57.0000_3.s10"), "finger")
         Try
             Dim u As Browser = Site.Admin()
-            Dim page As Page = u.Submit(u.PostBack(u.Open("Main/Operations/GenTransRead.aspx"), "ddlClockType", "", "ddlClockType", "7"), "btnDwnloadAmano")
-            u.Submit(page, "btnGetFingersFromAmano")
+            Dim page As Page = u.Submit(u.PostBack(u.Open("Main/Operations/GenTransRead.aspx"), "ddlClockType", "", "ddlClockType", "7"), "btnDwnloadAmano", "ddlClockid", "71")
+            u.Submit(page, "btnGetFingersFromAmano", "ddlClockid", "71")
             Assert.Contains("57.0000,57.0000,Employee 57,4321,0,1980-10-31,0,AAA57.0000,0001000000,0", File.ReadAllLines(Path.Combine(data, "wdda.wts")))
+            ' A clock that answers with an error stops the download with a message.
+            Directory.Move(Path.Combine(data, "W4commsv"), Path.Combine(data, "W4commsv.off"))
+            Try
+                Assert.Contains("alert('Could not connect to the clock.')", u.Submit(page, "btnDwnloadAmano", "ddlClockid", "71").Html)
+            Finally
+                Directory.Move(Path.Combine(data, "W4commsv.off"), Path.Combine(data, "W4commsv"))
+            End Try
         Finally
             For Each f As String In {Path.Combine(device, "wdgl.wds"), Path.Combine(device, "57.0000_3.s10"), Path.Combine(data, "wdgl.wds"), Path.Combine(data, "wdgl.Txt"), Path.Combine(data, "57.0000_3.s10"), Path.Combine(data, "wdda.wts")}
                 File.Delete(f)
@@ -94,9 +123,33 @@ Partial Public Class OperationsTests
     <Fact>
     Public Sub ReadingPunchesTypedInAndOutLogsThemForTheEmployeeAndCountsDays()
         Employee(56, "561")
-        Dim read As Page = ReadFile("6", "20260406,561,0800,1,0," & vbCrLf & "20260406,561,1600,1,1," & vbCrLf & "20260407,561,0805,1,0," & vbCrLf)
-        Assert.Equal("20260406 480|20260406 960|20260407 485", Site.Rows("SELECT Trans_date, TransTime FROM Emp_ACTrans WHERE Emp_id = 56 ORDER BY Trans_date, TransTime"))
-        Assert.Equal("2", read.Text("cDayCount"))
+        ' The last line is the export with spaces, badge first.
+        Dim read As Page = ReadFile("6", "20260406,561,0800,1,0," & vbCrLf & "20260406,561,1600,1,1," & vbCrLf & "20260407,561,0805,1,0," & vbCrLf & "561 20260408 0830 1 0" & vbCrLf)
+        Assert.Equal("20260406 480|20260406 960|20260407 485|20260408 510", Site.Rows("SELECT Trans_date, TransTime FROM Emp_ACTrans WHERE Emp_id = 56 ORDER BY Trans_date, TransTime"))
+        Assert.Equal("3", read.Text("cDayCount"))
+    End Sub
+
+    <Fact>
+    Public Sub ANightShiftsCheckOutAfterMidnightClosesTheDayBefore()
+        Site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Total_duty, Shift_Type) VALUES (3, N'ليلي', 'Night shift', 480, 1)")
+        For d As Integer = 1 To 7
+            Site.Exec("INSERT INTO Times_b (Dur_id, Day_id, Total_duty, BeginIn_1, nStart_1, EndIn_1, BeginOut_1, nEnd_1, EndOut_1) VALUES (3, @p0, 480, 1260, 1320, 1380, 300, 360, 480)", d)
+        Next
+        Employee(59, "591")
+        Site.Exec("UPDATE Employees SET Dur_id = 3 WHERE Emp_id = 59")
+        ReadFile("6", "20260413,591,2200,1,0," & vbCrLf & "20260414,591,0600,1,1," & vbCrLf)
+        Assert.Equal("20260413 1320 360 True", Site.Rows("SELECT Trans_date, Time_in, Time_out, OverLap FROM Emp_Trans WHERE Emp_id = 59"))
+    End Sub
+
+    <Fact>
+    Public Sub ReadingAnAmanoMultimediaFileTakesOnlyItsPunchRecords()
+        Employee(60, "601")
+        UnderTheUnregisteredLimit()
+        Dim u As Browser = Site.Admin()
+        Dim file As String = "4120260420090000010000000601XYZ" & vbCrLf & "3120260420081500010000000601XYZ" & vbCrLf & "5520260420170000010000000601XYZ" & vbCrLf
+        Dim read As Page = u.Upload(u.Open("Main/Operations/GenTransRead.aspx"), "btnRead", "FileUploader", "amano.txt", file, "ddlClockType", "7", "cbReadFromFile", "on", "cbIsmultimediafile", "on")
+        Assert.Equal("495", Site.Rows("SELECT TransTime FROM Emp_ACTrans WHERE Emp_id = 60"))
+        Assert.Equal("1", read.Text("cProcesedTrans"))
     End Sub
 
     <Fact>
@@ -122,8 +175,17 @@ Partial Public Class OperationsTests
     End Function
 
     Private Function ReadFile(clockType As String, content As String) As Page
+        UnderTheUnregisteredLimit()
         Dim u As Browser = Site.Admin()
         Return u.Upload(u.Open("Main/Operations/GenTransRead.aspx"), "btnRead", "FileUploader", "punches.txt", content, "ddlClockType", clockType, "cbReadFromFile", "on")
     End Function
+
+    ''' <summary>
+    ''' An unregistered copy reads punches only while Emp_Trans holds at most RegRecordCount (20) rows, so the
+    ''' rows the other tests left go first.
+    ''' </summary>
+    Private Sub UnderTheUnregisteredLimit()
+        Site.Exec("DELETE FROM Emp_Trans")
+    End Sub
 
 End Class

@@ -105,17 +105,21 @@ Public Class SetupPagesTests
 
     <Fact>
     Public Sub EmployeesPageAddsFindsEditsAndDeletesAnEmployee()
+        Site.Exec("INSERT INTO Table_02 (Group_id, Name_a, Name_e) VALUES (@p0, @p1, @p2)", 43, "المخازن", "Stores")
         Dim page As Page = Open("SetupForms/Employees")
         page = B.Submit(page, "btnAdd", "txtEmpID", "201", "txtBadgeID", "201", "txtEmpNameA", "أحمد", "txtEmpNameE", "Ahmed",
-                                        "dlDepartment", page.OptionValue("dlDepartment", "الإدارة العامة"), "dlNational", "0")
+                                        "dlDepartment", page.OptionValue("dlDepartment", "الإدارة العامة"), "dlNational", "0", "dlManagedGroup", "0")
         Assert.Contains("Select|201.0000|أحمد|Ahmed", Rows(page, "gvEmployees"))
         page = B.Submit(page, "btnSearch", "SearchBy", "rbName", "txtSearch", "Ahm%")
         Assert.Equal({"|Emp_id|Name_a|Name_e", "Select|201.0000|أحمد|Ahmed"}, Rows(page, "gvEmployees"))
+        ' GroupsList puts him in a group, which leaves the group he manages as it was.
+        Site.Exec("UPDATE Employees SET Group_id = 43 WHERE Emp_id = 201")
         page = B.PostBack(page, "gvEmployees", "Select$0")
         Assert.Equal("201", page.Value("txtBadgeID"))
         Assert.Equal("الإدارة العامة", page.Selected("dlDepartment"))
-        page = B.Submit(page, "btnUpdate", "txtEmpNameE", "Ahmad")
+        page = B.Submit(page, "btnUpdate", "txtEmpNameE", "Ahmad", "cbAllowOvertime", "on")
         Assert.Contains("Select|201.0000|أحمد|Ahmad", Rows(page, "gvEmployees"))
+        Assert.Equal("43 True True", Site.Rows("SELECT Group_id, UseOverTime, UseHourOverTime FROM Employees WHERE Emp_id = 201"))
         page = B.Submit(B.PostBack(page, "gvEmployees", "Select$" & RowIndex(page, "gvEmployees", "201.0000")), "btnDelete")
         Assert.Equal(-1, RowIndex(Open("SetupForms/Employees"), "gvEmployees", "201.0000"))
         ' The import takes an Excel (.xls) file only.

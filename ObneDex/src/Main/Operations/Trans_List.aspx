@@ -34,8 +34,8 @@
             <table>
                 <tr>
                     <td colspan="2"><asp:Label ID="Label1" runat="server" Text="إذن / Permission" />
-                        <asp:RadioButton ID="rbstartday" runat="server" Text="بداية اليوم / Start of day" />
-                        <asp:RadioButton ID="rbDayEnd" runat="server" Text="نهاية اليوم / End of day" /></td>
+                        <asp:RadioButton ID="rbstartday" runat="server" GroupName="PermDay" Text="بداية اليوم / Start of day" />
+                        <asp:RadioButton ID="rbDayEnd" runat="server" GroupName="PermDay" Text="نهاية اليوم / End of day" /></td>
                 </tr>
                 <tr>
                     <td><asp:Label ID="Label4" runat="server" Text="الموظف / Employee" /></td>
