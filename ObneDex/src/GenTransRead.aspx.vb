@@ -520,21 +520,7 @@ Public Class GenTransRead
 
             TcpPort = clocksetting.TcpPort
 
-            WM.NetPort = TcpPort
-            WM.OverTime = 0 'no Action
-            WM.LPath = GlobalModule.ProgPath & "Files\"
-
-            Dim zdStr As String = "Line =" & vbNewLine & "id =" & vbNewLine _
-                    & "card =" & vbNewLine _
-                    & "password=" & vbNewLine
-
-            WM.LineZd(TcpAddress, zdStr)
-
-            Dim Deadline As Date = Now.AddSeconds(30)
-            Do
-                System.Threading.Thread.Sleep(100)
-            Loop While T11.CompareText(WM.RunEvent, "ok") <> 0 AndAlso Not T11_AdoDB.SameText(WM.RunEvent, "Error") AndAlso Now < Deadline
-            If T11.CompareText(WM.RunEvent, "ok") <> 0 Then RaiseError(BiMsg("تعذر الاتصال بالآلة.", "Could not connect to the clock.")) : Throw New Exception("The clock did not answer.")
+            Call amConnect(TcpAddress, TcpPort)
 
             WM.DwloadFile(SourceFile, "\\dwdata\wdda.wts")
             ' This waits while the transfer reports ok, that is, until RunEvent returns anything
@@ -789,7 +775,6 @@ Public Class GenTransRead
     Public Sub GetFingersFromAmano(ByVal clocksetting As GenTypes.TClock_Setting)
 
         Dim SourceFile As String
-        Dim zdStr As String
         Dim TcpAddress As String
         Dim TCPPort As Integer
 
@@ -807,21 +792,7 @@ Public Class GenTransRead
 
             TcpPort = clocksetting.TcpPort
 
-            WM.NetPort = TcpPort
-            WM.OverTime = 0 'no Action
-            WM.LPath = GlobalModule.ProgPath & "Files\"
-
-            zdStr = "Line =" & vbNewLine & "id =" & vbNewLine _
-                    & "card =" & vbNewLine _
-                    & "password=" & vbNewLine
-
-            WM.LineZd(TcpAddress, zdStr)
-
-            Dim Deadline As Date = Now.AddSeconds(30)
-            Do
-                System.Threading.Thread.Sleep(100)
-            Loop While T11.CompareText(WM.RunEvent, "ok") <> 0 AndAlso Not T11_AdoDB.SameText(WM.RunEvent, "Error") AndAlso Now < Deadline
-            If T11.CompareText(WM.RunEvent, "ok") <> 0 Then RaiseError(BiMsg("تعذر الاتصال بالآلة.", "Could not connect to the clock.")) : Throw New Exception("The clock did not answer.")
+            Call amConnect(TcpAddress, TcpPort)
             ' Order matters: wdgl is fetched before GetFingerPrints, which reads wdgl.txt. Then
             ' the fingerprint files come, and then wdda.wts, which must already exist, is
             ' rewritten.
