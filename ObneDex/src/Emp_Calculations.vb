@@ -657,7 +657,7 @@ Public Class Emp_Calculations
             Next
         End If
 
-        e.UpdateProgress(sender.Maximum, "The task is done!")
+        If Not sender Is Nothing Then e.UpdateProgress(sender.Maximum, "The task is done!")
 
     End Sub
     Public Sub FillEmpTotalData(ByRef DsEmpList As DataTable, ByVal StrDate1 As String, ByVal strDate2 As String, ByVal Cri As String, ByRef sender As EO.Web.ProgressBar, ByRef e As EO.Web.ProgressTaskEventArgs)

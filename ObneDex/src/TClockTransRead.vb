@@ -1441,7 +1441,7 @@ Public Class TClockTransRead
     ''' <summary>
     ''' Row lookup used with UseBeginEndShifts, where FindShiftNum's shift number serves as
     ''' Trans_id. ADate is ByVal, so a move back one day is not passed to the caller. A new row is
-    ''' only added to DSEmp_Trans; no adapter Update runs here.
+    ''' added to DSEmp_Trans and saved at once, so the caller's SQL update finds it.
     ''' </summary>
     Public Function FindTransX(ByVal EmpID As Double, ByVal ADate As Integer, ByRef ATime As Integer, ByVal Dur_Id As Integer, ByRef drrow As System.Data.DataRow) As Boolean
 
@@ -1483,6 +1483,7 @@ Public Class TClockTransRead
             DR("Photo_out") = ""
             DR("Dur_id") = DLookup("Employees", "Dur_id", "Emp_id=" & CurrToStr(EmpID))
             DSEmp_Trans.Rows.Add(DR)
+            TransAdapter.Update(DSEmp_Trans)
             drrow = DR
             Return True
         Else
@@ -1897,7 +1898,7 @@ Public Class TClockTransRead
                     dr = DSEmp_Trans.NewRow
                     dr("Posted") = 0
                     If TimeArr(i).Permission Then dr("Permission") = 1 Else dr("Permission") = 0
-                    If TimeArr(i).Edited Then dr("ManualEdit") = 1 Else dr("ManualEdit") = 1
+                    If TimeArr(i).Edited Then dr("ManualEdit") = 1 Else dr("ManualEdit") = 0
                     dr("Emp_id") = EmpID
                     dr("Dur_ID") = TimeArr(i).Dur_ID
                     dr("Trans_date") = ADate
@@ -1927,8 +1928,8 @@ Public Class TClockTransRead
                         If Not i = TimeArr.Length - 1 Then
                             dr("Check_out") = 1
                             dr("Time_out") = TimeArr(i + 1).Trans_Time
-                            dr("out_deviceId") = TimeArr(i).Device_Id
-                            dr("Photo_out") = TimeArr(i).EmpPhoto
+                            dr("out_deviceId") = TimeArr(i + 1).Device_Id
+                            dr("Photo_out") = TimeArr(i + 1).EmpPhoto
                             dr("Remarks") = TimeArr(i).Rem_
                             If Not TimeArr(i).OverLap Then
                                 If TimeArr(i + 1).OverLap Then dr("OverLap") = 1 Else dr("OverLap") = 0
@@ -2288,13 +2289,13 @@ Public Class TClockTransRead
                 EmpRec.Trans_type = TTrans_Type.UnknownType
             End If
 
-            If SetupData.UseBeginEndShifts And Not NextDay Then
+            If SetupOptions.UseBeginEndShifts And Not NextDay Then
 
                 ' With UseBeginEndShifts the punch is booked by window. Inside an in window it
                 ' sets Time_in, and inside an out window it sets Time_out. Otherwise only the raw
                 ' log is written.
                 If FindTransX(AsFloat(Emp_Id), CurrentDate, tmptrans_time, Dur_ID, drn) Then
-                    If LocateDatatable(DSEmp_Trans, "(Emp_id=" & CurrToStr(EmpRec.Emp_id) & ")and (Trans_Date=" & IntToStr(CurrentDate) & ")", Times) Then
+                    If LocateDatatable(DSEmp_Trans, "(Emp_id=" & CurrToStr(EmpRec.Emp_id) & ")and (Trans_Date=" & IntToStr(CurrentDate) & ")and (Trans_id=" & Asstring(drn("Trans_id")) & ")", Times) Then
                         drn = Times(0)
                     End If
                     If ISCheckIN(AsFloat(Emp_Id), CurrentDate, tmptrans_time, Dur_ID) Then
@@ -2380,7 +2381,7 @@ Public Class TClockTransRead
         End If
 
         ' Without begin/end windows, the whole day is re-sorted and re-paired after every punch.
-        If Not SetupData.UseBeginEndShifts Then
+        If Not SetupOptions.UseBeginEndShifts Then
             If dr("AutoCheckOut") Is Nothing Then
                 CorrectTransTimeOrder(AsFloat_(dr("Emp_id")), CurrentDate, False, Dur_ID)
             Else

@@ -94,7 +94,7 @@ Partial Public Class TranactionsPost
 
     Private Sql5 As String = "Select Emp_id, nDate, Total_Over, Total_Late, Posted  " & _
                 " From Emp_days " & _
-                " Where    (Emp_id = :Emp_id) and (Posted= 0) and    ((Total_over<>0) or (Total_Late<>0))" & _
+                " Where    (Emp_id = 0) and (Posted= 0) and    ((Total_over<>0) or (Total_Late<>0))" & _
                 "   order by      Emp_id,     nDate "
 
 

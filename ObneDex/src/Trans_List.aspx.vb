@@ -260,7 +260,7 @@ Public Class TransList
                 & "[Check_out]=" & IIf(Trim(Txtime_Out_) <> "", "1", "0") _
                 & "  , [ManualEdit]=1 " _
                 & " where ([Emp_id]= " & CurrToStr(AscurrencyF(EmP_ID_)) _
-                & ")and ([Trans_date]=" & AsstringF(Curdate) & "  )" _
+                & ")and ([Trans_date]=" & AsstringF(IIf(Setupdata.UseHijri, ConvertDate(Curdate), Curdate)) & "  )" _
                 & " and ([Trans_id]= " & IntToStr(AsIntegerF(Trans_ID_)) & " )"
             Excute_SQL(conn, sql)
 
@@ -287,7 +287,7 @@ Public Class TransList
 
             EmP_ID_ = CType(gvTransList.Rows(e.RowIndex).FindControl("lbEmp_id_"), Label).Text()
             Trans_ID_ = CType(gvTransList.Rows(e.RowIndex).FindControl("lbTrans_ID_"), Label).Text()
-            sql = " Delete From Emp_Trans Where (Emp_id=" & CurrToStr(AscurrencyF(EmP_ID_)) & ") And (Trans_date=" & AsstringF(Curdate) _
+            sql = " Delete From Emp_Trans Where (Emp_id=" & CurrToStr(AscurrencyF(EmP_ID_)) & ") And (Trans_date=" & AsstringF(IIf(Setupdata.UseHijri, ConvertDate(Curdate), Curdate)) _
             & ") And (Trans_id=" & IntToStr(AsIntegerF(Trans_ID_)) _
             & ")"
 

@@ -131,10 +131,7 @@ Partial Public Class OperationsTests
 
     <Fact>
     Public Sub ANightShiftsCheckOutAfterMidnightClosesTheDayBefore()
-        Site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Total_duty, Shift_Type) VALUES (3, N'ليلي', 'Night shift', 480, 1)")
-        For d As Integer = 1 To 7
-            Site.Exec("INSERT INTO Times_b (Dur_id, Day_id, Total_duty, BeginIn_1, nStart_1, EndIn_1, BeginOut_1, nEnd_1, EndOut_1) VALUES (3, @p0, 480, 1260, 1320, 1380, 300, 360, 480)", d)
-        Next
+        Schedule(3, "ليلي", "Night shift", "1260, 1320, 1380, 300, 360, 480")
         Employee(59, "591")
         Site.Exec("UPDATE Employees SET Dur_id = 3 WHERE Emp_id = 59")
         ReadFile("6", "20260413,591,2200,1,0," & vbCrLf & "20260414,591,0600,1,1," & vbCrLf)
@@ -153,6 +150,29 @@ Partial Public Class OperationsTests
     End Sub
 
     <Fact>
+    Public Sub PunchesReadOutOfOrderArePairedAgainWithTheCheckOutsPhotoAndNotMarkedEdited()
+        Employee(61, "611")
+        ReadFile("7", "611,2026-04-21 08:00,0,0,0,0,in.jpg" & vbCrLf & "611,2026-04-21 16:00,0,0,0,0,late.jpg" & vbCrLf & "611,2026-04-21 12:00,0,0,0,0,out.jpg" & vbCrLf)
+        Assert.Equal("480 720 in.jpg out.jpg False|960  late.jpg  False", Site.Rows("SELECT Time_in, Time_out, Photo_in, Photo_out, ManualEdit FROM Emp_Trans WHERE Emp_id = 61 ORDER BY Trans_id"))
+    End Sub
+
+    <Fact>
+    Public Sub WithBeginAndEndWindowsEachPeriodsPunchesGoToItsOwnRecordAndOneOutsideIsOnlyLogged()
+        Schedule(4, "مقسم", "Split shift", "420, 480, 540, 660, 720, 750", "765, 780, 840, 960, 1020, 1080")
+        Employee(62, "621")
+        Site.Exec("UPDATE Employees SET Dur_id = 4 WHERE Emp_id = 62")
+        Dim u As Browser = Site.Admin()
+        u.Submit(u.PostBack(u.Open("Main/SetupForms/RecordOptions_Edit.aspx"), "Menu1", "2"), "btnOk", "cbUseBeginEndShifts", "on")
+        Try
+            ReadFile("7", String.Join(vbCrLf, Array.ConvertAll({"08:05", "10:00", "12:00", "13:00", "17:00"}, Function(t) "621,2026-04-22 " & t & ",0,0,0,0,")))
+        Finally
+            Site.Exec("UPDATE Settings SET Setting_value = 'False' WHERE Setting_name = 'UseBeginEndShifts'")
+        End Try
+        Assert.Equal("1 485 720|2 780 1020", Site.Rows("SELECT Trans_id, Time_in, Time_out FROM Emp_Trans WHERE Emp_id = 62 ORDER BY Trans_id"))
+        Assert.Equal("485|600|720|780|1020", Site.Rows("SELECT TransTime FROM Emp_ACTrans WHERE Emp_id = 62 ORDER BY TransTime"))
+    End Sub
+
+    <Fact>
     Public Sub AccessControlSetsTheChosenClockAndReadsAllTenUnlockGroups()
         For Each c As String() In {New String() {"21", "Front door", "4381"}, New String() {"22", "Back door", "4382"}}
             Site.Exec("INSERT INTO Clocks (Clock_ID, Terminal_ID, Clock_Name, Clock_Type, Connection_Type, Settings) VALUES (@p0, '1', @p1, 6, 2, @p2)", c(0), c(1), "IP=127.0.0.1" & vbCrLf & "Port=" & c(2) & vbCrLf & "User=" & vbCrLf & "Password=")
@@ -167,6 +187,20 @@ Partial Public Class OperationsTests
         Assert.Contains("0700-1500", u.Submit(unlock, "cmdTzInfo0", "txtTzIndex", "4").Html)
         Dim front As Page = u.Submit(u.Submit(unlock, "btnOk", "CmbClocks", "21"), "cmdTzInfo0", "txtTzIndex", "4")
         Assert.DoesNotContain("0700-1500", front.Html)
+    End Sub
+
+    ''' <summary>
+    ''' A schedule of seven equal days. Each period gives BeginIn, nStart, EndIn, BeginOut, nEnd and EndOut.
+    ''' </summary>
+    Private Sub Schedule(durId As Integer, nameA As String, nameE As String, ParamArray periods As String())
+        Dim columns As String = ""
+        For p As Integer = 1 To periods.Length
+            columns &= String.Format(", BeginIn_{0}, nStart_{0}, EndIn_{0}, BeginOut_{0}, nEnd_{0}, EndOut_{0}", p)
+        Next
+        Site.Exec("INSERT INTO Times_a (Dur_id, Name_a, Name_e, Total_duty, Shift_Type) VALUES (@p0, @p1, @p2, 480, 1)", durId, nameA, nameE)
+        For d As Integer = 1 To 7
+            Site.Exec("INSERT INTO Times_b (Dur_id, Day_id, Total_duty" & columns & ") VALUES (@p0, @p1, 480, " & String.Join(", ", periods) & ")", durId, d)
+        Next
     End Sub
 
     ''' <summary>The page with a date typed into its date box.</summary>
